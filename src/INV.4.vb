@@ -1,0 +1,317 @@
+Option Strict Off
+Option Explicit On
+
+Imports Inventor
+
+Imports System.Double
+Imports System.Math
+Imports System.Runtime.InteropServices
+Imports System.Reflection
+Imports System.Reflection.Assembly
+
+Partial Module INV
+
+    Public Sub Swshaft()
+
+        Dim oPartDoc As Inventor.PartDocument = Nothing
+        Dim oSelSet As Inventor.SelectSet = Nothing
+        Dim oPartCompDef As Inventor.PartComponentDefinition = Nothing
+        Dim oTG As Inventor.TransientGeometry = Nothing
+        Dim oSketch As Inventor.PlanarSketch = Nothing
+        Dim xmlskizze As System.Xml.XmlDocument = Nothing
+        Dim rectangleProfile As Inventor.Profile = Nothing
+        Dim oAxisLine As Inventor.SketchLine = Nothing
+        Dim oRevolveFeature As Inventor.RevolveFeature = Nothing
+        Dim oSketchPoints As Inventor.SketchPoints = Nothing
+        Dim oSketchLines As Inventor.SketchLines = Nothing
+        Dim oSketchPoints1() As Inventor.SketchPoint = Nothing
+        Dim oSketchLines1(0) As Inventor.SketchLine
+        Dim oView As Object = Nothing
+        Dim oCamera As Object = Nothing
+        Dim attset As Inventor.AttributeSet = Nothing
+        Dim att As Inventor.Attribute = Nothing
+        Dim xmlstring As String
+        Dim xmldoc As System.Xml.XmlDocument = Nothing
+        Dim ElementList As System.Xml.XmlNodeList = Nothing
+        Dim daten(3) As Object
+        Dim choice As Integer
+        Dim oRevolveFeature1 As Inventor.RevolveFeature = Nothing
+        Dim versteck(3) As Object
+        Dim xmldata As String = ""
+        Dim i1 As Integer
+        Dim segmentid(0) As Integer
+        Dim length(0) As Double
+        Dim diameter_1(0) As Double
+        Dim diameter_2(0) As Double
+        Dim Check As Boolean
+        Dim hollowsegmentid(0) As Integer
+        Dim hollowlength(0) As Double
+        Dim hollowdiameter_1(0) As Double
+        Dim hollowdiameter_2(0) As Double
+        ' Any failure after this point shows the error text and then still runs Cleanup, so COM
+        ' references are released on both paths.
+        On Error GoTo ErrorHandler
+
+        If InvApp IsNot Nothing Then
+            InvApp.Visible = True
+        Else
+            ' Without a connected Inventor instance nothing can be built, so the user is told and
+            ' the routine ends before touching any document.
+            MsgBox(lang.GetText("msg_swnotfound"), MsgBoxStyle.OkOnly, msgboxHeadline)
+            Exit Sub
+        End If
+
+        'Neues Teil erstellen
+        If InvApp.ActiveDocumentType = Inventor.DocumentTypeEnum.kPartDocumentObject Then
+            oPartDoc = InvApp.ActiveDocument
+            oSelSet = oPartDoc.SelectSet
+            ' Updating an existing shaft is only offered when exactly one item is selected and
+            ' that item is a revolve feature.
+            If oSelSet.Count = 1 Then
+                If TypeOf oSelSet.Item(1) Is Inventor.RevolveFeature Then
+                    oRevolveFeature1 = oSelSet.Item(1)
+                    On Error Resume Next
+                    ' The variable is cleared before the lookup so that a missing attribute set,
+                    ' whose error is ignored here, leaves it Nothing instead of a value from
+                    ' earlier.
+                    attset = Nothing
+                    attset = oRevolveFeature1.AttributeSets.Item("AttribNameGALBEDOR")
+                    On Error GoTo ErrorHandler
+
+                    If Not attset Is Nothing Then
+                        If Not attset.Item("GWJeA") Is Nothing Then
+                            att = attset.Item("GWJeA")
+                            xmlstring = CStr(att.Value)
+                            xmldoc = New System.Xml.XmlDocument
+                            xmldoc.LoadXml(xmlstring)
+
+                            ElementList = xmldoc.GetElementsByTagName("Calculation")
+                            ' Only the first Calculation element is read; if there is none,
+                            ' xmldata stays empty and a new part is created instead.
+                            If Not ElementList.Item(0) Is Nothing Then
+                                xmldata = ElementList.Item(0).Attributes.GetNamedItem("type").Value
+
+                            End If
+
+                            If xmldata = "Shaft" Then
+                                choice = MsgBox(lang.GetText("txt_bauteil_anpassen"), MsgBoxStyle.YesNo, msgboxHeadline)
+                                If choice = vbYes Then
+                                    ElementList = xmldoc.GetElementsByTagName("Segment")
+                                    If Not ElementList.Item(0) Is Nothing Then
+                                        ' The arrays start with one element and grow to the
+                                        ' element count, so three segments give indices 0 to 2.
+                                        ' With no Segment elements, each array keeps a single zero
+                                        ' entry.
+                                        For i1 = 0 To ElementList.Count - 1
+                                            ReDim Preserve segmentid(i1)
+                                            ReDim Preserve length(i1)
+                                            ReDim Preserve diameter_1(i1)
+                                            ReDim Preserve diameter_2(i1)
+                                            ' The id goes through Double first so text such as
+                                            ' "2.0" still converts; CInt then rounds to the
+                                            ' nearest integer.
+                                            segmentid(i1) = CInt(CDbl(XML.GetAttrValue(ElementList.Item(i1), "id")))
+                                            length(i1) = XML.GetAttrValuedbl(ElementList.Item(i1), "length")
+                                            diameter_1(i1) = XML.GetAttrValuedbl(ElementList.Item(i1), "diameter_1")
+                                            diameter_2(i1) = XML.GetAttrValuedbl(ElementList.Item(i1), "diameter_2")
+                                        Next
+                                    End If
+                                    daten(0) = segmentid
+                                    daten(1) = length
+                                    daten(2) = diameter_1
+                                    daten(3) = diameter_2
+                                    ElementList = xmldoc.GetElementsByTagName("HollowSegment")
+                                    If Not ElementList.Item(0) Is Nothing Then
+                                        For i1 = 0 To ElementList.Count - 1
+                                            ReDim Preserve hollowsegmentid(i1)
+                                            ReDim Preserve hollowlength(i1)
+                                            ReDim Preserve hollowdiameter_1(i1)
+                                            ReDim Preserve hollowdiameter_2(i1)
+                                            hollowsegmentid(i1) = CInt(CDbl(XML.GetAttrValue(ElementList.Item(i1), "id")))
+                                            hollowlength(i1) = XML.GetAttrValuedbl(ElementList.Item(i1), "length")
+                                            hollowdiameter_1(i1) = XML.GetAttrValuedbl(ElementList.Item(i1), "diameter_1")
+                                            hollowdiameter_2(i1) = XML.GetAttrValuedbl(ElementList.Item(i1), "diameter_2")
+                                        Next
+                                        versteck(0) = hollowsegmentid
+                                        versteck(1) = hollowlength
+                                        versteck(2) = hollowdiameter_1
+                                        versteck(3) = hollowdiameter_2
+                                    Else
+                                        ' Nothing here tells SwShaftChange that the shaft has no
+                                        ' hollow segments.
+                                        versteck = Nothing
+                                    End If
+                                    Check = SwShaftChange(InvApp, oRevolveFeature1, daten, versteck)
+                                    If Check = True Then
+                                        Call SavedatatoCAD(InvApp, oPartDoc, oRevolveFeature1, shaft.XML_Data)
+                                        'und aktuelle Ansicht
+                                        oView = InvApp.ActiveView
+                                        oCamera = oView.Camera
+                                        ' The same isometric view is set after a new build, so
+                                        ' both paths end with the same view.
+                                        oCamera.ViewOrientationType = Inventor.ViewOrientationTypeEnum.kIsoTopLeftViewOrientation
+                                        oCamera.Apply()
+                                        InvApp.ActiveView.Fit(True)
+                                        InvApp.ActiveView.Update()
+                                        ' This skips building a new part once the selected shaft
+                                        ' has been updated.
+                                        GoTo Cleanup
+                                    End If
+                                    oPartDoc = InvApp.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject, InvApp.GetTemplateFile(Inventor.DocumentTypeEnum.kPartDocumentObject), True)
+                                Else
+                                    oPartDoc = InvApp.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject, InvApp.GetTemplateFile(Inventor.DocumentTypeEnum.kPartDocumentObject), True)
+                                End If
+                            Else
+                                oPartDoc = InvApp.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject, InvApp.GetTemplateFile(Inventor.DocumentTypeEnum.kPartDocumentObject), True)
+                            End If
+                        Else
+                            oPartDoc = InvApp.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject, InvApp.GetTemplateFile(Inventor.DocumentTypeEnum.kPartDocumentObject), True)
+                        End If
+                    Else
+                        oPartDoc = InvApp.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject, InvApp.GetTemplateFile(Inventor.DocumentTypeEnum.kPartDocumentObject), True)
+                    End If
+                Else
+                    oPartDoc = InvApp.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject, InvApp.GetTemplateFile(Inventor.DocumentTypeEnum.kPartDocumentObject), True)
+                End If
+            Else
+                ' With no usable selection, the active part is reused only if it has no features
+                ' yet; otherwise a fresh part is created.
+                oPartCompDef = oPartDoc.ComponentDefinition
+                If Not oPartCompDef Is Nothing Then
+                    If oPartCompDef.Features.Count <> 0 Then
+                        oPartDoc = InvApp.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject, InvApp.GetTemplateFile(Inventor.DocumentTypeEnum.kPartDocumentObject), True)
+                    End If
+                Else
+                    oPartDoc = InvApp.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject, InvApp.GetTemplateFile(Inventor.DocumentTypeEnum.kPartDocumentObject), True)
+                End If
+            End If
+        Else
+            oPartDoc = InvApp.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject, InvApp.GetTemplateFile(Inventor.DocumentTypeEnum.kPartDocumentObject), True)
+        End If
+
+        ' This is paired with ResetProjectObjectsAsConstructionGeometry after drawing, so the
+        ' setting applies only while the shaft is built.
+        DeactivateProjectObjectsAsConstructionGeometry()
+        'Transientgeometrie abrufen
+        oTG = InvApp.TransientGeometry
+        oPartCompDef = oPartDoc.ComponentDefinition
+        ' A sketch left open for editing is closed first, so the sketch and revolve below are
+        ' created at part level.
+        If InvApp.SoftwareVersion.Major > 11 Then
+            If TypeOf InvApp.ActiveEditObject Is Inventor.Sketch Then
+                InvApp.ActiveEditObject.ExitEdit()
+            End If
+        End If
+
+        'Welle zeichnen
+        oSketch = oPartCompDef.Sketches.Add(oPartDoc.ComponentDefinition.WorkPlanes.Item(3), False)
+        ' This document is filled while the shaft is sketched, then passed to the bore step and
+        ' finally stored in the part. The order sketch, revolve, bores, save must be kept.
+        xmlskizze = New System.Xml.XmlDocument
+        xmlskizze.LoadXml("<?xml version=""1.0"" encoding=""ISO-8859-1""?><Segmente/>")
+        Call MakeSkizzeWelle(oSketch, rectangleProfile, oAxisLine, xmlskizze)
+        ' AddFull revolves the profile through the full 360 degrees about the axis line, joined as
+        ' solid body.
+        oRevolveFeature = oPartCompDef.Features.RevolveFeatures.AddFull(rectangleProfile, oAxisLine, Inventor.PartFeatureOperationEnum.kJoinOperation)
+
+        'Bohrungen zeichnen
+        Call MakeBohrung(oPartDoc, xmlskizze)
+
+        ' Bore creation can leave a sketch in edit mode; it is closed before the data is stored.
+        If InvApp.SoftwareVersion.Major > 11 Then
+            If TypeOf InvApp.ActiveEditObject Is Inventor.Sketch Then
+                InvApp.ActiveEditObject.ExitEdit()
+            End If
+        End If
+
+        ' The data goes onto the revolve feature, which is the object a later run reads back when
+        ' that feature is selected.
+        Call SavedatatoCAD(InvApp, oPartDoc, oRevolveFeature, shaft.XML_Data)
+        Call SaveLinienXMLtoCAD(InvApp, oPartDoc, oRevolveFeature, xmlskizze)
+
+        'Ansicht
+        oView = InvApp.ActiveView
+        oCamera = oView.Camera
+        oCamera.ViewOrientationType = Inventor.ViewOrientationTypeEnum.kIsoTopLeftViewOrientation
+        oCamera.Apply()
+        InvApp.ActiveView.Fit(True)
+        InvApp.ActiveView.Update()
+        Call ResetProjectObjectsAsConstructionGeometry()
+        GoTo Cleanup
+ErrorHandler:
+        ' The handler does not end the routine; it falls through to Cleanup after showing the
+        ' message.
+        If Err.Number Then
+            MsgBox(Err.Description, MsgBoxStyle.OkOnly, msgboxHeadline)
+            Err.Clear()
+        End If
+Cleanup:
+        ' Releasing the wrapper only drops this routine's reference; the document stays open in
+        ' Inventor. InvApp is not released because it is shared at module level.
+        If Not oPartDoc Is Nothing Then
+            Marshal.ReleaseComObject(oPartDoc)
+            oPartDoc = Nothing
+        End If
+        If Not oPartCompDef Is Nothing Then
+            Marshal.ReleaseComObject(oPartCompDef)
+            oPartCompDef = Nothing
+        End If
+        If Not oTG Is Nothing Then
+            Marshal.ReleaseComObject(oTG)
+            oTG = Nothing
+        End If
+        If Not oSketch Is Nothing Then
+            Marshal.ReleaseComObject(oSketch)
+            oSketch = Nothing
+        End If
+        If Not oSketchPoints Is Nothing Then
+            Marshal.ReleaseComObject(oSketchPoints)
+            oSketchPoints = Nothing
+        End If
+        If Not oSketchLines Is Nothing Then
+            Marshal.ReleaseComObject(oSketchLines)
+            oSketchLines = Nothing
+        End If
+        If Not oAxisLine Is Nothing Then
+            Marshal.ReleaseComObject(oAxisLine)
+            oAxisLine = Nothing
+        End If
+        If Not rectangleProfile Is Nothing Then
+            Marshal.ReleaseComObject(rectangleProfile)
+            rectangleProfile = Nothing
+        End If
+        If Not oRevolveFeature Is Nothing Then
+            Marshal.ReleaseComObject(oRevolveFeature)
+            oRevolveFeature = Nothing
+        End If
+
+        If Not oView Is Nothing Then
+            Marshal.ReleaseComObject(oView)
+            oView = Nothing
+        End If
+        If Not oCamera Is Nothing Then
+            Marshal.ReleaseComObject(oCamera)
+            oCamera = Nothing
+        End If
+        If Not oSketchPoints1 Is Nothing Then
+            ' Array entries that were never assigned stay Nothing and are skipped.
+            For i1 = 0 To oSketchPoints1.Length - 1
+                If Not oSketchPoints1(i1) Is Nothing Then
+                    Marshal.ReleaseComObject(oSketchPoints1(i1))
+                    oSketchPoints1(i1) = Nothing
+                End If
+            Next
+            oSketchPoints1 = Nothing
+        End If
+        If Not oSketchLines1 Is Nothing Then
+            For i1 = 0 To oSketchLines1.Length - 1
+                If Not oSketchLines1(i1) Is Nothing Then
+                    Marshal.ReleaseComObject(oSketchLines1(i1))
+                    oSketchLines1(i1) = Nothing
+                End If
+            Next
+            oSketchLines1 = Nothing
+        End If
+
+    End Sub
+End Module
