@@ -59,7 +59,6 @@ Partial Class FrmEaLoadingInfo
         FormBorderStyle = FormBorderStyle.FixedDialog
         Margin = New Padding(4, 3, 4, 3)
         MaximizeBox = False
-        MdiChildrenMinimizedAnchorBottom = False
         MinimizeBox = False
         Name = "FrmEaLoadingInfo"
         ShowInTaskbar = False

@@ -1,4 +1,6 @@
 Friend Class FrmOptions
+	Dim eingabeOK As Boolean
+
 	Private Sub CancelButton_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CancelButton_Renamed.Click
 		bOptions = False
 		Me.Close()
@@ -13,6 +15,7 @@ Friend Class FrmOptions
 		bOptions = True
 		InitForm()
 		SetValues()
+		eingabeOK = True
 	End Sub
 
 	Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
@@ -46,7 +49,7 @@ Friend Class FrmOptions
 		End If
 	End Sub
 
-	Private Sub TfToothCount_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub TfToothCount_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tfToothCount.Enter
 		tfToothCount.SelectionStart = 0
 		tfToothCount.SelectionLength = Len(tfToothCount.Text)
 	End Sub

@@ -132,8 +132,8 @@ Partial Friend Module INV
         Dim objLinien(0) As SketchLine
         Dim myUrsprung As SketchPoint
 
-        Dim xmlElement As Xml.XmlElement
-        Dim xmlAttr As Xml.XmlAttribute
+        Dim xmlElement As System.Xml.XmlElement
+        Dim xmlAttr As System.Xml.XmlAttribute
 
         Dim objHUrsprung(0) As SketchLine
         Dim pt As Point2d = Nothing

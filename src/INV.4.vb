@@ -314,4 +314,141 @@ Cleanup:
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Changes a shaft that Swshaft built to the segments of shaft, through the dimensions that
+    ''' MakeSkizzeWelle and MakeSkizzeBohrung named on its sketches. Only the values change, so the
+    ''' segment and hollow segment ids in daten(0) and versteck(0) (stored with the shaft) must be
+    ''' those of shaft, in the same order; otherwise nothing is changed and False is returned.
+    ''' </summary>
+    Public Function SwShaftChange(ByRef app As Inventor.Application, ByRef feature As Inventor.RevolveFeature, ByRef daten As Object(), ByRef versteck As Object()) As Boolean
+        Dim segments As New List(Of ClShaftSegment)
+        Dim hollowSegments As New List(Of ClShaftSegment)
+        Dim i As Short
+        Dim shaftSketch As PlanarSketch = feature.Profile.Parent
+
+        For i = 0 To shaft.CountSegments() - 1
+            segments.Add(shaft.GetSegment(i))
+        Next
+        For i = 0 To shaft.CountHollowSegments() - 1
+            hollowSegments.Add(shaft.GetHollowSegment(i))
+        Next
+        If Not SameSegmentIds(daten, segments) Or Not SameSegmentIds(versteck, hollowSegments) Then Return False
+
+        ' The shaft sketch holds the segment dimensions, every other sketch of the part those of
+        ' the bores.
+        For Each sketch As PlanarSketch In CType(app.ActiveDocument, PartDocument).ComponentDefinition.Sketches
+            If sketch Is shaftSketch Then
+                SetShaftParameters(sketch, segments)
+            Else
+                SetShaftParameters(sketch, hollowSegments)
+            End If
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' daten is Nothing for a shaft without hollow segments.
+    ''' </summary>
+    Private Function SameSegmentIds(ByRef daten As Object(), ByRef segments As List(Of ClShaftSegment)) As Boolean
+        Dim i As Integer
+        If daten Is Nothing Then Return segments.Count = 0
+        If UBound(daten(0)) + 1 <> segments.Count Then Return False
+        For i = 0 To segments.Count - 1
+            If daten(0)(i) <> segments(i).SegID Then Return False
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The length dimension of a segment runs from the origin to its end, the _d1 and _d2
+    ''' dimensions are radii; all in cm.
+    ''' </summary>
+    Private Sub SetShaftParameters(ByRef sketch As PlanarSketch, ByRef segments As List(Of ClShaftSegment))
+        Dim params As Dictionary(Of String, Parameter) = ShaftParameters(sketch)
+        Dim ende As Double = 0
+        For Each segment As ClShaftSegment In segments
+            ende = ende + segment.SegLength / 10
+            If params.ContainsKey("_eA_ID" & segment.SegID & "_l") Then params("_eA_ID" & segment.SegID & "_l").Value = ende
+            If params.ContainsKey("_eA_ID" & segment.SegID & "_d1") Then params("_eA_ID" & segment.SegID & "_d1").Value = segment.SegD1 / 20
+            If params.ContainsKey("_eA_ID" & segment.SegID & "_d2") Then params("_eA_ID" & segment.SegID & "_d2").Value = segment.SegD2 / 20
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The named shaft dimensions of a sketch, keyed by the name without the sketch name, e.g.
+    ''' "_eA_ID3_l".
+    ''' </summary>
+    Private Function ShaftParameters(ByRef sketch As PlanarSketch) As Dictionary(Of String, Parameter)
+        Dim params As New Dictionary(Of String, Parameter)
+        Dim param As Parameter
+        Dim i As Integer
+        For i = 1 To sketch.DimensionConstraints.Count
+            param = sketch.DimensionConstraints.Item(i).Parameter
+            If InStr(param.Name, "_eA_ID") > 0 Then params(Mid(param.Name, InStr(param.Name, "_eA_ID"))) = param
+        Next
+        Return params
+    End Function
+
+    ''' <summary>
+    ''' Raw data import for the shaft module: the shaft drawn in the active part is read back from
+    ''' the named dimensions of its sketches with their current values. The selected revolve
+    ''' features are used, else all of the part; the first gives the segments, the others (the
+    ''' bores) the hollow segments. Returns the calculation XML, or "" when there is no such shaft.
+    ''' </summary>
+    Public Function ImportShaft() As String
+        Dim doc As PartDocument
+        Dim features As New List(Of RevolveFeature)
+        Dim xmlDoc As New System.Xml.XmlDocument
+        Dim i As Integer
+
+        If InvApp.ActiveDocumentType <> DocumentTypeEnum.kPartDocumentObject Then Return ""
+        doc = InvApp.ActiveDocument
+        For i = 1 To doc.SelectSet.Count
+            If TypeOf doc.SelectSet.Item(i) Is RevolveFeature Then features.Add(doc.SelectSet.Item(i))
+        Next
+        If features.Count = 0 Then
+            For Each feature As PartFeature In doc.ComponentDefinition.Features
+                If TypeOf feature Is RevolveFeature Then features.Add(feature)
+            Next
+        End If
+
+        xmlDoc.LoadXml("<Calculation type=""Shaft""><Shaft/></Calculation>")
+        For i = 0 To features.Count - 1
+            AddShaftSegments(xmlDoc, features(i).Profile.Parent, If(i = 0, "Segment", "HollowSegment"))
+        Next
+        If xmlDoc.GetElementsByTagName("Segment").Count = 0 Then Return ""
+        Return xmlDoc.OuterXml
+    End Function
+
+    ''' <summary>
+    ''' Adds one element per segment of the sketch, ordered along the axis, in the mm and
+    ''' diameters of the calculation. A segment without _d2 dimension is taken as a cylinder.
+    ''' </summary>
+    Private Sub AddShaftSegments(ByRef xmlDoc As System.Xml.XmlDocument, ByRef sketch As PlanarSketch, ByVal tag As String)
+        Dim params As Dictionary(Of String, Parameter) = ShaftParameters(sketch)
+        Dim enden As New SortedList(Of Double, String)
+        Dim segment As System.Xml.XmlElement
+        Dim start As Double = 0
+        Dim d1 As Double
+        Dim d2 As Double
+
+        For Each key As String In params.Keys
+            If key.EndsWith("_l") Then enden(params(key).Value) = key.Substring(6, key.Length - 8)
+        Next
+        For Each ende As KeyValuePair(Of Double, String) In enden
+            If params.ContainsKey("_eA_ID" & ende.Value & "_d1") Then
+                d1 = params("_eA_ID" & ende.Value & "_d1").Value * 20
+                d2 = d1
+                If params.ContainsKey("_eA_ID" & ende.Value & "_d2") Then d2 = params("_eA_ID" & ende.Value & "_d2").Value * 20
+                segment = xmlDoc.CreateElement(tag)
+                segment.SetAttribute("id", ende.Value)
+                segment.SetAttribute("length", Str((ende.Key - start) * 10).Trim)
+                segment.SetAttribute("diameter_1", Str(d1).Trim)
+                segment.SetAttribute("diameter_2", Str(d2).Trim)
+                xmlDoc.DocumentElement.FirstChild.AppendChild(segment)
+            End If
+            start = ende.Key
+        Next
+    End Sub
 End Module

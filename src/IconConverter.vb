@@ -13,4 +13,8 @@ Public NotInheritable Class IconConverter
 			Return Windows.Forms.AxHost.GetIPictureDispFromPicture(image)
 		End Get
 	End Property
+
+	Public Shadows Shared Function GetIPictureDispFromPicture(ByVal image As System.Drawing.Image) As stdole.IPictureDisp
+		Return CType(Windows.Forms.AxHost.GetIPictureDispFromPicture(image), stdole.IPictureDisp)
+	End Function
 End Class

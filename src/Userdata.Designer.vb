@@ -167,7 +167,7 @@ Partial Class Userdata
         '
         'Userdata
         '
-        Me.AcceptButton = Me.CancelButton_Renamed
+        Me.AcceptButton = Me.OKButton
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Control

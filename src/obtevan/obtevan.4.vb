@@ -116,7 +116,7 @@ Namespace obtevan
 #Region "Menüaufrufroutinen"
 
 
-        Private Sub oButtonDefinition1_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition1_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition1.OnExecute
 
             'ausfüllen von Modulpfad und Programmaufruf
 
@@ -145,7 +145,7 @@ Namespace obtevan
         End Sub
 
 
-        Private Sub oButtonDefinition2_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition2_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition2.OnExecute
 
             Dim cmdline As String = "rollerbearing"
             Dim newpart As Boolean = False
@@ -157,7 +157,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition3_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition3_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition3.OnExecute
 
             Dim cmdline As String = "GearPair"
             Dim part As Short = 0
@@ -174,7 +174,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition4_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition4_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition4.OnExecute
 
             Dim cmdline As String = "interferencfit"
             Dim newpart As Boolean = False
@@ -185,7 +185,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition5_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition5_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition5.OnExecute
 
             Dim cmdline As String = "featherkey"
             Dim newpart As Boolean = False
@@ -196,7 +196,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition6_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition6_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition6.OnExecute
 
             Dim cmdline As String = "Zahnwelle"
             Dim part As Short = 0
@@ -213,7 +213,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition7_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition7_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition7.OnExecute
 
 
             Dim cmdline As String = "HSJoint"
@@ -232,7 +232,7 @@ Namespace obtevan
             OpenModul(cmdline, newpart, callmod, ladename, part) 'Aufruf mit earegistered informationen
 
         End Sub
-        Private Sub oButtonDefinition8_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition8_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition8.OnExecute
 
 
             Dim cmdline As String = "HSJoint"
@@ -250,7 +250,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition9_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition9_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition9.OnExecute
 
             Dim cmdline As String = "compressionspring"
             Dim newpart As Boolean = False
@@ -261,7 +261,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition10_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition10_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition10.OnExecute
 
             Dim cmdline As String = "extensionspring"
             Dim newpart As Boolean = False
@@ -271,7 +271,7 @@ Namespace obtevan
             OpenModul(cmdline, newpart, ladename, callmod, part)
 
         End Sub
-        Private Sub oButtonDefinition35_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition35_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition35.OnExecute
 
             Dim cmdline As String = "pinbolt"
             Dim newpart As Boolean = False
@@ -282,7 +282,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition34_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition34_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition34.OnExecute
 
             Dim cmdline As String = "timingbelt"
             Dim newpart As Boolean = False
@@ -293,7 +293,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition11_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition11_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition11.OnExecute
             ' The fit, shaft dimension and hardness modules set earegistered directly and open
             ' with newpart True, without a LoaddataCAD step.
             earegistered = True
@@ -306,7 +306,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition12_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition12_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition12.OnExecute
             earegistered = True
             Dim cmdline As String = "shaftdim"
             Dim newpart As Boolean = True
@@ -317,7 +317,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition13_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition13_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition13.OnExecute
             earegistered = True
             Dim cmdline As String = "hardness"
             Dim newpart As Boolean = True
@@ -328,7 +328,7 @@ Namespace obtevan
 
         End Sub
 
-        Private Sub oButtonDefinition14_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition14_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition14.OnExecute
             ' fileError outlives this call, so it is reset here; otherwise a failure from an
             ' earlier click would suppress the licence message.
             fileError = False
@@ -351,7 +351,7 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition15_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition15_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition15.OnExecute
             fileError = False
             ' GetCalcType picks the licence key and data set, and each case is checked separately.
             ' For a gear pair the licence key is "Gear" but the data set is "GearPair".
@@ -417,7 +417,7 @@ Namespace obtevan
         End Sub
 
 
-        Private Sub oButtonDefinition16_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition16_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition16.OnExecute
             fileError = False
             If GetCalcType().Equals("GearPair") Then
                 If Checksum("Gear") Then
@@ -483,7 +483,7 @@ Namespace obtevan
         End Sub
 
 
-        Private Sub oButtonDefinition32_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition32_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition32.OnExecute
             fileError = False
             ' Part index 2 is used only with the gear trains, so this handler has no GearPair
             ' case.
@@ -533,7 +533,7 @@ Namespace obtevan
                 MsgBox(readErrorText, , msgboxHeadline)
             End If
         End Sub
-        Private Sub oButtonDefinition19_OnExecute1(ByVal Context As Inventor.NameValueMap)
+        Private Sub oButtonDefinition19_OnExecute1(ByVal Context As Inventor.NameValueMap) Handles oButtonDefinition19.OnExecute
             fileError = False
             If GetCalcType().Equals("GearPair") Then
                 If Checksum("Gear") Then

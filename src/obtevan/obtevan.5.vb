@@ -17,7 +17,7 @@ Namespace obtevan
         ''' the open part. The licence name and SetProdProperty index depend on the type: GearPair
         ''' 0, PlanetaryGearTrain 8, GearTrain3 and GearTrain4 both 6.
         ''' </summary>
-        Private Sub oButtonDefinition20_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition20_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition20.OnExecute
             ' fileError is reset before the checksum so that only a fileError raised during this
             ' run suppresses the licence message. A True value left from an earlier command would
             ' otherwise hide it. Every handler that calls XML.Checksum uses this order.
@@ -102,7 +102,7 @@ Namespace obtevan
         ''' Same as oButtonDefinition20 except that PartDataFile gets 2 instead of 1. GearPair has
         ''' no branch here, and a type without a branch ends without any message.
         ''' </summary>
-        Private Sub oButtonDefinition33_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition33_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition33.OnExecute
             Allgemeines.fileError = False
             If XML.GetCalcType.Equals("PlanetaryGearTrain") Then
                 If XML.Checksum("PlanetaryGearTrain") Then
@@ -152,7 +152,7 @@ Namespace obtevan
         ''' Passes an empty string instead of LoaddataCAD data, so only the file data is used.
         ''' Handlers 21 and 22 differ only in the second Swprofil argument, 0 or 1.
         ''' </summary>
-        Private Sub oButtonDefinition21_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition21_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition21.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("HSJoint") Then
                 Allgemeines.profil = New ClProfil
@@ -168,7 +168,7 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition22_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition22_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition22.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("HSJoint") Then
                 Allgemeines.profil = New ClProfil
@@ -188,7 +188,7 @@ Namespace obtevan
         ''' Passes 2 to PartDataFile and builds with Swprofil2. Handlers 23 and 24 differ only in
         ''' the second argument, 0 or 1.
         ''' </summary>
-        Private Sub oButtonDefinition23_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition23_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition23.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("HSJoint") Then
                 Allgemeines.profil = New ClProfil
@@ -204,7 +204,7 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition24_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition24_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition24.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("HSJoint") Then
                 Allgemeines.profil = New ClProfil
@@ -220,7 +220,7 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition25_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition25_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition25.OnExecute
             ' bUserdata keeps a second Userdata window from opening. Show is modeless, so the
             ' handler returns while the window stays open.
             If Not INV.bUserdata Then
@@ -234,7 +234,7 @@ Namespace obtevan
         ''' when SetLanguage succeeds, so after a failure the pressed button still shows the
         ''' previous language.
         ''' </summary>
-        Private Sub oButtonDefinition26_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition26_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition26.OnExecute
             Allgemeines.activeLang = "german"
             If XML.SetLanguage(Allgemeines.activeLang) Then
                 MsgBox(Allgemeines.lang.GetText("msg_changLangD"), vbOKOnly, Allgemeines.msgboxHeadline)
@@ -246,7 +246,7 @@ Namespace obtevan
         ''' <summary>
         ''' Mirrors the German handler with the pressed states swapped.
         ''' </summary>
-        Private Sub oButtonDefinition27_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition27_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition27.OnExecute
             Allgemeines.activeLang = "english"
             If XML.SetLanguage(Allgemeines.activeLang) Then
                 MsgBox(Allgemeines.lang.GetText("msg_changLangE"), vbOKOnly, Allgemeines.msgboxHeadline)
@@ -259,13 +259,13 @@ Namespace obtevan
         ''' <summary>
         ''' earegistered is True only while OpenHelp runs and is reset once it returns.
         ''' </summary>
-        Private Sub oButtonDefinition29_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition29_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition29.OnExecute
             Allgemeines.earegistered = True
             Allgemeines.OpenHelp()
             Allgemeines.earegistered = False
         End Sub
 
-        Private Sub oButtonDefinition28_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition28_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition28.OnExecute
             ' Same guard as the user data window. TopMost keeps the About window above non-topmost
             ' windows.
             If Not INV.bAbout Then
@@ -275,7 +275,7 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition31_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition31_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition31.OnExecute
             ' When LoaddataCAD returns "BREAK", the command ends without opening the module. Any
             ' other string is passed on to OpenModul unchanged.
             Dim checkDocSuccess As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
@@ -289,7 +289,7 @@ Namespace obtevan
         ''' <summary>
         ''' Same guard and TopMost setting as the About window, using bOptions.
         ''' </summary>
-        Private Sub oButtonDefinition36_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition36_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition36.OnExecute
             If Not INV.bOptions Then
                 Dim options As New FrmOptions
                 options.TopMost = True
@@ -300,14 +300,14 @@ Namespace obtevan
         '''<summary>
         '''Clamp connection
         '''</summary>
-        Private Sub oButtonDefinition37_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition37_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition37.OnExecute
             Allgemeines.OpenModul("clampconnection", False, "", "", 0)
         End Sub
 
         ''' <summary>
         ''' This is the only OpenModul call in this class with True as the second argument.
         ''' </summary>
-        Private Sub oButtonDefinition38_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition38_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition38.OnExecute
             Allgemeines.earegistered = True
             Allgemeines.OpenModul("boltdim", True, "", "", 0)
         End Sub
@@ -317,7 +317,7 @@ Namespace obtevan
         ''' Builds Zahnwelle geometry with Swgear from file data only. Handlers 39 and 40 differ
         ''' only in passing 0 or 1 to PartDataFile.
         ''' </summary>
-        Private Sub oButtonDefinition39_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition39_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition39.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("Zahnwelle") Then
                 Allgemeines.gear = New ClGear
@@ -333,7 +333,7 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition40_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition40_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition40.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("Zahnwelle") Then
                 Allgemeines.gear = New ClGear
@@ -354,7 +354,7 @@ Namespace obtevan
         ''' Also reads the open part through LoaddataCAD and writes properties with index 1.
         ''' Handlers 41 and 42 differ only in passing 0 or 1 to PartDataFile.
         ''' </summary>
-        Private Sub oButtonDefinition41_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition41_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition41.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("Zahnwelle") Then
                 Allgemeines.gear = New ClGear
@@ -370,7 +370,7 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition42_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition42_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition42.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("Zahnwelle") Then
                 Allgemeines.gear = New ClGear
@@ -386,7 +386,7 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition43_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition43_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition43.OnExecute
             ' Same BREAK rule as the planetary gear train command.
             Dim checkDocSuccess As String = INV.LoaddataCAD("BevelGearPair", 0, False)
             If checkDocSuccess = "BREAK" Then
@@ -400,7 +400,7 @@ Namespace obtevan
         ''' Differs from oButtonDefinition43 only in opening bevelgearspiral instead of
         ''' bevelgearstraight.
         ''' </summary>
-        Private Sub oButtonDefinition44_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition44_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition44.OnExecute
             Dim checkDocSuccess As String = INV.LoaddataCAD("BevelGearPair", 0, False)
             If checkDocSuccess = "BREAK" Then
                 Exit Sub
@@ -413,7 +413,7 @@ Namespace obtevan
         ''' Bevel gears use ClBevelgear rather than ClGear. Handlers 45 and 46 differ only in
         ''' passing 0 or 1 to PartDataFile before Swbevelgear.
         ''' </summary>
-        Private Sub oButtonDefinition45_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition45_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition45.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("BevelGearPair") Then
                 Allgemeines.bevelgear = New ClBevelgear
@@ -429,7 +429,7 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition46_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition46_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition46.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("BevelGearPair") Then
                 Allgemeines.bevelgear = New ClBevelgear
@@ -450,7 +450,7 @@ Namespace obtevan
         ''' Writes bevel gear properties with index 2. Handlers 47 and 48 differ only in passing 0
         ''' or 1 to PartDataFile.
         ''' </summary>
-        Private Sub oButtonDefinition47_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition47_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition47.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("BevelGearPair") Then
                 Allgemeines.bevelgear = New ClBevelgear
@@ -466,7 +466,7 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition48_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition48_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition48.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("BevelGearPair") Then
                 Allgemeines.bevelgear = New ClBevelgear
@@ -482,14 +482,14 @@ Namespace obtevan
             End If
         End Sub
 
-        Private Sub oButtonDefinition49_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition49_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition49.OnExecute
             Allgemeines.OpenModul("bolt", False, "", "", 0)
         End Sub
 
         '''<summary>
         '''Show Gear rack
         '''</summary>
-        Private Sub oButtonDefinition50_OnExecute(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition50_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition50.OnExecute
             ' Same BREAK rule. The result is compared before OpenModul, so the module never opens
             ' on BREAK.
             Dim checkDocSuccess As String = INV.LoaddataCAD("GearRack", 0, False)
@@ -504,7 +504,7 @@ Namespace obtevan
         ''' <summary>
         ''' The gear rack reuses ClGear and Swgear, the same as the Zahnwelle geometry commands.
         ''' </summary>
-        Private Sub oButtonDefinition51_OnExecute1(ByVal Context As NameValueMap)
+        Private Sub oButtonDefinition51_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition51.OnExecute
             Allgemeines.fileError = False
             If XML.Checksum("GearRack") Then
                 Allgemeines.gear = New ClGear

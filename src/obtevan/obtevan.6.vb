@@ -8,7 +8,7 @@ Partial Public Class obtevan
     ''' Builds the gear rack: checks its licence, reads the part data with mode 1 and no calculation
     ''' string, then calls SwGearRack. A failed read shows readErrorText.
     ''' </summary>
-    Private Sub oButtonDefinition52_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition52_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition52.OnExecute
 
         ' Cleared before checksum so a flag left by an earlier command cannot hide the licence
         ' message below.
@@ -47,7 +47,7 @@ Partial Public Class obtevan
     ''' <summary>
     ''' Opens the ExternalGear calculation module with the data read from the CAD part.
     ''' </summary>
-    Private Sub oButtonDefinition53_OnExecute(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition53_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition53.OnExecute
 
         Dim calcXML As String
 
@@ -67,7 +67,7 @@ Partial Public Class obtevan
 
     End Sub
 
-    Private Sub oButtonDefinition54_OnExecute(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition54_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition54.OnExecute
 
         Dim calcXML As String
 
@@ -90,7 +90,7 @@ Partial Public Class obtevan
     ''' Same steps as the gear rack command, for external gears with mode 0; INV.Swgear builds the
     ''' part.
     ''' </summary>
-    Private Sub oButtonDefinition55_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition55_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition55.OnExecute
 
 
         fileError = False
@@ -125,7 +125,7 @@ Partial Public Class obtevan
     ''' <summary>
     ''' Internal gears use mode 1 but the same INV.Swgear call as external gears.
     ''' </summary>
-    Private Sub oButtonDefinition56_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition56_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition56.OnExecute
 
         fileError = False
 
@@ -161,7 +161,7 @@ Partial Public Class obtevan
     ''' Writes the external gear data into the part properties with SetProdProperty(3); the internal
     ''' gear command uses the same value.
     ''' </summary>
-    Private Sub oButtonDefinition57_OnExecute(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition57_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition57.OnExecute
 
         fileError = False
 
@@ -196,7 +196,7 @@ Partial Public Class obtevan
         End If
     End Sub
 
-    Private Sub oButtonDefinition58_OnExecute(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition58_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition58.OnExecute
 
         Dim calcXML As String
 
@@ -233,7 +233,7 @@ Partial Public Class obtevan
     ''' The two gear rack property commands differ: this one reads with mode 0 and writes
     ''' SetProdProperty(5), the next reads with mode 1 and writes SetProdProperty(4).
     ''' </summary>
-    Private Sub oButtonDefinition59_OnExecute(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition59_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition59.OnExecute
 
         fileError = False
 
@@ -264,7 +264,7 @@ Partial Public Class obtevan
 
         End If
     End Sub
-    Private Sub oButtonDefinition60_OnExecute(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition60_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition60.OnExecute
 
         Dim calcXML As String
         fileError = False
@@ -303,7 +303,7 @@ Partial Public Class obtevan
     ''' The GearTrain3 and GearTrain4 open commands follow the same "BREAK" rule as the gear module
     ''' commands.
     ''' </summary>
-    Private Sub oButtonDefinition61_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition61_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition61.OnExecute
 
 
         Dim calcXML As String
@@ -322,7 +322,7 @@ Partial Public Class obtevan
 
     End Sub
 
-    Private Sub oButtonDefinition62_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition62_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition62.OnExecute
 
 
         Dim calcXML As String
@@ -345,7 +345,7 @@ Partial Public Class obtevan
     ''' GearTrain4 is read with mode 3 for both building and properties, while LoaddataCAD is asked
     ''' with mode 0.
     ''' </summary>
-    Private Sub oButtonDefinition63_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition63_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition63.OnExecute
 
 
         fileError = False
@@ -376,7 +376,7 @@ Partial Public Class obtevan
 
     End Sub
 
-    Private Sub oButtonDefinition64_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition64_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition64.OnExecute
 
         fileError = False
 
@@ -406,7 +406,7 @@ Partial Public Class obtevan
 
     End Sub
 
-    Private Sub oButtonDefinition65_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition65_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition65.OnExecute
 
         Dim calcXML As String
 
@@ -428,7 +428,7 @@ Partial Public Class obtevan
     ''' Hirth commands create hirth = New ClHirth instead of a gear object; modes 0 and 1 both end
     ''' in SwHirth.
     ''' </summary>
-    Private Sub oButtonDefinition66_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition66_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition66.OnExecute
 
         fileError = False
 
@@ -459,7 +459,7 @@ Partial Public Class obtevan
     End Sub
 
 
-    Private Sub oButtonDefinition67_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition67_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition67.OnExecute
 
         fileError = False
 
@@ -493,7 +493,7 @@ Partial Public Class obtevan
     ''' Both Hirth property commands write SetProdProperty(7) and differ only in the PartDataFile
     ''' mode.
     ''' </summary>
-    Private Sub oButtonDefinition68_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition68_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition68.OnExecute
 
 
         fileError = False
@@ -525,7 +525,7 @@ Partial Public Class obtevan
 
     End Sub
 
-    Private Sub oButtonDefinition69_OnExecute1(ByVal Context As NameValueMap)
+    Private Sub oButtonDefinition69_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition69.OnExecute
 
         fileError = False
 
