@@ -23,6 +23,7 @@ Friend NotInheritable Class AddIn
 
     Public Sub New(Optional version As Integer = 28, Optional keepSettings As Boolean = False)
         If Not keepSettings AndAlso File.Exists(SettingsFile) Then File.Delete(SettingsFile)
+        If File.Exists(StartedFile) Then File.Delete(StartedFile)
         App.SoftwareVersion.Major = version
         server.Activate(New Inventor.ApplicationAddInSite(App), True)
     End Sub
@@ -37,6 +38,23 @@ Friend NotInheritable Class AddIn
     Public Shared Sub UseCalculation(name As String)
         File.Copy(Path.Combine(AppContext.BaseDirectory, "data", name), calcfile.Replace("\", "/"), True)
     End Sub
+
+    Private Shared ReadOnly StartedFile As String = Path.Combine(System.Environment.GetEnvironmentVariable("HOME"), "started.txt")
+
+    ''' <summary>
+    ''' What the fake xdg-open or MISATRO2014.exe of tests/run.sh was started with, waited for up to
+    ''' 3 s as they run detached; Nothing if it was not started.
+    ''' </summary>
+    Public Shared Function Started(program As String) As String
+        For i = 1 To 30
+            If File.Exists(StartedFile) Then
+                Dim line = File.ReadAllLines(StartedFile).FirstOrDefault(Function(l) l.StartsWith(program & " "))
+                If line IsNot Nothing Then Return line.Substring(program.Length + 1)
+            End If
+            Threading.Thread.Sleep(100)
+        Next
+        Return Nothing
+    End Function
 
     Public Shared Function ReadCalculation(name As String) As String
         Return File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "data", name))

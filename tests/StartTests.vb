@@ -1,18 +1,38 @@
 Public Class StartTests
+    Private Shared Function AddInTab(app As Inventor.Application, ribbon As String) As Inventor.RibbonTab
+        Return app.UserInterfaceManager.Ribbons.Item(ribbon).RibbonTabs.Cast(Of Inventor.RibbonTab)().SingleOrDefault(Function(t) t.InternalName = "GALBEDOR_MenuPopupCmdBar")
+    End Function
+
     <Fact>
-    Public Sub ActivateAddsTheTabWithItsPanelsAndLabels()
+    Public Sub ActivatePutsTheTabWithItsPanelsIntoPartAndDrawing()
         Using addIn As New AddIn()
-            For Each ribbonName In {"Part", "Drawing"}
-                Dim tab = addIn.App.UserInterfaceManager.Ribbons.Item(ribbonName).RibbonTabs.Cast(Of Inventor.RibbonTab)().Single(Function(t) t.InternalName = "GALBEDOR_MenuPopupCmdBar")
-                Assert.Equal(4, tab.RibbonPanels.Count)
-                Console.WriteLine(tab.DisplayName)
-                For Each panel As Inventor.RibbonPanel In tab.RibbonPanels
-                    Console.WriteLine(" " & panel.DisplayName)
-                    For Each c As Inventor.CommandControl In panel.CommandControls
-                        Console.WriteLine("  " & c.ControlDefinition.DisplayName & " " & String.Join(",", c.ChildDefinitions.Select(Function(b) b.DisplayName)))
-                    Next
-                Next
+            For Each ribbon In {"Part", "Drawing"}
+                Dim tab = AddInTab(addIn.App, ribbon)
+                Assert.Equal("Maschinenelemente", tab.DisplayName)
+                Assert.Equal({"Berechnung", "Neues Bauteil", "Fertigungsdaten", "Einstellungen/Hilfe"}, tab.RibbonPanels.Cast(Of Inventor.RibbonPanel)().Select(Function(p) p.DisplayName).ToArray())
+                Dim first = tab.RibbonPanels.Cast(Of Inventor.RibbonPanel)().First().CommandControls.Cast(Of Inventor.CommandControl)().First()
+                Assert.Equal("Welle", first.ControlDefinition.DisplayName)
+                Assert.Equal("Berechnung Welle", first.ControlDefinition.ToolTipText)
             Next
+            Assert.Equal({"GALBEDOR_MenuPopupCmdBar"}, addIn.App.UserInterfaceManager.Environments.Item("PMxPartEnvironment").AdditionalVisibleRibbonTabs)
         End Using
+    End Sub
+
+    <Theory>
+    <InlineData(16, " 17!")>
+    <InlineData(29, " 2024 ")>
+    Public Sub AVersionOutsideTheRangeGetsItsMessageAndNoTab(version As Integer, shown As String)
+        Using dialogs As New Dialogs(), addIn As New AddIn(version)
+            Assert.Contains(shown, dialogs.Texts.Single())
+            Assert.Null(AddInTab(addIn.App, "Part"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeactivateRemovesTheTab()
+        Dim addIn As New AddIn()
+        addIn.Dispose()
+        Assert.Null(AddInTab(addIn.App, "Part"))
+        Assert.Null(AddInTab(addIn.App, "Drawing"))
     End Sub
 End Class

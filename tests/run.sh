@@ -10,6 +10,13 @@ export HOME="$(mktemp -d)"
 export TEMP="$HOME/tmp"
 mkdir -p "$TEMP"
 unset XDG_CONFIG_HOME
+# What the add-in hands to xdg-open or starts as MISATRO2014.exe is written to $HOME/started.txt.
+mkdir -p "$HOME/bin"
+for program in xdg-open MISATRO2014.exe; do
+  printf '#!/bin/sh\nprintf "%%s\\n" "%s $*" >> "$HOME/started.txt"\n' "$program" > "$HOME/bin/$program"
+  chmod +x "$HOME/bin/$program"
+done
+export PATH="$HOME/bin:$PATH"
 cd tests/bin/Debug/net48
 set +e
 xvfb-run -a mono "$runner" obtevan.Tests.dll -noshadow -parallel none -xml "$HOME/result.xml"
