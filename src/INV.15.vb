@@ -41,7 +41,7 @@ Partial Module INV
         Dim objBaseSketch As PlanarSketch
         Dim objTG As TransientGeometry
         Dim objSkLKHAused(8) As SketchLine
-        Dim objSkSPLKHAused(3) As SketchSpline
+        Dim objSkSPLKHAused(5) As SketchSpline
         Dim objSkArcUsed(4) As SketchArc
         Dim objFeatureDimensions As FeatureDimensions = Nothing
         Dim objFeatureDimension As FeatureDimension = Nothing

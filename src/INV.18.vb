@@ -252,7 +252,7 @@ Partial Module INV
             End If
 
 
-            ResetProjectObjectsAsConstructionGeometry()
+            DeactivateProjectObjectsAsConstructionGeometry()
 
 
             objTG = InvApp.TransientGeometry

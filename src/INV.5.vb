@@ -145,7 +145,7 @@ Partial Module INV
                                 ' Without a Calculation element the type stays empty, none of the
                                 ' accepted types match, and a new part is created.
                                 If Not XML_Elements.Item(0) Is Nothing Then Calculation = XML_Elements.Item(0).Attributes.GetNamedItem("type").Value
-                                If Calculation = "GearPair" Or Calculation = "PlanetaryGearTrain" Or Calculation = "Zahnwelle" Or Calculation = "ExternalGear" Or Calculation = "InternalGear" Or Calculation = "GearTrain" Then
+                                If Calculation = "GearPair" Or Calculation = "PlanetaryGearTrain" Or Calculation = "Zahnwelle" Or Calculation = "ExternalGear" Or Calculation = "InternalGear" Or Calculation = "GearTrain3" Or Calculation = "GearTrain4" Then
                                     Dim beta1 As Double = -1
                                     XML_Elements = XML_Doc.GetElementsByTagName("Geometrie")
                                     If Not XML_Elements.Item(0) Is Nothing Then beta1 = CDbl(XML_Elements.Item(0).Attributes.GetNamedItem("beta").Value)
