@@ -15,10 +15,16 @@ Public Class CalculationButtonTests
         InvApp.ActiveDocument.SelectSet.Clear()
     End Sub
 
-    <Fact>
-    Public Sub AModuleGetsTheCalculationStoredInThePart()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub AModuleGetsTheCalculationStoredInThePart(selectTheGear As Boolean)
         Using dialogs As New Dialogs("Yes"), addIn As New AddIn()
             BuildGear()
+            If selectTheGear Then
+                Dim doc As Inventor.PartDocument = InvApp.ActiveDocument
+                doc.SelectSet.Select(doc.ComponentDefinition.Features.Cast(Of Inventor.PartFeature)().Single(Function(f) f.AttributeSets.NameIsUsed("AttribNameGALBEDOR")))
+            End If
             SetUserData("anna", "secret", False)
             addIn.Run("GALBEDOR_mnuSpurGears")
             Assert.Equal(lang.GetText("msg_opencalcfrompart"), dialogs.Texts.Single())
