@@ -423,7 +423,8 @@ Cleanup:
 
     ''' <summary>
     ''' Adds one element per segment of the sketch, ordered along the axis, in the mm and
-    ''' diameters of the calculation. A segment without _d2 dimension is taken as a cylinder.
+    ''' diameters of the calculation. A segment without _d1 dimension is a stretch without bore
+    ''' (diameter 0); one without _d2 ends where the next segment starts, or on the axis.
     ''' </summary>
     Private Sub AddShaftSegments(ByRef xmlDoc As System.Xml.XmlDocument, ByRef sketch As PlanarSketch, ByVal tag As String)
         Dim params As Dictionary(Of String, Parameter) = ShaftParameters(sketch)
@@ -432,23 +433,29 @@ Cleanup:
         Dim start As Double = 0
         Dim d1 As Double
         Dim d2 As Double
+        Dim i As Integer
 
         For Each key As String In params.Keys
             If key.EndsWith("_l") Then enden(params(key).Value) = key.Substring(6, key.Length - 8)
         Next
-        For Each ende As KeyValuePair(Of Double, String) In enden
-            If params.ContainsKey("_eA_ID" & ende.Value & "_d1") Then
-                d1 = params("_eA_ID" & ende.Value & "_d1").Value * 20
-                d2 = d1
-                If params.ContainsKey("_eA_ID" & ende.Value & "_d2") Then d2 = params("_eA_ID" & ende.Value & "_d2").Value * 20
-                segment = xmlDoc.CreateElement(tag)
-                segment.SetAttribute("id", ende.Value)
-                segment.SetAttribute("length", Str((ende.Key - start) * 10).Trim)
-                segment.SetAttribute("diameter_1", Str(d1).Trim)
-                segment.SetAttribute("diameter_2", Str(d2).Trim)
-                xmlDoc.DocumentElement.FirstChild.AppendChild(segment)
+        For i = 0 To enden.Count - 1
+            d1 = 0
+            d2 = 0
+            If params.ContainsKey("_eA_ID" & enden.Values(i) & "_d1") Then
+                d1 = params("_eA_ID" & enden.Values(i) & "_d1").Value * 20
+                If params.ContainsKey("_eA_ID" & enden.Values(i) & "_d2") Then
+                    d2 = params("_eA_ID" & enden.Values(i) & "_d2").Value * 20
+                ElseIf i < enden.Count - 1 AndAlso params.ContainsKey("_eA_ID" & enden.Values(i + 1) & "_d1") Then
+                    d2 = params("_eA_ID" & enden.Values(i + 1) & "_d1").Value * 20
+                End If
             End If
-            start = ende.Key
+            segment = xmlDoc.CreateElement(tag)
+            segment.SetAttribute("id", enden.Values(i))
+            segment.SetAttribute("length", Str((enden.Keys(i) - start) * 10).Trim)
+            segment.SetAttribute("diameter_1", Str(d1).Trim)
+            segment.SetAttribute("diameter_2", Str(d2).Trim)
+            xmlDoc.DocumentElement.FirstChild.AppendChild(segment)
+            start = enden.Keys(i)
         Next
     End Sub
 End Module

@@ -77,7 +77,8 @@ Public Class CalculationButtonTests
     <Fact>
     Public Sub TheShaftModuleImportsTheSelectedShaft()
         Using dialogs As New Dialogs(), addIn As New AddIn()
-            AddIn.UseCalculation("Shaft.xml")
+            ' Shaft.xml with the cone ending on the next segment's diameter (no _d2 of its own)
+            File.WriteAllText(calcfile.Replace("\", "/"), File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "data", "Shaft.xml")).Replace("diameter_2=""48""", "diameter_2=""40"""))
             shaft = New ClShaft
             Assert.True(PartDataFile("Shaft", 0, ""))
             INV.Swshaft()
@@ -89,7 +90,9 @@ Public Class CalculationButtonTests
             addIn.Run("GALBEDOR_mnuShaft")
             Assert.EndsWith("&modulName=shaft&localFile=" & HandOverFile, AddIn.Started("xdg-open"))
             Dim segments = XDocument.Load(HandOverFile).Descendants("Segment").Select(Function(s) s.@length & "x" & s.@diameter_1 & "-" & s.@diameter_2)
-            Assert.Equal({"40x30-30", "20x36-48", "60x40-40"}, segments.ToArray())
+            Assert.Equal({"40x30-30", "20x36-40", "60x40-40"}, segments.ToArray())
+            Dim hollow = XDocument.Load(HandOverFile).Descendants("HollowSegment").Select(Function(s) s.@length & "x" & s.@diameter_1 & "-" & s.@diameter_2)
+            Assert.Equal({"80x0-0", "40x12-12"}, hollow.ToArray())
         End Using
     End Sub
 End Class

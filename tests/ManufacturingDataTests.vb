@@ -38,7 +38,8 @@ Public Class ManufacturingDataTests
     <InlineData("ExternalGear.xml", "ExternalGear", 0, 3, "Stirnrad;Normalmodul | mn | 2.000;Zähnezahl | z | 20;Kopfkreisdurchmesser | da | 44.000")>
     <InlineData("GearRack.xml", "GearRack", 1, 4, "Zahnstange;Zähnezahl | z | 16;Zahnbreite | b | 25.00;Länge | l | 100.00;Zähnezahl Gegenrad | z1 | 20")>
     <InlineData("GearRack.xml", "GearRack", 0, 5, "Ritzel;Zähnezahl | z | 20;Kopfkreisdurchmesser | da | 44.000;Zahnbreite | b | 25.00")>
-    <InlineData("GearTrain4.xml", "GearTrain4", 3, 6, "Zahnradkette;Zähnezahl | z | 50;Kopfkreisdurchmesser | da | 104.000;Zähnezahl Gegenrad | z- | 40;Achsabstand | a- | 90.000")>
+    <InlineData("GearTrain4.xml", "GearTrain4", 3, 6, "Zahnradkette;Zähnezahl | z | 50;Kopfkreisdurchmesser | da | 104.000;Zähnezahl Gegenrad | z- | 40;Achsabstand | a1 | 90.000")>
+    <InlineData("GearTrain4.xml", "GearTrain4", 0, 6, "Zahnradkette;Zähnezahl | z | 20;Zähnezahl Gegenrad | z+ | 30;Achsabstand | a1 | 50.000;Achsabstand | a2 | ")>
     <InlineData("Hirth.xml", "Hirth", 0, 7, "Hirth-Verzahnung;Zähnezahl | z | 24;Außendurchmesser | Do | 100.000;Innendurchmesser | Di | 60.000")>
     <InlineData("PlanetaryGearTrain.xml", "PlanetaryGearTrain", 0, 8, "Stirnrad;Zähnezahl | z | 20;Kopfkreisdurchmesser | da | 44.000;Zähnezahl Gegenrad | z2 | 25;Achsabstand | a | 45.000")>
     Public Sub TableShowsTheCalculationOfItsType(file As String, calcType As String, index As Short, code As Integer, expected As String)
