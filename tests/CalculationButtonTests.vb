@@ -89,9 +89,10 @@ Public Class CalculationButtonTests
             SetUserData("anna", "secret", False)
             addIn.Run("GALBEDOR_mnuShaft")
             Assert.EndsWith("&modulName=shaft&localFile=" & HandOverFile, AddIn.Started("xdg-open"))
-            Dim segments = XDocument.Load(HandOverFile).Descendants("Segment").Select(Function(s) s.@length & "x" & s.@diameter_1 & "-" & s.@diameter_2)
+            Dim calculation = XDocument.Load(HandOverFile)
+            Dim segments = calculation.Descendants("Segment").Select(Function(s) s.@length & "x" & s.@diameter_1 & "-" & s.@diameter_2)
             Assert.Equal({"40x30-30", "20x36-40", "60x40-40"}, segments.ToArray())
-            Dim hollow = XDocument.Load(HandOverFile).Descendants("HollowSegment").Select(Function(s) s.@length & "x" & s.@diameter_1 & "-" & s.@diameter_2)
+            Dim hollow = calculation.Descendants("HollowSegment").Select(Function(s) s.@length & "x" & s.@diameter_1 & "-" & s.@diameter_2)
             Assert.Equal({"80x0-0", "40x12-12"}, hollow.ToArray())
         End Using
     End Sub
