@@ -40,9 +40,9 @@ Module XML
             On Error Resume Next
             intModulname = GetInternalModulName(modulname)
             If DatFileName = "" Then
-                returnStr = String.Concat(basePath, "AppletProjectManager.html?AGBAkzeptiert=true&userName=", user, "&password=", password, "&modulName=", intModulname)
+                returnStr = String.Concat(basePath, "AppletProjectManager.html?AGBAkzeptiert=true&userName=", Uri.EscapeDataString(user), "&password=", Uri.EscapeDataString(password), "&modulName=", intModulname)
             Else
-                returnStr = String.Concat(basePath, "AppletProjectManager.html?AGBAkzeptiert=true&userName=", user, "&password=", password, "&modulName=", intModulname, "&localFile=", DatFileName)
+                returnStr = String.Concat(basePath, "AppletProjectManager.html?AGBAkzeptiert=true&userName=", Uri.EscapeDataString(user), "&password=", Uri.EscapeDataString(password), "&modulName=", intModulname, "&localFile=", DatFileName)
             End If
         End If
 

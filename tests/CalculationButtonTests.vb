@@ -55,6 +55,15 @@ Public Class CalculationButtonTests
     End Sub
 
     <Fact>
+    Public Sub UserAndPasswordAreEncodedForTheQuery()
+        Using addIn As New AddIn()
+            SetUserData("anna b", "se&cret #1", False)
+            addIn.Run("GALBEDOR_mnuRollerBearing")
+            Assert.Equal("http://localhost/de/AppletProjectManager.html?AGBAkzeptiert=true&userName=anna%20b&password=se%26cret%20%231&modulName=rollerbearing", AddIn.Started("xdg-open"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WithoutUserDataTheRegistrationIsOffered()
         Using dialogs As New Dialogs("Yes"), addIn As New AddIn()
             addIn.Run("GALBEDOR_mnuRollerBearing")
