@@ -293,7 +293,8 @@ schluss:
     Public Function Pause(ByRef Pausenlänge As Double)
         Dim Pausenstart As Double
         Pausenstart = Microsoft.VisualBasic.DateAndTime.Timer
-        Do While Microsoft.VisualBasic.DateAndTime.Timer < Pausenstart + Pausenlänge
+        ' Timer starts again at 0 at midnight, so the elapsed time is taken modulo one day.
+        Do While (Microsoft.VisualBasic.DateAndTime.Timer - Pausenstart + 86400) Mod 86400 < Pausenlänge
             System.Windows.Forms.Application.DoEvents()
         Loop
     End Function
