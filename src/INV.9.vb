@@ -77,9 +77,10 @@ Partial Module INV
                     xPathReturnValue = xPathNavigator.Evaluate(expression)
                 Case XPathResultType.NodeSet
                     xPathResult = xPathNavigator.Select(expression)
-                    ' Only the first node of the selection is used.
-                    xPathResult.MoveNext()
-                    xPathReturnValue = xPathResult.Current.ToString
+                    ' Only the first node of the selection is used; an empty selection gives empty
+                    ' text.
+                    xPathReturnValue = ""
+                    If xPathResult.MoveNext() Then xPathReturnValue = xPathResult.Current.ToString
 
                 Case XPathResultType.Boolean
                     ' The Boolean is stored as the text True or False.

@@ -61,6 +61,19 @@ Public Class ManufacturingDataTests
     End Sub
 
     <Fact>
+    Public Sub AValueTheCalculationLacksStaysEmpty()
+        Using addIn As New AddIn()
+            ' The bevel gear calculation holds text (its tooth section paths), which a lookup of the
+            ' missing pressure angle must not show.
+            IO.File.WriteAllText(calcfile.Replace("\", "/"), AddIn.ReadCalculation("BevelGearStraight.xml").Replace(" pressureAngle=""20""", ""))
+            PlaceTable(addIn, "BevelGearPair", 0, 2, Ok(), "OK")
+            Dim text = addIn.App.ActiveDocument.ToText()
+            Assert.Contains("row: " & lang.GetText("md_alpha_n") & " | αn | " & vbLf, text.Replace(vbCrLf, vbLf))
+            Assert.Contains("row: Zähnezahl | z | 20", text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TableTakesTheCalculationStoredInThePartBeforeTheFile()
         Using addIn As New AddIn()
             AddIn.UseCalculation("GearPair.xml")
