@@ -66,10 +66,10 @@ Public Class GWJXPathExtensionFunctions
     Private Function Format(ByVal valueObject As Object, ByVal formatString As String) As String
         Dim Value As String
 
-        ' For a node-set only the first node's string value is used.
+        ' For a node-set only the first node's string value is used; an empty one gives empty text.
         If TypeOf valueObject Is XPathNodeIterator Then
-            valueObject.MoveNext()
-            Value = valueObject.Current.ToString()
+            Value = ""
+            If valueObject.MoveNext() Then Value = valueObject.Current.ToString()
         Else
             Value = valueObject.ToString()
         End If
@@ -89,8 +89,8 @@ Public Class GWJXPathExtensionFunctions
         Dim Value As String
 
         If TypeOf valueObject Is XPathNodeIterator Then
-            valueObject.MoveNext()
-            Value = valueObject.Current.ToString()
+            Value = ""
+            If valueObject.MoveNext() Then Value = valueObject.Current.ToString()
         Else
             Value = valueObject.ToString()
         End If

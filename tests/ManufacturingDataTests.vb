@@ -73,6 +73,33 @@ Public Class ManufacturingDataTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Writes a template of the user's own, made from a shipped one, and offers it first in the given
+    ''' template group of the settings.
+    ''' </summary>
+    Private Shared Sub UseOwnTemplate(group As String, shipped As String, replace As String, [with] As String, ParamArray attributes() As String)
+        Dim text = IO.File.ReadAllText(IO.Path.Combine(AppContext.BaseDirectory, shipped & ".xml"))
+        Assert.Contains(replace, text)
+        IO.File.WriteAllText(IO.Path.Combine(IO.Path.GetDirectoryName(AddIn.SettingsFile), "OwnTemplate.xml"), text.Replace(replace, [with]))
+        Dim template = objINIXML.CreateElement("template")
+        template.SetAttribute("filename", "OwnTemplate")
+        For i = 0 To attributes.Length - 1 Step 2
+            template.SetAttribute(attributes(i), attributes(i + 1))
+        Next
+        objINIXML.GetElementsByTagName(group)(0).PrependChild(template)
+    End Sub
+
+    <Fact>
+    Public Sub FormatOfAValueTheCalculationLacksGivesEmptyText()
+        Using addIn As New AddIn()
+            UseOwnTemplate("bevelgear", "ManufacturingdataBG", "value=""(//BevelGear)[%0%]/@pressureAngle"" format=""0.00""", "value=""string(galbedorXpath:format((//BevelGear)[%0%]/@pressureAngle, '0.00'))""", "bevelgearID", "0")
+            IO.File.WriteAllText(calcfile.Replace("\", "/"), AddIn.ReadCalculation("BevelGearStraight.xml").Replace(" pressureAngle=""20""", ""))
+            PlaceTable(addIn, "BevelGearPair", 0, 2, Ok(), "OK")
+            Dim text = addIn.App.ActiveDocument.ToText()
+            Assert.Contains("row: " & lang.GetText("md_alpha_n") & " | αn | " & vbLf, text.Replace(vbCrLf, vbLf))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub TableTakesTheCalculationStoredInThePartBeforeTheFile()
         Using addIn As New AddIn()
