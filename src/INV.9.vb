@@ -205,7 +205,9 @@ Partial Module INV
             End If
         Next
 
-        If fontTypeNode.Attributes.GetNamedItem("noUpdate") Is Nothing Then
+        ' Without a matching font node the settings below fail and the font is reported as not
+        ' applied; the style keeps the copied title style.
+        If fontTypeNode Is Nothing OrElse fontTypeNode.Attributes.GetNamedItem("noUpdate") Is Nothing Then
             noUpdate = False
         Else
             ' The attribute text is converted to Boolean, so it must read True or False.

@@ -101,6 +101,17 @@ Public Class ManufacturingDataTests
     End Sub
 
     <Fact>
+    Public Sub AFontTheTemplateLacksIsReportedAndTheTableFinished()
+        Using addIn As New AddIn()
+            UseOwnTemplate("gear", "Manufacturingdata", "<FONTTYPE userstyle=""false"">" & vbLf & "    <FONT id=""1""", "<FONTTYPE userstyle=""true"">" & vbLf & "    <FONT id=""2""")
+            AddIn.UseCalculation("GearPair.xml")
+            Dim texts = PlaceTable(addIn, "GearPair", 0, 0, Ok(), "OK")
+            Assert.Equal({"frmManufactoringdata", lang.GetText("select_insert_point"), "FontID 1 " & lang.GetText("err_Font")}, texts)
+            Assert.Contains("table ""Stirnrad"" at (10, 5), 3 columns, 12 rows, styles GALBEDOR_FontID1 / GALBEDOR_FontID1 / GALBEDOR_FontID1", addIn.App.ActiveDocument.ToText())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TableTakesTheCalculationStoredInThePartBeforeTheFile()
         Using addIn As New AddIn()
             AddIn.UseCalculation("GearPair.xml")
