@@ -167,6 +167,7 @@ Module Allgemeines
             End If
 
             p.Start()
+            p.Dispose()
         Else
 
             Dim target As String

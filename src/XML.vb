@@ -269,7 +269,8 @@ Err_:
 
             ' Berechtigung
             nodes = xmlDoc.GetElementsByTagName("Calculation")
-            If Not nodes Is Nothing Then
+            ' Checked before it is read: under Resume Next a failing condition would enter the If.
+            If Not nodes Is Nothing AndAlso nodes.Count > 0 AndAlso Not nodes(0).Attributes.GetNamedItem("type") Is Nothing Then
                 If calctype = nodes(0).Attributes.GetNamedItem("type").Value Then
                     xmlBerech = xmlDoc
                 End If
@@ -1545,7 +1546,7 @@ Err_:
                 Dim nodelist As XmlNodeList
                 nodelist = objINIXML.GetElementsByTagName("manufactoringdata")
                 If Not nodelist(0) Is Nothing Then
-                    nodelist(0).Attributes.GetNamedItem("showDialog").InnerText = showManufactoringdataDialog
+                    CType(nodelist(0), XmlElement).SetAttribute("showDialog", showManufactoringdataDialog)
                 End If
 
                 objINIXML.Save(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\eAssistant\eAssistantXML.xml")
