@@ -49,9 +49,7 @@ Friend Class language
             For i = 0 To languageCode - 1
                 index = InStr(index + 1, Value, ";")
             Next i
-            ' With code 0 no ';' is searched; index 1 makes the text start at the second
-            ' character.
-            If index = 0 Then index = 1
+            ' With code 0 no ';' is searched and the text starts at the first character.
             j = InStr(index + 1, Value, ";") - 1
             If j = -1 Then j = Len(Value)
             Value = Mid(Value, index + 1, j - index)
