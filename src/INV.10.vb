@@ -254,16 +254,16 @@ Partial Module INV
             Case "gear_a"
                 GetTableData = CStr(Math.Abs(Math.Round(gear.a, nodecimalplaces)))
             Case "gear_a2"
-                ' The "2"/"3" variants leave the cell empty when exactly zero. Non-zero values are
-                ' shown without sign, like their first counterparts.
+                ' The "2"/"3" variants leave the cell empty when exactly zero. Non-zero distances
+                ' are shown without sign, like their first counterparts.
                 If gear.a2 = 0.0 Then
                     GetTableData = ""
                 Else
                     GetTableData = CStr(Math.Abs(Math.Round(gear.a2, nodecimalplaces)))
                 End If
             Case "gear_aAe"
-                ' Unlike a and the "2" variants, A_ae and A_ai keep their sign because no Abs is
-                ' applied.
+                ' Unlike the distances, the allowances A_ae and A_ai and their "2" variants keep
+                ' their sign because no Abs is applied.
                 GetTableData = CStr(Math.Round(gear.A_ae, nodecimalplaces))
             Case "gear_aAi"
                 GetTableData = CStr(Math.Round(gear.A_ai, nodecimalplaces))
@@ -271,13 +271,13 @@ Partial Module INV
                 If gear.A_ae2 = 0.0 Then
                     GetTableData = ""
                 Else
-                    GetTableData = CStr(Math.Abs(Math.Round(gear.A_ae2, nodecimalplaces)))
+                    GetTableData = CStr(Math.Round(gear.A_ae2, nodecimalplaces))
                 End If
             Case "gear_aAi2"
                 If gear.A_ai2 = 0.0 Then
                     GetTableData = ""
                 Else
-                    GetTableData = CStr(Math.Abs(Math.Round(gear.A_ai2, nodecimalplaces)))
+                    GetTableData = CStr(Math.Round(gear.A_ai2, nodecimalplaces))
                 End If
             Case "gear_z2"
                 ' A mating tooth count of zero leaves the cell empty rather than showing "0".

@@ -277,7 +277,7 @@ Partial Module INV
                                     End If
 
                                     'frame für alle
-                                    If img Is Nothing And Not tableContentNode.Attributes.GetNamedItem("image") Is Nothing Then
+                                    If img = "" And Not tableContentNode.Attributes.GetNamedItem("image") Is Nothing Then
                                         img = tableContentNode.Attributes.GetNamedItem("image").Value
                                     End If
 
@@ -681,9 +681,10 @@ Partial Module INV
                     End If
                 Next
 
-                ' Hidden columns are matched by id against all template columns and deleted.
+                ' Hidden columns are matched by id against all template columns and deleted, the
+                ' last one first, so the positions of those still to delete do not shift.
                 If nullIDS.Count > 0 Then
-                    For col = 0 To nullIDS.Count - 1
+                    For col = nullIDS.Count - 1 To 0 Step -1
                         For row = 1 To columnCount
                             If nullIDS(col) = tableContentColumnNodes(row - 1).Attributes.GetNamedItem("id").Value Then
                                 cTable.Columns.Item(row).Delete()

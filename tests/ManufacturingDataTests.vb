@@ -105,6 +105,33 @@ Public Class ManufacturingDataTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A version 1 template (tests/data) chosen for the planet: both hidden columns go, the
+    ''' second mesh's lower centre-distance allowance keeps its sign, the TABLE's image is placed
+    ''' right of the table.
+    ''' </summary>
+    <Fact>
+    Public Sub VersionOneTemplateHidesItsColumnsKeepsTheAllowanceSignAndPlacesItsImage()
+        Using addIn As New AddIn()
+            Dim folder = IO.Path.GetDirectoryName(AddIn.SettingsFile)
+            IO.File.Copy(IO.Path.Combine(AppContext.BaseDirectory, "data", "ManufacturingdataVersion1.xml"), IO.Path.Combine(folder, "ManufacturingdataVersion1.xml"), True)
+            IO.File.WriteAllBytes(IO.Path.Combine(folder, "symbol.png"), {})
+            Dim template = objINIXML.CreateElement("template")
+            template.SetAttribute("filename", "ManufacturingdataVersion1")
+            template.SetAttribute("langKey", "md_title_gear")
+            objINIXML.GetElementsByTagName("planetarygeartrain")(0).AppendChild(template)
+            AddIn.UseCalculation("PlanetaryGearTrain.xml")
+            PlaceTable(addIn, "PlanetaryGearTrain", 1, 8, New Action(Of Form)(Sub(f)
+                                                                                 Dim form = DirectCast(f, FrmManufactoringdata)
+                                                                                 form.TemplateSelectionComboBox.SelectedIndex = 1
+                                                                                 form.OKButton.PerformClick()
+                                                                             End Sub), "OK")
+            Dim text = addIn.App.ActiveDocument.ToText()
+            Assert.Contains("row: Achsabstand | -0.015", text)
+            Assert.Contains("SketchedSymbol symbol.png at (18.1, 5)", text)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DialogSwitchedOffIsSkippedAndTheStandardTemplateGoesOnTheActiveDrawing()
         Using addIn As New AddIn()
