@@ -92,7 +92,8 @@ Partial Module INV
 
             If (Not MyDraw Is Nothing) Then
                 ' The dialog appears only when the options flag is False and
-                ' showManufactoringdataDialog is True. Cancelling ends without placing a table.
+                ' showManufactoringdataDialog is True. Cancelling ends without placing a table,
+                ' after the sketch option is reset; the releases below still run.
                 If Not bManufactoringDataOptions And showManufactoringdataDialog Then
                     Dim frmMan As New FrmManufactoringdata With {.TopMost = True}
                     frmMan.SetTemplates(XML.GetTemplateFiles(type))
@@ -101,7 +102,8 @@ Partial Module INV
                         frmMan.Dispose()
                     Else
                         frmMan.Dispose()
-                        Exit Sub
+                        ResetProjectObjectsAsConstructionGeometry()
+                        Exit Try
                     End If
                 Else
                     pathname = XML.GetStandardTemplateFile(type)
@@ -135,6 +137,7 @@ Partial Module INV
                 MsgBox(Err.Description, , msgboxHeadline)
                 Err.Clear()
             End If
+            ResetProjectObjectsAsConstructionGeometry()
         End Try
 
         If Not MyDraw2 Is Nothing Then
@@ -176,8 +179,8 @@ Partial Module INV
             oPropertySet.Add(propvalue, name)
         End If
 
-        ' Reached whatever happened above, so True does not confirm the write.
-        bGesetzt = True
+        ' True only when the property now reads back the value; a failed read leaves False.
+        bGesetzt = (oPropertySet(name).Value = propvalue)
 
         ' From here on errors propagate to the caller, including those from the release loops.
         On Error GoTo 0

@@ -105,6 +105,17 @@ Public Class ManufacturingDataTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CancelledDialogPlacesNoTableAndRestoresTheProjectObjectsOption()
+        Using addIn As New AddIn()
+            AddIn.UseCalculation("GearPair.xml")
+            Assert.Equal({"frmManufactoringdata"}, PlaceTable(addIn, "GearPair", 0, 0))
+            Dim drawing As Inventor.DrawingDocument = addIn.App.ActiveDocument
+            Assert.Equal(0, drawing.ActiveSheet.CustomTables.Count)
+            Assert.True(addIn.App.SketchOptions.ProjectObjectsAsConstructionGeometry)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' A version 1 template (tests/data) chosen for the planet: both hidden columns go, the
     ''' second mesh's lower centre-distance allowance keeps its sign, the TABLE's image is placed
