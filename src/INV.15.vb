@@ -88,8 +88,8 @@ Partial Module INV
 
         oAttribSets = zahnFeature.AttributeSets
 
-        If oAttribSets.Item("AttribNameGALBEDOR") IsNot Nothing Then
-            If oAttribSets.Item("AttribNameGALBEDOR").Item("GWJeA_ID") IsNot Nothing Then
+        If oAttribSets.NameIsUsed("AttribNameGALBEDOR") Then
+            If oAttribSets.Item("AttribNameGALBEDOR").NameIsUsed("GWJeA_ID") Then
                 oAttrib = oAttribSets.Item("AttribNameGALBEDOR").Item("GWJeA_ID")
 
                 txt = oAttrib.Value

@@ -51,9 +51,10 @@ Partial Module INV
         If notetext = "" Then notetext = "  "
         If userstyle Then
             ' Booleans are concatenated as True/False, and texth is concatenated as text in the
-            ' style override.
+            ' style override. A texth of 0 leaves the size to the style; the fitted height is
+            ' read once the box is made.
             notetext = "<StyleOverride Font='" & fontname & "' Bold='" & bold &
-                "' Italic='" & italic & "' Underline='" & underlined & "' FontSize='" & texth & "'>" &
+                "' Italic='" & italic & "' Underline='" & underlined & If(texth = 0.0, "", "' FontSize='" & texth) & "'>" &
                 notetext & "</StyleOverride>"
         End If
 
@@ -97,12 +98,12 @@ Partial Module INV
                 Else
                     Dim notetext2 As String
                     If userstyle Then
-                        If texth = 0.0 Then texth = oTB.FittedTextHeight
-
                         notetext2 = "<StyleOverride Font='" & fontname & "' Bold='" & bold &
-                    "' Italic='" & italic & "' Underline='" & underlined & "' FontSize='" & texth & "'>" &
+                    "' Italic='" & italic & "' Underline='" & underlined & If(texth = 0.0, "", "' FontSize='" & texth) & "'>" &
                     Getprop(notename, InvApp.ActiveDocument) & "</StyleOverride>"
                         oTB = oSketch.TextBoxes.AddFitted(oTG.CreatePoint2d(posx, posy), notetext2)
+
+                        If texth = 0.0 Then texth = oTB.FittedTextHeight
                     Else
                         oTB = oSketch.TextBoxes.AddFitted(oTG.CreatePoint2d(posx, posy), Getprop(notename, InvApp.ActiveDocument))
 

@@ -26,6 +26,20 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub EnterInUserDataTakesTheEnteredCredentials()
+        Using addIn As New AddIn()
+            addIn.Run("GALBEDOR_mnu_Userdata")
+            Dim form = OpenForm(Of Userdata)()
+            form.Text1.Text = "berta"
+            form.Text2.Text = "geheim"
+            form.ActiveControl = form.Text2
+            GetType(Form).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {Keys.Enter})
+            Assert.Equal({"berta", "geheim"}, {user, password})
+            Assert.False(bUserdata)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OptionsRejectAnAccuracyThatIsNoNumberAndSaveTheRest()
         Using addIn As New AddIn()
             addIn.Run("GALBEDOR_mnu_Options")
