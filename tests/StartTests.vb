@@ -29,6 +29,17 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub EndeClosesAllOpenForms()
+        Using addIn As New AddIn()
+            addIn.Run("GALBEDOR_mnu_About")
+            addIn.Run("GALBEDOR_mnu_Userdata")
+            Assert.Equal(2, Application.OpenForms.Count)
+            Call New Global.obtevan.obtevan.obtevan().Ende()
+            Assert.Equal(0, Application.OpenForms.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DeactivateRemovesTheTab()
         Dim addIn As New AddIn()
         addIn.Dispose()

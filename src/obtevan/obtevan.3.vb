@@ -363,7 +363,7 @@ Namespace obtevan
             'GearRack
             oStandardIcon = Nothing
             oLargeIcon = ivIconConverter.GetIPictureDispFromPicture(My.Resources.Zahnstange_32x32)
-            oButtonDefinition50 = oControlDefs.AddButtonDefinition(lang.GetText("Mnu_GearRack"), "GALBEDOR_mnu_GearRack", CommandTypesEnum.kQueryOnlyCmdType, ClientID, lang.GetText("mnu_Berechnung") & " " & lang.GetText("Mnu_PartGearRack"), lang.GetText("mnu_Berechnung") & " " & lang.GetText("Mnu_PartGearRack"), oStandardIcon, oLargeIcon, ButtonDisplayEnum.kDisplayTextInLearningMode)
+            oButtonDefinition50 = oControlDefs.AddButtonDefinition(lang.GetText("Mnu_GearRack"), "GALBEDOR_mnu_GearRack", CommandTypesEnum.kQueryOnlyCmdType, ClientID, lang.GetText("mnu_Berechnung") & " " & lang.GetText("Mnu_GearRack"), lang.GetText("mnu_Berechnung") & " " & lang.GetText("Mnu_GearRack"), oStandardIcon, oLargeIcon, ButtonDisplayEnum.kDisplayTextInLearningMode)
             'PartGearRack1
             oStandardIcon = Nothing
             oLargeIcon = ivIconConverter.GetIPictureDispFromPicture(My.Resources.NeuesTeil_Zahnstange_Ritzel_32x32)

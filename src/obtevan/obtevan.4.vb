@@ -539,8 +539,10 @@ Namespace obtevan
                 If Checksum("Gear") Then
                     gear = New ClGear()
                     ' The load name from LoaddataCAD goes to PartDataFile so properties are
-                    ' written from the loaded data rather than from an empty name.
+                    ' written from the loaded data rather than from an empty name. "BREAK" means
+                    ' the load step was cancelled, so nothing is written.
                     Dim ladename As String = LoaddataCAD("GearPair", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
                     If PartDataFile("GearPair", 0, ladename) Then
                         INV.SetProdProperty(0)
                     Else
@@ -556,6 +558,7 @@ Namespace obtevan
                 If Checksum("PlanetaryGearTrain") Then
                     gear = New ClGear()
                     Dim ladename As String = LoaddataCAD("PlanetaryGearTrain", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
                     If PartDataFile("PlanetaryGearTrain", 0, ladename) Then
                         ' Each calculation type passes its own code to SetProdProperty; GearTrain3
                         ' and GearTrain4 share code 6.
@@ -573,6 +576,7 @@ Namespace obtevan
                 If Checksum("GearTrain3") Then
                     gear = New ClGear()
                     Dim ladename As String = LoaddataCAD("GearTrain3", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
                     If PartDataFile("GearTrain3", 0, ladename) Then
                         INV.SetProdProperty(6)
                     Else
@@ -588,6 +592,7 @@ Namespace obtevan
                 If Checksum("GearTrain4") Then
                     gear = New ClGear()
                     Dim ladename As String = LoaddataCAD("GearTrain4", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
                     If PartDataFile("GearTrain4", 0, ladename) Then
                         INV.SetProdProperty(6)
                     Else

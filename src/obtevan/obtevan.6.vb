@@ -559,8 +559,8 @@ Partial Public Class obtevan
 
     Sub Ende()
         On Error Resume Next
-        Dim formsApplication As Microsoft.VisualBasic.ApplicationServices.WindowsFormsApplicationBase = Nothing
-        For Each aktiveFrmcollection As System.Windows.Forms.Form In formsApplication.OpenForms
+        ' A copy of the open forms is walked, as each Close takes the form out of the collection.
+        For Each aktiveFrmcollection As System.Windows.Forms.Form In New ArrayList(System.Windows.Forms.Application.OpenForms)
             aktiveFrmcollection.Close()
         Next
 
