@@ -171,9 +171,11 @@ Partial Public Class obtevan
             gear = New ClGear
 
 
-            ' Here the string from LoaddataCAD is passed straight to PartDataFile; there is no
-            ' "BREAK" test as in the open commands.
-            If data.PartDataFile("ExternalGear", 0, LoaddataCAD("ExternalGear", 0, False)) = True Then
+            ' "BREAK" from LoaddataCAD ends the command, as in the open commands; any other string
+            ' goes to PartDataFile.
+            Dim calcXML As String = LoaddataCAD("ExternalGear", 0, False)
+            If calcXML = "BREAK" Then Exit Sub
+            If data.PartDataFile("ExternalGear", 0, calcXML) = True Then
 
 
                 SetProdProperty(3)
@@ -208,6 +210,7 @@ Partial Public Class obtevan
 
             calcXML = LoaddataCAD("InternalGear", 0, False)
 
+            If calcXML = "BREAK" Then Exit Sub
             If data.PartDataFile("InternalGear", 1, calcXML) = True Then
 
                 SetProdProperty(3)
@@ -242,7 +245,9 @@ Partial Public Class obtevan
             gear = New ClGear
 
 
-            If data.PartDataFile("GearRack", 0, LoaddataCAD("GearRack", 0, False)) = True Then
+            Dim calcXML As String = LoaddataCAD("GearRack", 0, False)
+            If calcXML = "BREAK" Then Exit Sub
+            If data.PartDataFile("GearRack", 0, calcXML) = True Then
 
 
                 SetProdProperty(5)
@@ -275,6 +280,7 @@ Partial Public Class obtevan
 
             calcXML = LoaddataCAD("GearRack", 0, False)
 
+            If calcXML = "BREAK" Then Exit Sub
             If data.PartDataFile("GearRack", 1, calcXML) = True Then
 
                 SetProdProperty(4)
@@ -384,7 +390,9 @@ Partial Public Class obtevan
 
             gear = New ClGear
 
-            If data.PartDataFile("GearTrain4", 3, LoaddataCAD("GearTrain4", 0, False)) = True Then
+            Dim calcXML As String = LoaddataCAD("GearTrain4", 0, False)
+            If calcXML = "BREAK" Then Exit Sub
+            If data.PartDataFile("GearTrain4", 3, calcXML) = True Then
 
                 SetProdProperty(6)
 
@@ -502,7 +510,9 @@ Partial Public Class obtevan
 
             hirth = New ClHirth
 
-            If data.PartDataFile("Hirth", 0, LoaddataCAD("Hirth", 0, False)) = True Then
+            Dim calcXML As String = LoaddataCAD("Hirth", 0, False)
+            If calcXML = "BREAK" Then Exit Sub
+            If data.PartDataFile("Hirth", 0, calcXML) = True Then
 
                 SetProdProperty(7)
 
@@ -533,7 +543,9 @@ Partial Public Class obtevan
 
             hirth = New ClHirth
 
-            If data.PartDataFile("Hirth", 1, LoaddataCAD("Hirth", 0, False)) = True Then
+            Dim calcXML As String = LoaddataCAD("Hirth", 0, False)
+            If calcXML = "BREAK" Then Exit Sub
+            If data.PartDataFile("Hirth", 1, calcXML) = True Then
 
                 SetProdProperty(7)
 
