@@ -29,7 +29,7 @@ Class ClArc
         Me.New(preArc.EndPoint, endPoint, preArc.Ccw, New ClLine(preArc.EndPoint, preArc.CenterPoint))
         ' If the new center lies on the other side of the joint, the direction is flipped so that
         ' the chain keeps running the same way. Angles are compared with a tolerance of 1e-6.
-        If Not (Math.Abs(Me.StartPoint.Angle(preArc.CenterPoint) - Me.StartPoint.Angle(Me.CenterPoint)) < 0.000001) Then
+        If Me.IsArc AndAlso Not (Math.Abs(Me.StartPoint.Angle(preArc.CenterPoint) - Me.StartPoint.Angle(Me.CenterPoint)) < 0.000001) Then
             Me.Ccw = Not Me.Ccw
         End If
     End Sub

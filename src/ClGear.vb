@@ -968,7 +968,7 @@ Friend Class ClGear
                 Me.a = XML.GetAttrValuedbl(GearNodes(0), "a")
                 a_GearRack = XML.GetAttrValuedbl(GearNodes(0), "a_GearRack")
 
-                steuerungszeichen3Replacement = CStr(a + 1)
+                steuerungszeichen3Replacement = 1
                 Dim SecondNodes As XmlNodeList = GearNodes(0).ChildNodes
                 If Not SecondNodes(0) Is Nothing Then
                     For xx = 0 To SecondNodes.Count - 1
@@ -1207,7 +1207,7 @@ Friend Class ClGear
             'Erfassen der Zahnrad CAD-Kurve)
             For a = 0 To GearNodes.Count - 1
                 ' If a section name occurs twice, the later child replaces the earlier one.
-                If CDbl(GearNodes(a).ParentNode.Attributes.GetNamedItem("nr").Value) = gearnr And GearNodes(0).HasChildNodes = True Then
+                If CDbl(GearNodes(a).ParentNode.Attributes.GetNamedItem("nr").Value) = gearnr And GearNodes(a).HasChildNodes = True Then
 
                     For childIndex As Integer = 0 To GearNodes(a).ChildNodes.Count - 1
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfgerade" Then

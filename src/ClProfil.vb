@@ -21,8 +21,8 @@ Friend Class ClProfil
         liste1 = objCalcXML.GetElementsByTagName("geometry")
         If liste1(0) IsNot Nothing Then
 
-            ' Every geometry node overwrites the fields, so the last node's values are kept and
-            ' only its typ is compared with index.
+            ' Every geometry node overwrites the fields until one of typ index is read; without
+            ' such a node the last node's values are kept.
             For i = 0 To liste1.Count - 1
                 knoten1 = liste1(i)
                 Typ = CShort(XML.GetAttrValue(knoten1, "typ"))
@@ -33,6 +33,7 @@ Friend Class ClProfil
                 D1_Nabe = XML.GetAttrValuedbl(knoten1, "D1")
                 D2_Nabe = XML.GetAttrValuedbl(knoten1, "D2")
                 ownInput = CBool(XML.GetAttrValue(knoten1, "ownInput"))
+                If Typ = index Then Exit For
             Next
 
             ' XML_Data is set only on a match; without any geometry node Typ keeps its earlier

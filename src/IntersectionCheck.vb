@@ -1,6 +1,6 @@
 Imports obtevan.gear_base
 Module IntersectionCheck
-    Const STANDARD_TOL As Integer = 0
+    Const STANDARD_TOL As Double = 0.000001
     ''' <summary>
     ''' Tests every segment of vec1 against every segment of vec2, O(n·m), and stops at the first
     ''' pair closer than tol. Lists with fewer than two points have no segments and return False.
@@ -68,9 +68,12 @@ Module IntersectionCheck
             t_Q = (a * e - b * d) / abc
         End If
 
-        ' Clamping keeps both points on their segments; t_P = 1.4 becomes 1, which is P1.
+        ' Clamping keeps both points on their segments; t_P = 1.4 becomes 1, which is P1. t_Q is
+        ' then taken for the clamped t_P and t_P again for the clamped t_Q, so the pair stays the
+        ' closest one; a zero-length segment keeps its parameter 0.
         t_P = Math.Max(0, Math.Min(1, t_P))
-        t_Q = Math.Max(0, Math.Min(1, t_Q))
+        If c > 0 Then t_Q = Math.Max(0, Math.Min(1, (b * t_P + e) / c))
+        If a > 0 Then t_P = Math.Max(0, Math.Min(1, (b * t_Q - d) / a))
 
         Dim s = P0.Add(U.ScalarMultiply(t_P))
         Dim t = Q0.Add(V.ScalarMultiply(t_Q))

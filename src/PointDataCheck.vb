@@ -144,7 +144,7 @@ Module PointDataCheck
                 If gear.z > 0 Then
                     deltawinkel = Math.Abs(winkel1) + (90 - Math.Abs(winkel2))
                 Else
-                    deltawinkel = Math.Abs(90 - winkel1) + Math.Abs(winkel2)
+                    deltawinkel = (90 - Math.Abs(winkel1)) + Math.Abs(winkel2)
                 End If
             End If
             ' Angles are in degrees, so the pitch is 360/|z|; z = 24 gives 15. The tooth is
