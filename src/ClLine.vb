@@ -10,6 +10,8 @@ Class ClLine
     Dim y As Double    'y-Wert
     Dim m As Double    'Steigung der Geraden
     Dim b As Double    'y-Achsenabschnitt
+    ''' <summary>True for a line parallel to the y-axis, also for the one through x = 0.</summary>
+    Dim vertical As Boolean
 
     ' Konstruktoren
     Public Sub New()
@@ -23,6 +25,7 @@ Class ClLine
         Me.y = y
         Me.m = m
         Me.b = b
+        vertical = (y <> 0 And m = 0 And b = 0)
     End Sub
 
     Public Sub New(ByVal p1 As ClGearPoint, ByVal p2 As ClGearPoint)
@@ -36,9 +39,10 @@ Class ClLine
         If p1.Distance(p2) = 0 Then Exit Sub
         'Sonderfall: Gerade parallel zur y-Achse
         If p2.XCoord - p1.XCoord = 0 Then
-            ' A vertical line stores its x-position in y while m and b stay 0. Example: (4,1) and
-            ' (4,5) give y = 4.
+            ' A vertical line stores its x-position in y while m and b stay 0, and is marked
+            ' vertical. Example: (4,1) and (4,5) give y = 4.
             y = p1.XCoord
+            vertical = True
         Else
             '2-Punkte-Form: y-y1 / y2-y1  =  x-x1 / x2-x1
             x1 = p1.XCoord
@@ -155,28 +159,28 @@ Class ClLine
     ''' <summary>Überprüft, ob beide Geraden identisch sind</summary>
     Public Function EqualTo(ByVal line As ClLine) As Boolean
         ' All comparisons here are exact Double equality with no tolerance.
-        If line.Yval = y And line.Mval = m And line.Bval = b Then Return True
+        If line.Yval = y And line.Mval = m And line.Bval = b And line.ParallelToY() = vertical Then Return True
         ' Under Option Strict Off the 0 converts to False.
         Return 0
     End Function
 
     ''' <summary>Überprüft, ob beide Geraden parallel zueinander liegen</summary>
     Public Function ParallelTo(ByVal line As ClLine) As Boolean
-        If line.Yval = y And line.Mval = m Then Return True
+        If line.ParallelToY() = vertical And (vertical Or line.Mval = m) Then Return True
         'Geraden können identisch sein
         Return 0
     End Function
 
     ''' <summary>Überprüft, ob die Gerade parallel zur X-Achse liegt</summary>
     Public Function ParallelToX() As Boolean
-        ' Horizontal means y and m are both 0, so b holds the height of the line.
-        If y = 0 And m = 0 Then Return True
+        ' Horizontal means not vertical with m 0, so b holds the height of the line.
+        If Not vertical And m = 0 Then Return True
         Return 0
     End Function
 
     ''' <summary>Überprüft, ob die Gerade parallel zur Y-Achse liegt</summary>
     Public Function ParallelToY() As Boolean
-        If m = 0 And b = 0 Then Return True
+        If vertical Then Return True
         Return 0
     End Function
 

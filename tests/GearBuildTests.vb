@@ -150,4 +150,29 @@ Public Class GearBuildTests
             Assert.Single(doc.ComponentDefinition.Features.CircularPatternFeatures.Cast(Of Object))
         End Using
     End Sub
+
+    ' Points joined by tangent arcs (setting connectionType 1): a root rounding on the circle about
+    ' (0, 23.75) mm keeps that centre past its lowest point on the y-axis.
+    <Fact>
+    Public Sub RootRoundingArcsKeepTheirCentreAcrossTheYAxis()
+        Using addIn As New AddIn()
+            connectionType = 1
+            Dim xml = AddIn.ReadCalculation("ExternalGear.xml")
+            Dim start = xml.IndexOf("<Kopfabrundung>")
+            xml = xml.Remove(start, xml.IndexOf("<Hauptschneide>") - start).Insert(start, "<Kopfabrundung><point x=""0"" y=""17.5""/><point x=""-3.75"" y=""18.75""/><point x=""-5"" y=""20""/></Kopfabrundung>")
+            IO.File.WriteAllText(calcfile.Replace("\", "/"), xml)
+            gear = New ClGear
+            Assert.True(PartDataFile("ExternalGear", 0, ""))
+            INV.Swgear()
+            Assert.Contains("arc center (0, 2.375) start (0, 1.75) end (0.375, 1.875)", addIn.App.ActiveDocument.ToText())
+        End Using
+    End Sub
+
+    ' The chain of tangent arcs as Profilerzeugen builds it from the points: a point on the tangent
+    ' at the joint (horizontal, then vertical) gives no arc, so the chain is empty.
+    <Fact>
+    Public Sub ArcChainIsEmptyWhenAPointLiesOnTheTangentAtTheJoint()
+        Assert.Empty(New ClArcs(New Double(,) {{3, 6}, {4, 7}, {5, 10}, {5, 12}}))
+        Assert.Empty(New ClArcs(New Double(,) {{6, 3}, {7, 4}, {10, 5}, {12, 5}}))
+    End Sub
 End Class
