@@ -15,4 +15,13 @@ Public Class CalculationFileTests
         gear = New ClGear
         Assert.False(PartDataFile("GearPair", 0, ""))
     End Sub
+
+    ' A rack's mesh is the first GearPair node, position 1 in the tables' (//GearPair)[%3%].
+    <Fact>
+    Public Sub PartDataFileGivesTheRackItsMeshPosition()
+        calcfile = Path.Combine(AppContext.BaseDirectory, "data", "GearRack.xml")
+        gear = New ClGear
+        Assert.True(PartDataFile("GearRack", 1, ""))
+        Assert.Equal("1", gear.steuerungszeichen3Replacement)
+    End Sub
 End Class

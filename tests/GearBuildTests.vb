@@ -151,6 +151,20 @@ Public Class GearBuildTests
         End Using
     End Sub
 
+    ' Gear 1 is built from its own CAD data when the CAD section of gear 0 is empty.
+    <Fact>
+    Public Sub GearIsBuiltWhenTheFirstGearHasNoCadData()
+        Using addIn As New AddIn()
+            Dim xml = AddIn.ReadCalculation("GearPair.xml")
+            Dim start = xml.IndexOf("<CADDATA>") + "<CADDATA>".Length
+            IO.File.WriteAllText(calcfile.Replace("\", "/"), xml.Remove(start, xml.IndexOf("</CADDATA>") - start))
+            gear = New ClGear
+            Assert.True(PartDataFile("GearPair", 1, ""))
+            INV.Swgear()
+            Assert.Contains("_eA_Anz = 40 ul", addIn.App.ActiveDocument.ToText())
+        End Using
+    End Sub
+
     ' Points joined by tangent arcs (setting connectionType 1): a root rounding on the circle about
     ' (0, 23.75) mm keeps that centre past its lowest point on the y-axis.
     <Fact>

@@ -54,10 +54,13 @@ Public Class ShaftProfileTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub SerratedShaftAndHubHaveTheToothCountLengthAndDiameters()
+    ' HSJoint3.xml holds a geometry node of another type after the serration's.
+    <Theory>
+    <InlineData("HSJoint1.xml")>
+    <InlineData("HSJoint3.xml")>
+    Public Sub SerratedShaftAndHubHaveTheToothCountLengthAndDiameters(file As String)
         Using addIn As New AddIn()
-            AddIn.UseCalculation("HSJoint1.xml")
+            AddIn.UseCalculation(file)
             For Each nabe As Short In {0, 1}
                 profil = New ClProfil
                 Assert.True(PartDataFile("HSJoint", 1, ""))
