@@ -25,6 +25,7 @@ Class ClLine
         Me.y = y
         Me.m = m
         Me.b = b
+        ' (0, 0, 0) stays the line y = 0; the vertical line through x = 0 is built from two points.
         vertical = (y <> 0 And m = 0 And b = 0)
     End Sub
 
