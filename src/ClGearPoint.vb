@@ -133,7 +133,9 @@ Friend Class ClGearPoint
 
 
             If y1 = y2 Then
-                a = 0.5 * (x1 + x2)
+                ' The bisector is vertical: built from two points, so the one through x = 0 is not
+                ' taken for the line y = 0.
+                Return New ClLine(New ClGearPoint(0.5 * (x1 + x2), y1), New ClGearPoint(0.5 * (x1 + x2), y1 + 1))
             Else
                 b = (x1 - x2) * -1 / (y1 - y2)
                 d = (x1 ^ 2 - x2 ^ 2 + y1 ^ 2 - y2 ^ 2) / (2 * (y1 - y2))

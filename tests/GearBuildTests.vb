@@ -189,4 +189,12 @@ Public Class GearBuildTests
         Assert.Empty(New ClArcs(New Double(,) {{3, 6}, {4, 7}, {5, 10}, {5, 12}}))
         Assert.Empty(New ClArcs(New Double(,) {{6, 3}, {7, 4}, {10, 5}, {12, 5}}))
     End Sub
+
+    ' Start and middle point mirrored across the y-axis: their bisector is the line x = 0, so the
+    ' arc through (-3, 6), (3, 6) and (4, -1) has its centre at (0, 2).
+    <Fact>
+    Public Sub ArcThroughPointsMirroredAcrossTheYAxisHasItsCentreOnIt()
+        Dim centre = New ClArcs(New Double(,) {{-3, 6}, {3, 6}, {4, -1}}).Single().CenterPoint
+        Assert.Equal({0.0, 2.0}, {centre.XCoord, centre.YCoord})
+    End Sub
 End Class
