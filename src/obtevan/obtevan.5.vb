@@ -32,9 +32,11 @@ Namespace obtevan
                     ' A new ClGear is assigned before reading, so each run starts from a fresh
                     ' object instead of the one left by the previous command.
                     Allgemeines.gear = New ClGear
-                    ' LoaddataCAD is evaluated first, because its result is the third argument to
-                    ' PartDataFile.
-                    If data.PartDataFile("GearPair", 1, INV.LoaddataCAD("GearPair", 0, False)) Then
+                    ' LoaddataCAD is evaluated first; "BREAK" means the load step was cancelled, so
+                    ' nothing is written. Any other result is the third argument to PartDataFile.
+                    Dim ladename As String = INV.LoaddataCAD("GearPair", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
+                    If data.PartDataFile("GearPair", 1, ladename) Then
                         INV.SetProdProperty(0)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
@@ -51,7 +53,9 @@ Namespace obtevan
                 ' Here the licence name equals the calculation type, unlike the GearPair branch.
                 If XML.Checksum("PlanetaryGearTrain") Then
                     Allgemeines.gear = New ClGear
-                    If data.PartDataFile("PlanetaryGearTrain", 1, INV.LoaddataCAD("PlanetaryGearTrain", 0, False)) Then
+                    Dim ladename As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
+                    If data.PartDataFile("PlanetaryGearTrain", 1, ladename) Then
                         INV.SetProdProperty(8)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
@@ -65,7 +69,9 @@ Namespace obtevan
             ElseIf XML.GetCalcType.Equals("GearTrain3") Then
                 If XML.Checksum("GearTrain3") Then
                     Allgemeines.gear = New ClGear
-                    If data.PartDataFile("GearTrain3", 1, INV.LoaddataCAD("GearTrain3", 0, False)) Then
+                    Dim ladename As String = INV.LoaddataCAD("GearTrain3", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
+                    If data.PartDataFile("GearTrain3", 1, ladename) Then
                         INV.SetProdProperty(6)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
@@ -79,7 +85,9 @@ Namespace obtevan
             ElseIf XML.GetCalcType.Equals("GearTrain4") Then
                 If XML.Checksum("GearTrain4") Then
                     Allgemeines.gear = New ClGear
-                    If data.PartDataFile("GearTrain4", 1, INV.LoaddataCAD("GearTrain4", 0, False)) Then
+                    Dim ladename As String = INV.LoaddataCAD("GearTrain4", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
+                    If data.PartDataFile("GearTrain4", 1, ladename) Then
                         ' GearTrain4 shares property index 6 with GearTrain3.
                         INV.SetProdProperty(6)
                     Else
@@ -107,7 +115,9 @@ Namespace obtevan
             If XML.GetCalcType.Equals("PlanetaryGearTrain") Then
                 If XML.Checksum("PlanetaryGearTrain") Then
                     Allgemeines.gear = New ClGear
-                    If data.PartDataFile("PlanetaryGearTrain", 2, INV.LoaddataCAD("PlanetaryGearTrain", 0, False)) Then
+                    Dim ladename As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
+                    If data.PartDataFile("PlanetaryGearTrain", 2, ladename) Then
                         INV.SetProdProperty(8)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
@@ -121,7 +131,9 @@ Namespace obtevan
             ElseIf XML.GetCalcType.Equals("GearTrain3") Then
                 If XML.Checksum("GearTrain3") Then
                     Allgemeines.gear = New ClGear
-                    If data.PartDataFile("GearTrain3", 2, INV.LoaddataCAD("GearTrain3", 0, False)) Then
+                    Dim ladename As String = INV.LoaddataCAD("GearTrain3", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
+                    If data.PartDataFile("GearTrain3", 2, ladename) Then
                         INV.SetProdProperty(6)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
@@ -135,7 +147,9 @@ Namespace obtevan
             ElseIf XML.GetCalcType.Equals("GearTrain4") Then
                 If XML.Checksum("GearTrain4") Then
                     Allgemeines.gear = New ClGear
-                    If data.PartDataFile("GearTrain4", 2, INV.LoaddataCAD("GearTrain4", 0, False)) Then
+                    Dim ladename As String = INV.LoaddataCAD("GearTrain4", 0, False)
+                    If ladename = "BREAK" Then Exit Sub
+                    If data.PartDataFile("GearTrain4", 2, ladename) Then
                         INV.SetProdProperty(6)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
@@ -358,7 +372,9 @@ Namespace obtevan
             Allgemeines.fileError = False
             If XML.Checksum("Zahnwelle") Then
                 Allgemeines.gear = New ClGear
-                If data.PartDataFile("Zahnwelle", 0, INV.LoaddataCAD("Zahnwelle", 0, False)) Then
+                Dim ladename As String = INV.LoaddataCAD("Zahnwelle", 0, False)
+                If ladename = "BREAK" Then Exit Sub
+                If data.PartDataFile("Zahnwelle", 0, ladename) Then
                     INV.SetProdProperty(1)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
@@ -374,7 +390,9 @@ Namespace obtevan
             Allgemeines.fileError = False
             If XML.Checksum("Zahnwelle") Then
                 Allgemeines.gear = New ClGear
-                If data.PartDataFile("Zahnwelle", 1, INV.LoaddataCAD("Zahnwelle", 0, False)) Then
+                Dim ladename As String = INV.LoaddataCAD("Zahnwelle", 0, False)
+                If ladename = "BREAK" Then Exit Sub
+                If data.PartDataFile("Zahnwelle", 1, ladename) Then
                     INV.SetProdProperty(1)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
@@ -454,7 +472,9 @@ Namespace obtevan
             Allgemeines.fileError = False
             If XML.Checksum("BevelGearPair") Then
                 Allgemeines.bevelgear = New ClBevelgear
-                If data.PartDataFile("BevelGearPair", 0, INV.LoaddataCAD("BevelGearPair", 0, False)) Then
+                Dim ladename As String = INV.LoaddataCAD("BevelGearPair", 0, False)
+                If ladename = "BREAK" Then Exit Sub
+                If data.PartDataFile("BevelGearPair", 0, ladename) Then
                     INV.SetProdProperty(2)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
@@ -470,7 +490,9 @@ Namespace obtevan
             Allgemeines.fileError = False
             If XML.Checksum("BevelGearPair") Then
                 Allgemeines.bevelgear = New ClBevelgear
-                If data.PartDataFile("BevelGearPair", 1, INV.LoaddataCAD("BevelGearPair", 0, False)) Then
+                Dim ladename As String = INV.LoaddataCAD("BevelGearPair", 0, False)
+                If ladename = "BREAK" Then Exit Sub
+                If data.PartDataFile("BevelGearPair", 1, ladename) Then
                     INV.SetProdProperty(2)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
