@@ -617,8 +617,8 @@ Partial Module INV
             length = System.Convert.ToInt32(Math.Floor(hoehe * 10))
 
             ' Up to b = 50 every row up to length is used, up to 100 every second row, and above
-            ' that every fifth row. The thinned variants end at the last XArray row rather than at
-            ' row length.
+            ' that every fifth row. The thinned variants also end at row length, where the edge spline
+            ' starts.
             If gear.b <= 50.0# Then
 
                 ReDim NewPointArray(length)
@@ -633,7 +633,7 @@ Partial Module INV
             ElseIf gear.b > 50.0# And gear.b <= 100.0# Then
 
                 ' Example: b = 80 and hoehe = 8 give blend = Floor(40.5) - 1 = 39. That samples
-                ' rows 0 … 76 plus the last row, 40 points in all.
+                ' rows 0 … 76 plus row length, 40 points in all.
                 blend = System.Convert.ToInt32(Math.Floor(hoehe * 10 / 2 + 0.5)) - 1
 
                 ReDim NewPointArray(blend)
@@ -648,12 +648,12 @@ Partial Module INV
                     n = CShort(n + 2)
                 Next
 
-                NewPointArray(blend) = objTG.CreatePoint(XArray(XArray.Length / 3 - 1, 0), XArray(XArray.Length / 3 - 1, 1), XArray(XArray.Length / 3 - 1, 2))
+                NewPointArray(blend) = objTG.CreatePoint(XArray(length, 0), XArray(length, 1), XArray(length, 2))
                 Call col1.Add(NewPointArray(blend))
 
             Else
                 ' Example: b = 120 and hoehe = 12 give blend 23, unchanged since 120 Mod 5 = 0.
-                ' That samples rows 0 … 110 in steps of 5 plus the last row, 24 points in all. A
+                ' That samples rows 0 … 110 in steps of 5 plus row length, 24 points in all. A
                 ' width not divisible by 5 gets one more sample.
                 blend = System.Convert.ToInt32(Math.Floor(hoehe * 10 / 5)) - 1
 
@@ -671,7 +671,7 @@ Partial Module INV
                     n = CShort(n + 5)
                 Next
 
-                NewPointArray(blend) = objTG.CreatePoint(XArray(XArray.Length / 3 - 1, 0), XArray(XArray.Length / 3 - 1, 1), XArray(XArray.Length / 3 - 1, 2))
+                NewPointArray(blend) = objTG.CreatePoint(XArray(length, 0), XArray(length, 1), XArray(length, 2))
                 Call col1.Add(NewPointArray(blend))
             End If
 
@@ -829,7 +829,7 @@ Partial Module INV
                     n = CShort(n + 2)
                 Next
 
-                NewPointArray(blend) = objTG.CreatePoint(XArray(XArray.Length / 3 - 1, 0), XArray(XArray.Length / 3 - 1, 1), XArray(XArray.Length / 3 - 1, 2))
+                NewPointArray(blend) = objTG.CreatePoint(XArray(length, 0), XArray(length, 1), XArray(length, 2))
                 Call col3.Add(NewPointArray(blend))
             Else
                 blend = System.Convert.ToInt32(Math.Floor(hoehe * 10 / 5)) - 1
@@ -849,7 +849,7 @@ Partial Module INV
                     n = CShort(n + 5)
                 Next
 
-                NewPointArray(blend) = objTG.CreatePoint(XArray(XArray.Length / 3 - 1, 0), XArray(XArray.Length / 3 - 1, 1), XArray(XArray.Length / 3 - 1, 2))
+                NewPointArray(blend) = objTG.CreatePoint(XArray(length, 0), XArray(length, 1), XArray(length, 2))
                 Call col3.Add(NewPointArray(blend))
 
             End If

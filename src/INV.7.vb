@@ -555,10 +555,10 @@ Partial Module INV
                         y_fraeser = Allgemeines.gear.FUarray(Allgemeines.gear.FUlength / 2).y / 10 + fraeserRadius
                     End If
 
-                    fraeserPunkt1 = Punkte.Add(objTG.CreatePoint2d(txmax, y_fraeser), False)
+                    fraeserPunkt1 = Punkte.Add(objTG.CreatePoint2d(Allgemeines.gear.KR1array(1).x / 10, y_fraeser), False)
                     objLineArray(2) = sketch.SketchLines.AddByTwoPoints(fraeserPunkt1, objArcArray(3).EndSketchPoint)
 
-                    fraeserPunkt2 = Punkte.Add(objTG.CreatePoint2d(txmin, y_fraeser), False)
+                    fraeserPunkt2 = Punkte.Add(objTG.CreatePoint2d(Allgemeines.gear.KR2array(2).x / 10, y_fraeser), False)
                     objLineArray(3) = sketch.SketchLines.AddByTwoPoints(objArcArray(4).StartSketchPoint, fraeserPunkt2)
 
                     objLineArray(4) = sketch.SketchLines.AddByTwoPoints(fraeserPunkt2, fraeserPunkt1)

@@ -117,6 +117,49 @@ Public Class GearBuildTests
         End Using
     End Sub
 
+    ' A helical gear wider than 50 mm: its root and tip rails end at the face width, where the
+    ' rounded run-out edges joined to them start.
+    <Fact>
+    Public Sub WideHelicalGearRailsMeetTheirRunOutEdges()
+        Using addIn As New AddIn()
+            Dim face = Block(addIn.App)
+            addIn.App.ActiveDocument.SelectSet.Select(face)
+            IO.File.WriteAllText(calcfile.Replace("\", "/"), AddIn.ReadCalculation("GearPairHelical.xml").Replace("b=""25""", "b=""60"""))
+            gear = New ClGear
+            Assert.True(PartDataFile("GearPair", 0, ""))
+            Using dialogs As New Dialogs(RunOuts)
+                INV.Swgear()
+            End Using
+            Dim def As Inventor.PartComponentDefinition = addIn.App.ActiveDocument.ComponentDefinition
+            Dim gaps = From s In def.Sketches3D.Cast(Of Inventor.Sketch3D)() From c In s.SketchSplines3D.Cast(Of Inventor.SketchSpline3D)()
+                       From p In c.EndSketchPoint.ConnectedTo Select c.EndSketchPoint.Geometry.DistanceTo(p.Geometry)
+            Assert.Equal(4, gaps.Count())
+            Assert.All(gaps, Sub(d) Assert.Equal(0, d, 6))
+        End Using
+    End Sub
+
+    ' A spur gear with a tip rounding on a face: the cutter pocket runs down from both rounding ends.
+    <Fact>
+    Public Sub TipRoundedGearOnASelectedFaceGetsItsCutterPocket()
+        Using addIn As New AddIn()
+            Dim face = Block(addIn.App)
+            addIn.App.ActiveDocument.SelectSet.Select(face)
+            Dim xml = AddIn.ReadCalculation("GearPair.xml")
+            xml = xml.Replace("Kommentar=""Pinion""/>", "Kommentar=""Pinion""><TipArea mode=""Tip Radius (Radius)"" radius=""0.5""/></Geometrie>")
+            xml = xml.Insert(xml.IndexOf("</CADDATA>"), "<Kopfrundung><CenterPoint x=""-2.3"" y=""21.5""/><point x=""-2.754"" y=""21.827""/><point x=""-2.45"" y=""21.99""/></Kopfrundung>")
+            IO.File.WriteAllText(calcfile.Replace("\", "/"), xml)
+            gear = New ClGear
+            Assert.True(PartDataFile("GearPair", 0, ""))
+            Assert.True(gear.hasKopfkantenrundung)
+            Using dialogs As New Dialogs(RunOuts)
+                INV.Swgear()
+            End Using
+            Dim sketch As Inventor.PlanarSketch = addIn.App.ActiveDocument.ComponentDefinition.Sketches("Sketch2")
+            Assert.DoesNotContain(0.0, sketch.SketchLines.Cast(Of Inventor.SketchLine)().Select(Function(l) Math.Round(l.Length, 6)))
+            Assert.Contains("(0.245, ", addIn.App.ActiveDocument.ToText())
+        End Using
+    End Sub
+
     ' The next gear of the same calculation replaces the selected one in its part; the third case
     ' gives that gear a tip edge generator curve (a spline more in the tooth gap).
     <Theory>
