@@ -437,7 +437,7 @@ Partial Module INV
             oBodies.Add(oExtrudeDef1)
         Else
             'Zahn bogen teil
-            halbtellerwinkel_oben_unten = System.Math.Atan(nausengrundkreis_unten / nausengrundkreis_oben)
+            halbtellerwinkel_oben_unten = System.Math.Atan(nausengrundkreis_unten / nausengrundkreis_oben) * 180 / Allgemeines.Pi()
 
             oSketchPoint1(0) = oSketchPoints1.Add(oTG.CreatePoint2d(nausengrundkreis_unten, nausengrundkreis_oben))
             oSketchPoint1(1) = oSketchPoints1.Add(oTG.CreatePoint2d(nausengrundkreis_unten - nausengrundkreis_unten * System.Math.Sin(halbtellerwinkel_oben_unten * Allgemeines.Pi() / 180), nausengrundkreis_oben - (0.1 * nausengrundkreis_oben) * System.Math.Cos(halbtellerwinkel_oben_unten * Allgemeines.Pi() / 180)))

@@ -73,6 +73,8 @@ Public Class ShaftProfileTests
                     ' hub D1 40, its bore d2 19.5 plus the 0.365 allowance
                     Assert.Contains("circle center (0, 0) radius 2", text)
                     Assert.Contains("circle center (0, 0) radius 0.99325", text)
+                    ' the tooth side runs in from its root point by the sine of that point's angle in degrees
+                    Assert.Contains("line (0.002966, 0.848274) - (0.002956, 0.763447)", text)
                 End If
             Next
             Assert.Equal(2, addIn.App.Documents.Count)
