@@ -387,7 +387,7 @@ Partial Module INV
             InvApp.ActiveView.Update()
 
             ' This is the counterpart of DeactivateProjectObjectsAsConstructionGeometry. It sits
-            ' inside the Try, so an exception above skips it.
+            ' inside the Try, so an exception above skips it and the Catch restores the setting.
             ResetProjectObjectsAsConstructionGeometry()
 
         Catch ex As Exception
@@ -395,6 +395,7 @@ Partial Module INV
             ' is shown.
             If Err.Number Then
                 MsgBox(Err.Description, MsgBoxStyle.OkOnly, msgboxHeadline)
+                ResetProjectObjectsAsConstructionGeometry()
                 Err.Clear()
             End If
         End Try

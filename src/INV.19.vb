@@ -180,10 +180,11 @@ Partial Module INV
 
             ResetProjectObjectsAsConstructionGeometry()
         Catch ex As Exception
-            ' Any failure along the way ends the build and shows its message. The releases below
-            ' still run.
+            ' Any failure along the way ends the build, shows its message and restores the setting.
+            ' The releases below still run.
             If Err.Number <> 0 Then
                 MsgBox(Err.Description, , msgboxHeadline)
+                ResetProjectObjectsAsConstructionGeometry()
                 Err.Clear()
             End If
         End Try

@@ -95,15 +95,15 @@ Partial Module INV
             s2 = lang.GetText("msg_outerdiameter") & profil.d1 & lang.GetText("msg_getdiameter")
             dr = InputBox(s2, lang.GetText("msg_question"), CStr(Math.Round(profil.d1 - profil.d2, 0)), , )
             ' An empty answer, which is also what Cancel returns, leaves before any feature is
-            ' built.
-            If dr = "" Then Exit Sub
+            ' built, with the setting restored and the references released.
+            If dr = "" Then ResetProjectObjectsAsConstructionGeometry() : GoTo Fehler
             del = Val(Allgemeines.Testdezimal(dr))
             ' The question repeats until a positive number is entered.
             While del <= 0
                 Call MsgBox(lang.GetText("msg_radius_is"))
                 s2 = lang.GetText("msg_outerdiameter") & profil.d1 & lang.GetText("msg_getdiameter")
                 dr = InputBox(s2, lang.GetText("msg_question"), CStr(Math.Round(profil.d1 - profil.d2, 0)), , )
-                If dr = "" Then Exit Sub
+                If dr = "" Then ResetProjectObjectsAsConstructionGeometry() : GoTo Fehler
                 del = Val(Allgemeines.Testdezimal(dr))
             End While
             ' Ax is the entered value divided by 10 and serves as the bolt radius and in the
@@ -383,10 +383,15 @@ Partial Module INV
         ' Projekt-Geometrie reaktivieren.
         ResetProjectObjectsAsConstructionGeometry()
 
-' This point is reached by falling through after success and through On Error on any failure, so
-' the references below are released on both paths. The Nothing checks cover variables the path
-' taken never assigned.
+' This point is reached by falling through after success, from a cancelled bolt question and
+' through On Error on any failure, so the references below are released on all paths. A failure
+' is shown and the setting restored. The Nothing checks cover variables the path taken never
+' assigned.
 Fehler:
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, , msgboxHeadline)
+            ResetProjectObjectsAsConstructionGeometry()
+        End If
         If oPartDoc IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oPartDoc) : oPartDoc = Nothing
         If oTG IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oTG) : oTG = Nothing
         If oCompDef IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oCompDef) : oCompDef = Nothing

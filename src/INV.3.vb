@@ -532,11 +532,12 @@ Partial Module INV
         'Reset Project
         ResetProjectObjectsAsConstructionGeometry()
         GoTo L1
-' Reached only by error. After the message, execution continues at L1, so the COM references are
-' released on both paths.
+' Reached only by error. After the message and the restored setting, execution continues at L1,
+' so the COM references are released on both paths.
 L0:
         If Err.Number <> 0 Then
             MsgBox(Err.Description, , msgboxHeadline)
+            ResetProjectObjectsAsConstructionGeometry()
             Err.Clear()
         End If
 L1:

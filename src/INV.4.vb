@@ -240,9 +240,10 @@ Partial Module INV
         GoTo Cleanup
 ErrorHandler:
         ' The handler does not end the routine; it falls through to Cleanup after showing the
-        ' message.
+        ' message and restoring the setting.
         If Err.Number Then
             MsgBox(Err.Description, MsgBoxStyle.OkOnly, msgboxHeadline)
+            Call ResetProjectObjectsAsConstructionGeometry()
             Err.Clear()
         End If
 Cleanup:

@@ -118,6 +118,7 @@ Partial Module INV
                             If Not bfrmOffset Then
                                 Dim offsetFrm As New FrmOffset
                                 offsetFrm.ShowDialog()
+                                offsetFrm.Dispose()
                                 If abbruch Then Exit Sub
                             End If
                         End If
@@ -160,17 +161,17 @@ Partial Module INV
                                         sketches = compDef.Sketches
                                         Dim anzahl As Integer = 0
                                         ' The blank diameters are found through the _eA_dk and
-                                        ' _eA_di suffixes this routine gives their parameters when
-                                        ' it creates a blank.
+                                        ' _eA_di suffixes this routine gives their parameters, after
+                                        ' the sketch name without spaces, when it creates a blank.
                                         For Each s1 As Inventor.PlanarSketch In sketches
                                             Dim n As Integer = s1.DimensionConstraints.Count
                                             For i As Integer = 1 To n
                                                 dimconst = s1.DimensionConstraints(i)
                                                 Parameter = dimconst.Parameter
-                                                If Parameter.Name = s1.Name & "_eA_dk" Then
+                                                If Parameter.Name = s1.Name.Replace(" ", "") & "_eA_dk" Then
                                                     dk = Parameter.Value
                                                     anzahl = anzahl + 1
-                                                ElseIf Parameter.Name = s1.Name & "_eA_di" Then
+                                                ElseIf Parameter.Name = s1.Name.Replace(" ", "") & "_eA_di" Then
                                                     di = Parameter.Value
                                                 End If
                                             Next
@@ -811,10 +812,11 @@ Partial Module INV
             ResetProjectObjectsAsConstructionGeometry()
 
         Catch ex As Exception
-            ' Inside a VB Catch the Err object carries the exception, so its description is shown.
-            ' The release code below runs after both success and failure.
+            ' Inside a VB Catch the Err object carries the exception, so its description is shown
+            ' and the setting restored. The release code below runs after both success and failure.
             If Err.Number Then
                 MsgBox(Err.Description, , msgboxHeadline)
+                ResetProjectObjectsAsConstructionGeometry()
                 Err.Clear()
             End If
         End Try
