@@ -156,7 +156,9 @@ Public Class GearBuildTests
             End Using
             Dim sketch As Inventor.PlanarSketch = addIn.App.ActiveDocument.ComponentDefinition.Sketches("Sketch2")
             Assert.DoesNotContain(0.0, sketch.SketchLines.Cast(Of Inventor.SketchLine)().Select(Function(l) Math.Round(l.Length, 6)))
-            Assert.Contains("(0.245, ", addIn.App.ActiveDocument.ToText())
+            Dim text As String = addIn.App.ActiveDocument.ToText()
+            Assert.Contains("line (-0.245, ", text)
+            Assert.Contains("line (0.245, 2.199) - (0.245, ", text)
         End Using
     End Sub
 
