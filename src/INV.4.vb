@@ -240,10 +240,11 @@ Partial Module INV
         GoTo Cleanup
 ErrorHandler:
         ' The handler does not end the routine; it falls through to Cleanup after showing the
-        ' message and restoring the setting.
+        ' message. oTG is set just after the setting was turned off, so only a failed build
+        ' restores it, not a failed in-place change.
         If Err.Number Then
             MsgBox(Err.Description, MsgBoxStyle.OkOnly, msgboxHeadline)
-            Call ResetProjectObjectsAsConstructionGeometry()
+            If Not oTG Is Nothing Then Call ResetProjectObjectsAsConstructionGeometry()
             Err.Clear()
         End If
 Cleanup:

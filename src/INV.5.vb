@@ -812,11 +812,13 @@ Partial Module INV
             ResetProjectObjectsAsConstructionGeometry()
 
         Catch ex As Exception
-            ' Inside a VB Catch the Err object carries the exception, so its description is shown
-            ' and the setting restored. The release code below runs after both success and failure.
+            ' Inside a VB Catch the Err object carries the exception, so its description is shown.
+            ' tg is set just after the setting was turned off, so only a failed build restores it,
+            ' not a failed in-place change. The release code below runs after both success and
+            ' failure.
             If Err.Number Then
                 MsgBox(Err.Description, , msgboxHeadline)
-                ResetProjectObjectsAsConstructionGeometry()
+                If Not tg Is Nothing Then ResetProjectObjectsAsConstructionGeometry()
                 Err.Clear()
             End If
         End Try
