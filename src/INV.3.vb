@@ -437,7 +437,7 @@ Partial Module INV
             oBodies.Add(oExtrudeDef1)
         Else
             'Zahn bogen teil
-            halbtellerwinkel_oben_unten = System.Math.Atan(nausengrundkreis_unten / nausengrundkreis_oben)
+            halbtellerwinkel_oben_unten = System.Math.Atan(nausengrundkreis_unten / nausengrundkreis_oben) * 180 / Allgemeines.Pi()
 
             oSketchPoint1(0) = oSketchPoints1.Add(oTG.CreatePoint2d(nausengrundkreis_unten, nausengrundkreis_oben))
             oSketchPoint1(1) = oSketchPoints1.Add(oTG.CreatePoint2d(nausengrundkreis_unten - nausengrundkreis_unten * System.Math.Sin(halbtellerwinkel_oben_unten * Allgemeines.Pi() / 180), nausengrundkreis_oben - (0.1 * nausengrundkreis_oben) * System.Math.Cos(halbtellerwinkel_oben_unten * Allgemeines.Pi() / 180)))
@@ -532,11 +532,12 @@ Partial Module INV
         'Reset Project
         ResetProjectObjectsAsConstructionGeometry()
         GoTo L1
-' Reached only by error. After the message, execution continues at L1, so the COM references are
-' released on both paths.
+' Reached only by error. After the message and the restored setting, execution continues at L1,
+' so the COM references are released on both paths.
 L0:
         If Err.Number <> 0 Then
             MsgBox(Err.Description, , msgboxHeadline)
+            ResetProjectObjectsAsConstructionGeometry()
             Err.Clear()
         End If
 L1:
