@@ -6,6 +6,13 @@ Public Class GearBuildTests
         Assert.True(PartDataFile(type, idx, ""))
     End Sub
 
+    ' The same for a calculation given as text, written where the buttons read it.
+    Private Shared Sub LoadText(xml As String, type As String, idx As Short)
+        IO.File.WriteAllText(calcfile.Replace("\", "/"), xml)
+        gear = New ClGear
+        Assert.True(PartDataFile(type, idx, ""))
+    End Sub
+
     ' A cylinder of radius 5 cm and height 2 cm on the XY plane; returns its top face.
     Private Shared Function Block(app As Inventor.Application) As Inventor.Face
         Dim doc As Inventor.PartDocument = app.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject)
@@ -124,9 +131,7 @@ Public Class GearBuildTests
         Using addIn As New AddIn()
             Dim face = Block(addIn.App)
             addIn.App.ActiveDocument.SelectSet.Select(face)
-            IO.File.WriteAllText(calcfile.Replace("\", "/"), AddIn.ReadCalculation("GearPairHelical.xml").Replace("b=""25""", "b=""60"""))
-            gear = New ClGear
-            Assert.True(PartDataFile("GearPair", 0, ""))
+            LoadText(AddIn.ReadCalculation("GearPairHelical.xml").Replace("b=""25""", "b=""60"""), "GearPair", 0)
             Using dialogs As New Dialogs(RunOuts)
                 INV.Swgear()
             End Using
@@ -147,9 +152,7 @@ Public Class GearBuildTests
             Dim xml = AddIn.ReadCalculation("GearPair.xml")
             xml = xml.Replace("Kommentar=""Pinion""/>", "Kommentar=""Pinion""><TipArea mode=""Tip Radius (Radius)"" radius=""0.5""/></Geometrie>")
             xml = xml.Insert(xml.IndexOf("</CADDATA>"), "<Kopfrundung><CenterPoint x=""-2.3"" y=""21.5""/><point x=""-2.754"" y=""21.827""/><point x=""-2.45"" y=""21.99""/></Kopfrundung>")
-            IO.File.WriteAllText(calcfile.Replace("\", "/"), xml)
-            gear = New ClGear
-            Assert.True(PartDataFile("GearPair", 0, ""))
+            LoadText(xml, "GearPair", 0)
             Assert.True(gear.hasKopfkantenrundung)
             Using dialogs As New Dialogs(RunOuts)
                 INV.Swgear()
@@ -177,9 +180,7 @@ Public Class GearBuildTests
             If tipEdgeGenerator Then
                 Dim xml = AddIn.ReadCalculation(file)
                 xml = xml.Insert(xml.LastIndexOf("</CADDATA>"), "<Kopfkantenerzeuger><point x=""-2.536"" y=""41.923""/><point x=""-2.6"" y=""41.95""/><point x=""-2.7"" y=""41.97""/></Kopfkantenerzeuger>")
-                IO.File.WriteAllText(calcfile.Replace("\", "/"), xml)
-                gear = New ClGear
-                Assert.True(PartDataFile(type, 1, ""))
+                LoadText(xml, type, 1)
                 Assert.True(gear.hasKopfkantenerzeuger)
             Else
                 Load(file, type, 1)
@@ -202,9 +203,7 @@ Public Class GearBuildTests
         Using addIn As New AddIn()
             Dim xml = AddIn.ReadCalculation("GearPair.xml")
             Dim start = xml.IndexOf("<CADDATA>") + "<CADDATA>".Length
-            IO.File.WriteAllText(calcfile.Replace("\", "/"), xml.Remove(start, xml.IndexOf("</CADDATA>") - start))
-            gear = New ClGear
-            Assert.True(PartDataFile("GearPair", 1, ""))
+            LoadText(xml.Remove(start, xml.IndexOf("</CADDATA>") - start), "GearPair", 1)
             INV.Swgear()
             Assert.Contains("_eA_Anz = 40 ul", addIn.App.ActiveDocument.ToText())
         End Using
@@ -219,9 +218,7 @@ Public Class GearBuildTests
             Dim xml = AddIn.ReadCalculation("ExternalGear.xml")
             Dim start = xml.IndexOf("<Kopfabrundung>")
             xml = xml.Remove(start, xml.IndexOf("<Hauptschneide>") - start).Insert(start, "<Kopfabrundung><point x=""0"" y=""17.5""/><point x=""-3.75"" y=""18.75""/><point x=""-5"" y=""20""/></Kopfabrundung>")
-            IO.File.WriteAllText(calcfile.Replace("\", "/"), xml)
-            gear = New ClGear
-            Assert.True(PartDataFile("ExternalGear", 0, ""))
+            LoadText(xml, "ExternalGear", 0)
             INV.Swgear()
             Assert.Contains("arc center (0, 2.375) start (0, 1.75) end (0.375, 1.875)", addIn.App.ActiveDocument.ToText())
         End Using
