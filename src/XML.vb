@@ -1567,25 +1567,25 @@ Err_:
 
         Dim primaryNodes As XmlNodeList
         Select Case type
-            Case 2
+            Case BEVELGEARS
                 If bevelgear.modulName = "SpiralBevelGearApplet" Then
                     primaryNodes = objINIXML.GetElementsByTagName("spiralbevelgear")
                 Else
                     primaryNodes = objINIXML.GetElementsByTagName("bevelgear")
                 End If
-            Case 4, 5
+            Case GEARRACK, GEARRACKPINION
                 primaryNodes = objINIXML.GetElementsByTagName("gearrack")
-            Case 0
+            Case GEARS
                 primaryNodes = objINIXML.GetElementsByTagName("gear")
-            Case 6
+            Case GEARTRAIN
                 primaryNodes = objINIXML.GetElementsByTagName("geartrain")
-            Case 7
+            Case HIRTHCONNECTION
                 primaryNodes = objINIXML.GetElementsByTagName("hirth")
-            Case 8
+            Case PLANETARYGEARTRAIN
                 primaryNodes = objINIXML.GetElementsByTagName("planetarygeartrain")
-            Case 3
+            Case SINGLEGEAR
                 primaryNodes = objINIXML.GetElementsByTagName("singlegear")
-            Case 1
+            Case ZAHNWELLEN
                 primaryNodes = objINIXML.GetElementsByTagName("involutesplines")
             Case Else
                 primaryNodes = Nothing
@@ -1600,7 +1600,7 @@ Err_:
                     If Not secodaryNodes Is Nothing Then
                         For j = 0 To secodaryNodes.Count - 1
                             Select Case type
-                                Case 2 ' subtype bevelgear
+                                Case BEVELGEARS ' subtype bevelgear
                                     If bevelgear.isRitzel And GetAttrValuedbl(secodaryNodes(j), "bevelgearID") = 0 Then
                                         If GetAttrValueBool(secodaryNodes(j), "standard") Then
                                             Return GetAttrValue(secodaryNodes(j), "filename")
@@ -1610,19 +1610,19 @@ Err_:
                                             Return GetAttrValue(secodaryNodes(j), "filename")
                                         End If
                                     End If
-                                Case 4 ' subtype gearrack
+                                Case GEARRACK ' subtype gearrack
                                     If Not GetAttrValueBool(secodaryNodes(j), "pinion") Then
                                         If GetAttrValueBool(secodaryNodes(j), "standard") Then
                                             Return GetAttrValue(secodaryNodes(j), "filename")
                                         End If
                                     End If
-                                Case 5 ' subtype gearrack
+                                Case GEARRACKPINION ' subtype gearrack
                                     If GetAttrValueBool(secodaryNodes(j), "pinion") Then
                                         If GetAttrValueBool(secodaryNodes(j), "standard") Then
                                             Return GetAttrValue(secodaryNodes(j), "filename")
                                         End If
                                     End If
-                                Case 8
+                                Case PLANETARYGEARTRAIN
                                     If Not secodaryNodes(j).Attributes.GetNamedItem("gearID") Is Nothing Then
                                         If GetAttrValuedbl(secodaryNodes(j), "gearID") = gear.gearID Then
                                             If GetAttrValueBool(secodaryNodes(j), "standard") Then
@@ -1656,25 +1656,25 @@ Err_:
         Dim filter As Boolean
 
         Select Case type
-            Case 2
+            Case BEVELGEARS
                 If bevelgear.modulName = "SpiralBevelGearApplet" Then
                     primaryNodes = objINIXML.GetElementsByTagName("spiralbevelgear")
                 Else
                     primaryNodes = objINIXML.GetElementsByTagName("bevelgear")
                 End If
-            Case 4, 5
+            Case GEARRACK, GEARRACKPINION
                 primaryNodes = objINIXML.GetElementsByTagName("gearrack")
-            Case 0
+            Case GEARS
                 primaryNodes = objINIXML.GetElementsByTagName("gear")
-            Case 6
+            Case GEARTRAIN
                 primaryNodes = objINIXML.GetElementsByTagName("geartrain")
-            Case 7
+            Case HIRTHCONNECTION
                 primaryNodes = objINIXML.GetElementsByTagName("hirth")
-            Case 8
+            Case PLANETARYGEARTRAIN
                 primaryNodes = objINIXML.GetElementsByTagName("planetarygeartrain")
-            Case 3
+            Case SINGLEGEAR
                 primaryNodes = objINIXML.GetElementsByTagName("singlegear")
-            Case 1
+            Case ZAHNWELLEN
                 primaryNodes = objINIXML.GetElementsByTagName("involutesplines")
             Case Else
                 primaryNodes = Nothing
@@ -1688,21 +1688,21 @@ Err_:
                         For j = 0 To secodaryNodes.Count - 1
                             filter = False
                             Select Case type
-                                Case 2 ' subtype bevelgear
+                                Case BEVELGEARS ' subtype bevelgear
                                     If bevelgear.isRitzel And GetAttrValuedbl(secodaryNodes(j), "bevelgearID") = 0 Then
                                         filter = True
                                     ElseIf Not bevelgear.isRitzel And GetAttrValuedbl(secodaryNodes(j), "bevelgearID") = 1 Then
                                         filter = True
                                     End If
-                                Case 4 ' subtype pinion
+                                Case GEARRACK ' subtype pinion
                                     If Not GetAttrValueBool(secodaryNodes(j), "pinion") Then
                                         filter = True
                                     End If
-                                Case 5 ' subtype rack
+                                Case GEARRACKPINION ' subtype rack
                                     If GetAttrValueBool(secodaryNodes(j), "pinion") Then
                                         filter = True
                                     End If
-                                Case 8
+                                Case PLANETARYGEARTRAIN
                                     If Not secodaryNodes(j).Attributes.GetNamedItem("gearID") Is Nothing Then
                                         If GetAttrValuedbl(secodaryNodes(j), "gearID") = gear.gearID Then
                                             filter = True
