@@ -232,7 +232,7 @@ Module Allgemeines
                 SetForegroundWindow(SwWindow)
                 ' OK closes the open module by posting WM_CLOSE and waits a second for it. Cancel
                 ' clears start, so nothing new is opened.
-                If MsgBox(lang.GetText("msg_open_modul") & vbNewLine & lang.GetText("msg_close_or_not"), 1, lang.GetText("msg_close_modul")) = vbOK Then
+                If MsgBox(lang.GetText("msg_open_modul") & vbNewLine & lang.GetText("msg_close_or_not"), MsgBoxStyle.OkCancel, lang.GetText("msg_close_modul")) = vbOK Then
                     PostMessage(eAWindow, WM_CLOSE, 0, 0)
                     Pause(1)
                 Else
