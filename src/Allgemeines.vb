@@ -89,7 +89,7 @@ Module Allgemeines
     Public Declare Function GetEnvironmentVariable Lib "kernel32" Alias "GetEnvironmentVariableA" (ByVal lpName As String, ByVal lpBuffer As String, ByVal nSize As Integer) As Integer
 
     Public earegistered As Boolean
-    Public SwWindow As Integer
+    Public InventorWindow As Integer
     Public eAWindow As Integer
     Public foundOpenModul As Boolean
     Public calcfile As String
@@ -229,7 +229,7 @@ Module Allgemeines
 
         If earegistered Then
             If foundOpenModul Then
-                SetForegroundWindow(SwWindow)
+                SetForegroundWindow(InventorWindow)
                 ' OK closes the open module by posting WM_CLOSE and waits a second for it. Cancel
                 ' clears start, so nothing new is opened.
                 If MsgBox(lang.GetText("msg_open_modul") & vbNewLine & lang.GetText("msg_close_or_not"), MsgBoxStyle.OkCancel, lang.GetText("msg_close_modul")) = vbOK Then
@@ -272,7 +272,7 @@ schluss:
         ' holds winLength characters.
         GetWindowText(hwnd, winBuffer, winLength + 1)
         If InStr(winBuffer, Allgemeines.CADTypeIN) > 0 Then
-            SwWindow = hwnd
+            InventorWindow = hwnd
         End If
         ' The title is lowercased and compared as text, so the match ignores case.
         If InStr(winBuffer.ToLower, "eassistant - galbedor technology gmbh", CompareMethod.Text) > 0 Then
