@@ -200,21 +200,21 @@ Module Allgemeines
 
     Public Sub OpenFile(ByRef adr As String, Optional ByVal typ As Integer = 0)
 
-        Dim i As Integer
+        Dim shellResult As Integer
         Dim desk As Integer
         desk = GetDesktopWindow()
-        i = ShellExecute(desk, "open", adr, "", "", 1)
+        shellResult = ShellExecute(desk, "open", adr, "", "", 1)
         ' ShellExecute returns a value above 32 on success. 31 means no application is associated
         ' with the file type, and only the manual (typ 1) gets its own message for that.
-        If i = 31 And typ = 1 Then
+        If shellResult = 31 And typ = 1 Then
             MsgBox(lang.GetText("err_HelpPDFOpen"), , msgboxHeadline)
-        ElseIf i <= 32 Then
+        ElseIf shellResult <= 32 Then
             MsgBox(lang.GetText("err_HelpOpen"), , msgboxHeadline)
         End If
     End Sub
 
     Public Sub OpenURL(ByRef adr As String, Optional ByRef check As Boolean = False)
-        Dim i As Integer
+        Dim shellResult As Integer
         Dim desk As Integer
         ' Any runtime error jumps to the end, so a failure here opens nothing and shows no
         ' message.
@@ -258,7 +258,7 @@ Module Allgemeines
                 SetForegroundWindow(ProjectMWindow) ' Auswahl von Project Editor
                 Pause(1)
             End If
-            i = ShellExecute(desk, "open", adr, "", "", 1)
+            shellResult = ShellExecute(desk, "open", adr, "", "", 1)
             Pause(1)
         End If
 schluss:
