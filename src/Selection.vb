@@ -32,7 +32,7 @@ Class Selection
 
 
 	End Function
-	Private Sub SelectEvents_onMouseClick(ByVal Button As Inventor.MouseButtonEnum, ByVal ShiftKeys As Inventor.ShiftStateEnum, ByVal ModelPosition As Inventor.Point, ByVal ViewPosition As Inventor.Point2d, ByVal View As Inventor.View) Handles MouseEvents.OnMouseClick
+	Private Sub MouseEvents_OnMouseClick(ByVal Button As Inventor.MouseButtonEnum, ByVal ShiftKeys As Inventor.ShiftStateEnum, ByVal ModelPosition As Inventor.Point, ByVal ViewPosition As Inventor.Point2d, ByVal View As Inventor.View) Handles MouseEvents.OnMouseClick
 		opoint = ModelPosition
 		klickpoint = True
 	End Sub
