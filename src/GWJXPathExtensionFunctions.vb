@@ -116,8 +116,7 @@ Public Class GWJXPathExtensionVariable
     Public Function Evaluate(ByVal Context As XsltContext) As Object Implements IXsltContextVariable.Evaluate
         ' The context must be a GALBEDORXsltContext; any other type makes CType throw
         ' InvalidCastException.
-        Dim GWJXContext As GALBEDORXsltContext = CType(Context, GALBEDORXsltContext)
-        Return GWJxContext.ArgList.GetParam(Me.m_VarName, Me.m_Prefix)
+        Return CType(Context, GALBEDORXsltContext).ArgList.GetParam(Me.m_VarName, Me.m_Prefix)
     End Function
 
     Public ReadOnly Property IsLocal() As Boolean Implements IXsltContextVariable.IsLocal
