@@ -288,8 +288,6 @@ Err_:
         Dim oldxmlDoc As New XmlDocument
         Dim tmpPath As String
         Dim typnum As Short
-        Dim curnode As XmlNode
-        Dim attrname As String
 
         Dim returnstr As String = ""
 
@@ -311,9 +309,7 @@ Err_:
                     If calctype = "HSJoint" Then
                         nodes = oldxmlDoc.GetElementsByTagName("geometry")
                         If Not nodes(0) Is Nothing Then
-                            curnode = nodes(0)
-                            attrname = "typ"
-                            typnum = GetAttrValue(curnode, attrname)
+                            typnum = GetAttrValue(nodes(0), "typ")
                             If Not typnum = hstype Then
                                 Return returnstr
                             End If
@@ -321,11 +317,9 @@ Err_:
                     End If
 
                     If tempDir = "" Then
-                        attrname = "temp"
-                        tmpPath = GetEnvironmentVar(attrname)
+                        tmpPath = GetEnvironmentVar("temp")
                         If tmpPath = "" Then
-                            attrname = "tmp"
-                            tmpPath = GetEnvironmentVar(attrname)
+                            tmpPath = GetEnvironmentVar("tmp")
                         End If
                         If tmpPath = "" Then
                             tmpPath = "C:\eAssistant_temp"
