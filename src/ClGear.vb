@@ -1690,38 +1690,38 @@ Friend Class ClGear
     ''' </summary>
     Private Sub CreateFeetSpline(ByRef feetpoints1() As ClGearPoint)
         Dim a As Short 'mySplineIndex
-        Dim b As Short 'max a
+        Dim lastIndex As Short 'max a
         Dim pcount As Short
-        Dim havoc As Boolean : Dim lastX : Dim lastY As Double
+        Dim skipPoint As Boolean : Dim lastX : Dim lastY As Double
         Dim tmpPoint As ClGearPoint
-        Dim havocPoint(1) As Double
+        Dim mirroredPos(1) As Double
 
-        b = UBound(feetpoints1)
+        lastIndex = UBound(feetpoints1)
         pcount = 0
-        havoc = False
-        For a = 0 To b
+        skipPoint = False
+        For a = 0 To lastIndex
             If pcount > 0 Then
                 ' A point within Accuracy of the last kept point is skipped, but the last input
-                ' point is always kept even when close. havoc is reset after each skip, so only
+                ' point is always kept even when close. skipPoint is reset after each skip, so only
                 ' that one point is lost.
                 If Sqrt((feetpoints1(a).x - lastX) ^ 2 + (feetpoints1(a).y - lastY) ^ 2) < Accuracy Then
-                    havoc = True
+                    skipPoint = True
                 End If
-                If a = b Then
-                    havoc = False
+                If a = lastIndex Then
+                    skipPoint = False
                 End If
             End If
-            If havoc = False Then
+            If skipPoint = False Then
                 lastX = feetpoints1(a).x
                 lastY = feetpoints1(a).y
-                havoc = False
+                skipPoint = False
 
 
                 ReDim Preserve feetpoints(pcount)
                 feetpoints(pcount) = feetpoints1(a)
                 pcount += 1
             Else
-                havoc = False
+                skipPoint = False
             End If
 
 
@@ -1736,10 +1736,10 @@ Friend Class ClGear
         ' Starting at 1 leaves out the mirror of feetpoints(0), which already ends the first half.
         For a = 1 To pcount - 1
             'spiegeln laufen
-            havocPoint(0) = -1 * feetpoints(a).x
-            havocPoint(1) = feetpoints(a).y
+            mirroredPos(0) = -1 * feetpoints(a).x
+            mirroredPos(1) = feetpoints(a).y
             tmpPoint = New ClGearPoint
-            tmpPoint.PointK = havocPoint.Clone
+            tmpPoint.PointK = mirroredPos.Clone
             FUarray = tmpPoint
         Next
     End Sub
@@ -1762,26 +1762,26 @@ Friend Class ClGear
         'Flanke hervorziehen
         'Zwischenpunkte entferenen
         'immer nur letzten index aufrufen
-        Dim havoc As Boolean
-        Dim havocx, havocy As Double
+        Dim skipPoint As Boolean
+        Dim lastX, lastY As Double
         a = UBound(flankpoints1)
         aa = 0
         ' As in CreateKopfkantenerzeuger, a counts down, so the flank is read from the last input
         ' point to the first.
         For Each ptp In flankpoints1
-            havoc = False
+            skipPoint = False
             ' The last point visited (input index 0) is dropped when it coincides with the foot
             ' end FUarray(0), or for tool 2 with the evolvent end, because that end is appended
             ' below.
             If a = 0 Then
                 If Not tool_index = 2 Then
                     If Sqrt((FUarray(0).x - flankpoints1(a).x) ^ 2 + (FUarray(0).y - flankpoints1(a).y) ^ 2) < Accuracy Then
-                        havoc = True
+                        skipPoint = True
                     End If
                 Else
                     'spiegelung evolvente
                     If Math.Sqrt((EndeKonstruierteEvolvente.x - flankpoints1(a).x) ^ 2 + (EndeKonstruierteEvolvente.y - flankpoints1(a).y) ^ 2) < Accuracy Then
-                        havoc = True
+                        skipPoint = True
                     End If
 
                 End If
@@ -1789,18 +1789,18 @@ Friend Class ClGear
 
             Else
                 ' Other points are dropped when they lie within Accuracy of the last kept one.
-                If Sqrt((flankpoints1(a).x - havocx) ^ 2 + (flankpoints1(a).y - havocy) ^ 2) < Accuracy Then
-                    havoc = True
+                If Sqrt((flankpoints1(a).x - lastX) ^ 2 + (flankpoints1(a).y - lastY) ^ 2) < Accuracy Then
+                    skipPoint = True
                 End If
             End If
             ' The first point visited, the last input point, is always kept.
             If a = UBound(flankpoints1) Then
-                havoc = False
+                skipPoint = False
             End If
-            If havoc = False Then
+            If skipPoint = False Then
 
-                havocx = flankpoints1(a).x
-                havocy = flankpoints1(a).y
+                lastX = flankpoints1(a).x
+                lastY = flankpoints1(a).y
                 pt = New ClGearPoint
                 ReDim Preserve ptArray(aa)
 
