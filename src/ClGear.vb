@@ -1190,7 +1190,6 @@ Friend Class ClGear
         Dim mirroredPoint As ClGearPoint
         Dim midointPos(1) As Double
         Dim StartPoint(1) As Double
-        Dim mirrorPoint(1) As Double
         Dim feetArray() As ClGearPoint = Nothing
         Dim flankArray() As ClGearPoint = Nothing
         Dim kkeArray() As ClGearPoint = Nothing
@@ -1410,10 +1409,6 @@ Friend Class ClGear
                         a += 1
                     Next
                 End If
-
-                'spieglung punkte und Punte holen
-                mirrorPoint(0) = midointPos(0) * -1
-                mirrorPoint(1) = midointPos(1)
             End If
 
             'Flanke: RootRelief und Hauptschneide
@@ -1603,9 +1598,6 @@ Friend Class ClGear
             End If
             If found = False Then
 
-                Dim midpax, midpay As Double
-                midpax = KKEpoints(a).x
-                midpay = KKEpoints(a).y
                 pt = New ClGearPoint
                 ReDim Preserve ptArray(aa)
 
