@@ -1186,9 +1186,9 @@ Friend Class ClGear
         Dim ZusatzpunkteKopffase As XmlNodeList = Nothing
         Dim ZusatzpunkteKopfradius As XmlNodeList = Nothing
         Dim tmpnode As Object
-        Dim midoint As ClGearPoint
+        Dim newPoint As ClGearPoint
         Dim mirroredPoint As ClGearPoint
-        Dim midointPos(1) As Double
+        Dim pointPos(1) As Double
         Dim StartPoint(1) As Double
         Dim feetArray() As ClGearPoint = Nothing
         Dim flankArray() As ClGearPoint = Nothing
@@ -1283,15 +1283,15 @@ Friend Class ClGear
                 'ZPKA anhand der ZusatzpunkteKopfgerade ermitteln falls diese überhaupt vorhanden sind. Und die Gerade größer als null
                 If Not ZusatzpunkteKopfradius Is Nothing Then
                     If ZusatzpunkteKopfradius.Count <> 0 Then
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         StartPoint(0) = XML.GetAttrValuedbl(KK2secondnodes(0), "x")
                         StartPoint(1) = XML.GetAttrValuedbl(KK2secondnodes(0), "y")
-                        midoint.PointK = StartPoint
+                        newPoint.PointK = StartPoint
 
                         ' hasZPKA is True when the first Hauptschneide point lies 0.001 or more
                         ' from the evolvent end; the flank then keeps its first point. The test
                         ' runs only when ZusatzPunkteKopfabrundung has entries.
-                        If (EndeKonstruierteEvolvente.Distance(midoint) < 10 ^ -3) = True Then
+                        If (EndeKonstruierteEvolvente.Distance(newPoint) < 10 ^ -3) = True Then
                             hasZPKA = False
                         Else
                             hasZPKA = True
@@ -1308,14 +1308,14 @@ Friend Class ClGear
                     ' Foot sections are joined in this order: Kopfgerade, its Zusatzpunkte,
                     ' Kopfabrundung, Kopffase, its Zusatzpunkte, Protuberanzgerade.
                     For Each tmpnode In KopfKantenErzeugerNodes
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        ' Clone gives each point its own coordinate array, since midointPos is
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        ' Clone gives each point its own coordinate array, since pointPos is
                         ' reused for every point.
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
@@ -1332,12 +1332,12 @@ Friend Class ClGear
                     End If
 
                     For Each tmpnode In ZSKA1secondnodes
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
@@ -1349,12 +1349,12 @@ Friend Class ClGear
                     End If
 
                     For Each tmpnode In KopfabrundungNodes
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
@@ -1366,12 +1366,12 @@ Friend Class ClGear
                     End If
 
                     For Each tmpnode In Kopfradius2nodes
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
@@ -1383,12 +1383,12 @@ Friend Class ClGear
                     End If
 
                     For Each tmpnode In ZusatzpunkteKopffase
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
@@ -1400,12 +1400,12 @@ Friend Class ClGear
                     End If
 
                     For Each tmpnode In KR2SecondNodes
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
@@ -1424,12 +1424,12 @@ Friend Class ClGear
                 If Not KK1secondnodes Is Nothing Then
                     For Each tmpnode In KK1secondnodes
                         If a > -1 Then
-                            midoint = New ClGearPoint
+                            newPoint = New ClGearPoint
                             ReDim Preserve flankArray(a)
-                            midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                            midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                            midoint.PointK = midointPos.Clone
-                            flankArray(a) = midoint
+                            pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                            pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                            newPoint.PointK = pointPos.Clone
+                            flankArray(a) = newPoint
                         End If
                         a += 1
                     Next
@@ -1437,12 +1437,12 @@ Friend Class ClGear
                 ' Hauptschneide continues the same list after RootRelief, at the current index a.
                 For Each tmpnode In KK2secondnodes
                     If a > -1 Then
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint = New ClGearPoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint = New ClGearPoint
                         ReDim Preserve flankArray(a)
-                        midoint.PointK = midointPos.Clone
-                        flankArray(a) = midoint
+                        newPoint.PointK = pointPos.Clone
+                        flankArray(a) = newPoint
                     End If
                     a += 1
                 Next
@@ -1455,12 +1455,12 @@ Friend Class ClGear
                     a -= 1
                 End If
                 For Each tmpnode In KR1secondnodes
-                    midoint = New ClGearPoint
+                    newPoint = New ClGearPoint
                     ReDim Preserve flankArray(a)
-                    midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                    midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                    midoint.PointK = midointPos.Clone
-                    flankArray(a) = midoint
+                    pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                    pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                    newPoint.PointK = pointPos.Clone
+                    flankArray(a) = newPoint
                     a += 1
                 Next
             End If
@@ -1470,12 +1470,12 @@ Friend Class ClGear
                 ' a restarts at 0 because the remaining lists are separate arrays.
                 a = 0
                 For Each tmpnode In KKE1SecondNodes
-                    midoint = New ClGearPoint
+                    newPoint = New ClGearPoint
                     ReDim Preserve kkeArray(a)
-                    midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                    midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                    midoint.PointK = midointPos.Clone
-                    kkeArray(a) = midoint
+                    pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                    pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                    newPoint.PointK = pointPos.Clone
+                    kkeArray(a) = newPoint
                     a += 1
                 Next
                 ' hasKopfkantenerzeuger is set only when at least one point was read.
@@ -1488,16 +1488,16 @@ Friend Class ClGear
                 ' negated). CreateKK later uses only the first two of each.
                 a = 0
                 For Each tmpnode In KopffasenNodes
-                    midoint = New ClGearPoint
+                    newPoint = New ClGearPoint
                     mirroredPoint = New ClGearPoint
                     ReDim Preserve kk1Points(a)
                     ReDim Preserve kk2Points(a)
-                    midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                    midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                    midoint.PointK = midointPos.Clone
-                    midointPos(0) = midointPos(0) * -1
-                    mirroredPoint.PointK = midointPos.Clone
-                    kk1Points(a) = midoint
+                    pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                    pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                    newPoint.PointK = pointPos.Clone
+                    pointPos(0) = pointPos(0) * -1
+                    mirroredPoint.PointK = pointPos.Clone
+                    kk1Points(a) = newPoint
                     kk2Points(a) = mirroredPoint
                     a += 1
                 Next
@@ -1508,14 +1508,14 @@ Friend Class ClGear
                 ' Only the first CenterPoint is used; its mirror is the centre for the other side.
                 For Each tmpnode In Kopfradius1nodes
                     If tmpnode.Name = "CenterPoint" Then
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         mirroredPoint = New ClGearPoint
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        midointPos(0) = midointPos(0) * -1
-                        mirroredPoint.PointK = midointPos.Clone
-                        krCenter1 = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        pointPos(0) = pointPos(0) * -1
+                        mirroredPoint.PointK = pointPos.Clone
+                        krCenter1 = newPoint
                         krCenter2 = mirroredPoint
                         Exit For
                     End If
@@ -1523,16 +1523,16 @@ Friend Class ClGear
                 a = 0
                 For Each tmpnode In Kopfradius1nodes
                     If tmpnode.Name = "point" Then
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         mirroredPoint = New ClGearPoint
                         ReDim Preserve kr1Points(a)
                         ReDim Preserve kr2Points(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        midointPos(0) = midointPos(0) * -1
-                        mirroredPoint.PointK = midointPos.Clone
-                        kr1Points(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        pointPos(0) = pointPos(0) * -1
+                        mirroredPoint.PointK = pointPos.Clone
+                        kr1Points(a) = newPoint
                         kr2Points(a) = mirroredPoint
                         a += 1
                     End If
@@ -1542,8 +1542,8 @@ Friend Class ClGear
             'neue kopfkante erzeuger Punkt am Kopf
             If Not ZPKA1secondnodes Is Nothing Then
                 For Each tmpnode In ZPKA1secondnodes
-                    midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                    midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                    pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                    pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
                 Next
             End If
         End If
