@@ -1172,17 +1172,17 @@ Friend Class ClGear
 
 
         Dim KKE1SecondNodes As Object = Nothing
-        Dim KK1secondnodes As XmlNodeList = Nothing
-        Dim KK2secondnodes As XmlNodeList = Nothing
-        Dim KR1secondnodes As XmlNodeList = Nothing
-        Dim KR2SecondNodes As Object = Nothing
+        Dim RootReliefNodes As XmlNodeList = Nothing
+        Dim HauptschneideNodes As XmlNodeList = Nothing
+        Dim TipReliefNodes As XmlNodeList = Nothing
+        Dim ProtuberanzgeradeNodes As Object = Nothing
         Dim ZPKA1secondnodes As Object = Nothing
         Dim ZSKA1secondnodes As Object = Nothing
-        Dim Kopfradius1nodes As XmlNodeList = Nothing
-        Dim Kopfradius2nodes As Object = Nothing
-        Dim KopffasenNodes As XmlNodeList = Nothing
+        Dim KopfrundungNodes As XmlNodeList = Nothing
+        Dim KopffaseNodes As Object = Nothing
+        Dim KopfkantenbruchNodes As XmlNodeList = Nothing
         Dim KopfabrundungNodes As Object = Nothing
-        Dim KopfKantenErzeugerNodes As Object = Nothing
+        Dim KopfgeradeNodes As Object = Nothing
         Dim ZusatzpunkteKopffase As XmlNodeList = Nothing
         Dim ZusatzpunkteKopfradius As XmlNodeList = Nothing
         Dim tmpnode As Object
@@ -1210,7 +1210,7 @@ Friend Class ClGear
 
                     For childIndex As Integer = 0 To GearNodes(a).ChildNodes.Count - 1
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfgerade" Then
-                            KopfKantenErzeugerNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            KopfgeradeNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfabrundung" Then
                             KopfabrundungNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
@@ -1219,36 +1219,36 @@ Friend Class ClGear
                             ZusatzpunkteKopfradius = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Protuberanzgerade" Then
-                            KR2SecondNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            ProtuberanzgeradeNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "RootRelief" Then
-                            KK1secondnodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            RootReliefNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Hauptschneide" Then
-                            KK2secondnodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            HauptschneideNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                             ' Only a Hauptschneide list marks free teeth. Without it no profile is
                             ' built and SetData returns False.
                             hasFreeTeeth = True
                             XML_Data = objCalcXML
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "TipRelief" Then
-                            KR1secondnodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            TipReliefNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfkantenerzeuger" Then
                             KKE1SecondNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfkantenbruch" Then
-                            KopffasenNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            KopfkantenbruchNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfrundung" Then
-                            Kopfradius1nodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            KopfrundungNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
 
                         If GearNodes(a).ChildNodes(childIndex).Name = "PunktAmKopfkreis" Then
                             ZPKA1secondnodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopffase" Then
-                            Kopfradius2nodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            KopffaseNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "ZusatzPunkteKopffase" Then
                             ZusatzpunkteKopffase = GearNodes(a).ChildNodes(childIndex).ChildNodes
@@ -1284,8 +1284,8 @@ Friend Class ClGear
                 If Not ZusatzpunkteKopfradius Is Nothing Then
                     If ZusatzpunkteKopfradius.Count <> 0 Then
                         newPoint = New ClGearPoint
-                        StartPoint(0) = XML.GetAttrValuedbl(KK2secondnodes(0), "x")
-                        StartPoint(1) = XML.GetAttrValuedbl(KK2secondnodes(0), "y")
+                        StartPoint(0) = XML.GetAttrValuedbl(HauptschneideNodes(0), "x")
+                        StartPoint(1) = XML.GetAttrValuedbl(HauptschneideNodes(0), "y")
                         newPoint.PointK = StartPoint
 
                         ' hasZPKA is True when the first Hauptschneide point lies 0.001 or more
@@ -1304,10 +1304,10 @@ Friend Class ClGear
                 'keine berichnungsgrundlage, sondern punkte+ anlage in input datei
                 'andere werkzeuge
                 'kopfgerade
-                If Not KopfKantenErzeugerNodes Is Nothing Then
+                If Not KopfgeradeNodes Is Nothing Then
                     ' Foot sections are joined in this order: Kopfgerade, its Zusatzpunkte,
                     ' Kopfabrundung, Kopffase, its Zusatzpunkte, Protuberanzgerade.
-                    For Each tmpnode In KopfKantenErzeugerNodes
+                    For Each tmpnode In KopfgeradeNodes
                         newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
                         pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
@@ -1360,12 +1360,12 @@ Friend Class ClGear
                 End If
 
                 'Kopffase
-                If Not Kopfradius2nodes Is Nothing Then
-                    If Kopfradius2nodes.Count > 0 And UBound(feetArray) > 0 Then
+                If Not KopffaseNodes Is Nothing Then
+                    If KopffaseNodes.Count > 0 And UBound(feetArray) > 0 Then
                         a -= 1
                     End If
 
-                    For Each tmpnode In Kopfradius2nodes
+                    For Each tmpnode In KopffaseNodes
                         newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
                         pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
@@ -1394,12 +1394,12 @@ Friend Class ClGear
                 End If
 
                 'neue kopfkante Protuberanzgerade
-                If Not KR2SecondNodes Is Nothing Then
-                    If KR2SecondNodes.Count > 0 And UBound(feetArray) > 0 Then
+                If Not ProtuberanzgeradeNodes Is Nothing Then
+                    If ProtuberanzgeradeNodes.Count > 0 And UBound(feetArray) > 0 Then
                         a -= 1
                     End If
 
-                    For Each tmpnode In KR2SecondNodes
+                    For Each tmpnode In ProtuberanzgeradeNodes
                         newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
                         pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
@@ -1412,7 +1412,7 @@ Friend Class ClGear
             End If
 
             'Flanke: RootRelief und Hauptschneide
-            If Not KK2secondnodes Is Nothing Then
+            If Not HauptschneideNodes Is Nothing Then
                 ' Unless hasZPKA is set, a starts at -1. That skips the first RootRelief point, or
                 ' the first Hauptschneide point when there is no RootRelief. For tools other than
                 ' 2, this method never sets hasZPKA.
@@ -1421,8 +1421,8 @@ Friend Class ClGear
                 Else
                     a = -1
                 End If
-                If Not KK1secondnodes Is Nothing Then
-                    For Each tmpnode In KK1secondnodes
+                If Not RootReliefNodes Is Nothing Then
+                    For Each tmpnode In RootReliefNodes
                         If a > -1 Then
                             newPoint = New ClGearPoint
                             ReDim Preserve flankArray(a)
@@ -1435,7 +1435,7 @@ Friend Class ClGear
                     Next
                 End If
                 ' Hauptschneide continues the same list after RootRelief, at the current index a.
-                For Each tmpnode In KK2secondnodes
+                For Each tmpnode In HauptschneideNodes
                     If a > -1 Then
                         pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
                         pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
@@ -1449,12 +1449,12 @@ Friend Class ClGear
             End If
 
             'TipRelief
-            If Not KR1secondnodes Is Nothing Then
+            If Not TipReliefNodes Is Nothing Then
                 ' TipRelief overwrites the last flank point, which it shares.
-                If KR1secondnodes.Count > 0 Then
+                If TipReliefNodes.Count > 0 Then
                     a -= 1
                 End If
-                For Each tmpnode In KR1secondnodes
+                For Each tmpnode In TipReliefNodes
                     newPoint = New ClGearPoint
                     ReDim Preserve flankArray(a)
                     pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
@@ -1483,11 +1483,11 @@ Friend Class ClGear
             End If
 
             'Kopfkantenbruch, Punkte werden gespiegelt
-            If Not KopffasenNodes Is Nothing Then
+            If Not KopfkantenbruchNodes Is Nothing Then
                 ' Each chamfer point is kept together with its mirror across the y axis (x
                 ' negated). CreateKK later uses only the first two of each.
                 a = 0
-                For Each tmpnode In KopffasenNodes
+                For Each tmpnode In KopfkantenbruchNodes
                     newPoint = New ClGearPoint
                     mirroredPoint = New ClGearPoint
                     ReDim Preserve kk1Points(a)
@@ -1504,9 +1504,9 @@ Friend Class ClGear
             End If
 
             'Kopfrundung: Mittelpunkt und Punkte
-            If Not Kopfradius1nodes Is Nothing Then
+            If Not KopfrundungNodes Is Nothing Then
                 ' Only the first CenterPoint is used; its mirror is the centre for the other side.
-                For Each tmpnode In Kopfradius1nodes
+                For Each tmpnode In KopfrundungNodes
                     If tmpnode.Name = "CenterPoint" Then
                         newPoint = New ClGearPoint
                         mirroredPoint = New ClGearPoint
@@ -1521,7 +1521,7 @@ Friend Class ClGear
                     End If
                 Next
                 a = 0
-                For Each tmpnode In Kopfradius1nodes
+                For Each tmpnode In KopfrundungNodes
                     If tmpnode.Name = "point" Then
                         newPoint = New ClGearPoint
                         mirroredPoint = New ClGearPoint
