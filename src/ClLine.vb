@@ -144,11 +144,11 @@ Class ClLine
 
         Else
             'Beide Geraden liegen in einem Winkel zu X-/Y-Achse
-            Dim _Y As Double = m - line.Mval             'Differenz der Steigungen
-            Dim _B As Double = b - line.Bval             'Differenz der y-Achsenabschnitte
+            Dim mDiff As Double = m - line.Mval             'Differenz der Steigungen
+            Dim bDiff As Double = b - line.Bval             'Differenz der y-Achsenabschnitte
             ' Solving m1*x + b1 = m2*x + b2 gives x = -(b1 - b2) / (m1 - m2). Example: m 2, b 0
             ' against m -1, b 3 gives x = 1, y = 2.
-            x = _B * -1 / _Y
+            x = bDiff * -1 / mDiff
             y = x * m + b
         End If
 
