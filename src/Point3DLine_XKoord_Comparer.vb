@@ -15,12 +15,12 @@ Public Class Point3DLine_XKoord_Comparer
 
             If line1(0) IsNot Nothing And line1(1) IsNot Nothing And line2(0) IsNot Nothing And line2(1) IsNot Nothing Then
 
-                Dim point1, point2 As Double
+                Dim minX1, minX2 As Double
 
-                point1 = Math.Min(line1(0).x, line1(1).x)
-                point2 = Math.Min(line2(0).x, line2(1).x)
+                minX1 = Math.Min(line1(0).x, line1(1).x)
+                minX2 = Math.Min(line2(0).x, line2(1).x)
 
-                Return (point1.CompareTo(point2))
+                Return (minX1.CompareTo(minX2))
 
             Else
 
