@@ -53,8 +53,8 @@ Class ClHirth
             returnValue = True
         End If
 
-        Dim objZeichnung As Object = Nothing
-        Dim objKoord As Object = Nothing
+        Dim dreiecksPunkteNodes As Object = Nothing
+        Dim radiusPunkteNodes As Object = Nothing
 
 
         xmlNodl = objCalcXML.GetElementsByTagName("Werkstueck")
@@ -79,10 +79,10 @@ Class ClHirth
                                 ' If several Dreieckspunkte or Radiuspunkte nodes exist, the last
                                 ' one read wins.
                                 If xmlNodl(i).ChildNodes(y).ChildNodes(z).Name = "Dreieckspunkte" Then
-                                    objZeichnung = xmlNodl(i).ChildNodes(y).ChildNodes(z).ChildNodes
+                                    dreiecksPunkteNodes = xmlNodl(i).ChildNodes(y).ChildNodes(z).ChildNodes
                                 End If
                                 If xmlNodl(i).ChildNodes(y).ChildNodes(z).Name = "Radiuspunkte" Then
-                                    objKoord = xmlNodl(i).ChildNodes(y).ChildNodes(z).ChildNodes
+                                    radiusPunkteNodes = xmlNodl(i).ChildNodes(y).ChildNodes(z).ChildNodes
                                 End If
                             Next
                         End If
@@ -100,8 +100,8 @@ Class ClHirth
 
         ' If no workpiece matched, both lists are Nothing, the arrays become Nothing, and the
         ' checks below return False.
-        dreiecksPunkteArray = CreatePoint3DArray(objZeichnung)
-        radiusPunkteArray = CreatePoint3DArray(objKoord)
+        dreiecksPunkteArray = CreatePoint3DArray(dreiecksPunkteNodes)
+        radiusPunkteArray = CreatePoint3DArray(radiusPunkteNodes)
 
         If dreiecksPunkteArray Is Nothing OrElse dreiecksPunkteArray.Length < 3 Then returnValue = False
         If radiusPunkteArray Is Nothing OrElse radiusPunkteArray.Length < 3 Then returnValue = False
