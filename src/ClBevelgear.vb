@@ -137,7 +137,6 @@ Class ClBevelgear
       Dim tipPatch(ANZAHLPROFILE - 1) As XmlNodeList
       Dim patch(ANZAHLPROFILE - 1) As XmlNodeList
       Dim xmlProfileData As XmlDocument
-      Dim toothRange As XmlElement
       Dim toothShapes As XmlNode = Nothing
       Try
          data = objCalcXML.GetElementsByTagName("BevelGear")
@@ -148,7 +147,6 @@ Class ClBevelgear
             steuerungszeichen0Replacement = 1
             steuerungszeichen1Replacement = 2
          Else
-            isRitzel = False
             isRitzel = False
             steuerungszeichen0Replacement = 2
             steuerungszeichen1Replacement = 1
@@ -325,11 +323,10 @@ Class ClBevelgear
                         End If
 
                         If subSubData(ss).Name = "AdendumReduction" Then
-                           toothRange = CType(subSubData(ss), XmlElement)
                            ' The presence of "bk" alone switches kopfkürzung on. When "bk" is
                            ' absent, bk, d_aik and delta_aik keep whatever they held before this
                            ' call.
-                           If toothRange.HasAttribute("bk") Then
+                           If CType(subSubData(ss), XmlElement).HasAttribute("bk") Then
                               kopfkürzung = True
                               bk = XML.GetAttrValuedbl(subSubData(ss), "bk")
                               d_aik = XML.GetAttrValuedbl(subSubData(ss), "d_aik")
