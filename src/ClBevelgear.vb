@@ -513,9 +513,9 @@ Class ClBevelgear
       Dim pointTemp As Point3D
       Dim vorherigerPunkt As Point3D = Nothing
       Dim aktuellerPunkt As Point3D = Nothing
-      ' idList is a Short, so keeping more than 32767 points overflows, and the caller returns
+      ' anzahlPunkte is a Short, so keeping more than 32767 points overflows, and the caller returns
       ' False.
-      Dim idList As Short = 0
+      Dim anzahlPunkte As Short = 0
       Dim gleicherPunkt As Boolean
 
       For s As Integer = 0 To punkteNodeList.Count - 1
@@ -540,20 +540,20 @@ Class ClBevelgear
             If s = punkteNodeList.Count - 1 Then 'Letzter Eintrag
                If Not gleicherPunkt Then
                   vorherigerPunkt = pointTemp
-                  ReDim Preserve punkteTemp(idList) 'estlegung der ArrayGr/i2/e um 'idList' zu bekommen
-                  punkteTemp(idList) = pointTemp
-                  idList += 1
+                  ReDim Preserve punkteTemp(anzahlPunkte) 'estlegung der ArrayGr/i2/e um 'anzahlPunkte' zu bekommen
+                  punkteTemp(anzahlPunkte) = pointTemp
+                  anzahlPunkte += 1
                Else
-                  punkteTemp(idList - 1) = pointTemp
+                  punkteTemp(anzahlPunkte - 1) = pointTemp
                End If
             Else
                If gleicherPunkt = False Then
                   vorherigerPunkt = pointTemp
-                  'Festlegung der ArrayGr/i2/e um 'idList' zu bekommen
-                  ReDim Preserve punkteTemp(idList)
-                  punkteTemp(idList) = pointTemp
+                  'Festlegung der ArrayGr/i2/e um 'anzahlPunkte' zu bekommen
+                  ReDim Preserve punkteTemp(anzahlPunkte)
+                  punkteTemp(anzahlPunkte) = pointTemp
                   'Index erh/i4/en
-                  idList += 1
+                  anzahlPunkte += 1
                End If
             End If
             aktuellerPunkt = pointTemp
@@ -566,14 +566,14 @@ Class ClBevelgear
       If Not punkteTemp Is Nothing Then
          If punkteTemp.Length < 2 Then
             ReDim Preserve punkteTemp(1)
-            punkteTemp(idList) = aktuellerPunkt
+            punkteTemp(anzahlPunkte) = aktuellerPunkt
          Else
             ' When nodes other than "point" follow the last point, that point may have been
             ' dropped; it then overwrites the final entry so the result still ends on it. Is
             ' compares references, not coordinates.
-            If punkteTemp(idList - 1) Is aktuellerPunkt Then
+            If punkteTemp(anzahlPunkte - 1) Is aktuellerPunkt Then
             Else
-               punkteTemp(idList - 1) = aktuellerPunkt
+               punkteTemp(anzahlPunkte - 1) = aktuellerPunkt
             End If
          End If
       End If
