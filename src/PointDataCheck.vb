@@ -52,15 +52,15 @@ Module PointDataCheck
         Dim isInvalid As Boolean = False
 
         Dim nodelist As System.Xml.XmlNodeList = gear.GetKopfgeradeXML
-        Dim fistNode As System.Xml.XmlNode
+        Dim firstNode As System.Xml.XmlNode
         Dim lastNode As System.Xml.XmlNode
         Dim winkel0 As Double
         Dim winkel1 As Double
         Dim winkel As Double
         If nodelist.Count > 0 Then
-            fistNode = nodelist.Item(0)
+            firstNode = nodelist.Item(0)
             lastNode = nodelist.Item(nodelist.Count - 1)
-            winkel0 = CalcAngle(XML.GetAttrValuedbl(fistNode, "x"), XML.GetAttrValuedbl(fistNode, "y"))
+            winkel0 = CalcAngle(XML.GetAttrValuedbl(firstNode, "x"), XML.GetAttrValuedbl(firstNode, "y"))
             winkel1 = CalcAngle(XML.GetAttrValuedbl(lastNode, "x"), XML.GetAttrValuedbl(lastNode, "y"))
             ' Both end angles are strictly on the same side, so the sign of gear.z decides which
             ' end must have the larger magnitude.
