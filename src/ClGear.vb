@@ -1172,25 +1172,24 @@ Friend Class ClGear
 
 
         Dim KKE1SecondNodes As Object = Nothing
-        Dim KK1secondnodes As XmlNodeList = Nothing
-        Dim KK2secondnodes As XmlNodeList = Nothing
-        Dim KR1secondnodes As XmlNodeList = Nothing
-        Dim KR2SecondNodes As Object = Nothing
+        Dim RootReliefNodes As XmlNodeList = Nothing
+        Dim HauptschneideNodes As XmlNodeList = Nothing
+        Dim TipReliefNodes As XmlNodeList = Nothing
+        Dim ProtuberanzgeradeNodes As Object = Nothing
         Dim ZPKA1secondnodes As Object = Nothing
         Dim ZSKA1secondnodes As Object = Nothing
-        Dim Kopfradius1nodes As XmlNodeList = Nothing
-        Dim Kopfradius2nodes As Object = Nothing
-        Dim KopffasenNodes As XmlNodeList = Nothing
+        Dim KopfrundungNodes As XmlNodeList = Nothing
+        Dim KopffaseNodes As Object = Nothing
+        Dim KopfkantenbruchNodes As XmlNodeList = Nothing
         Dim KopfabrundungNodes As Object = Nothing
-        Dim KopfKantenErzeugerNodes As Object = Nothing
+        Dim KopfgeradeNodes As Object = Nothing
         Dim ZusatzpunkteKopffase As XmlNodeList = Nothing
         Dim ZusatzpunkteKopfradius As XmlNodeList = Nothing
         Dim tmpnode As Object
-        Dim midoint As ClGearPoint
+        Dim newPoint As ClGearPoint
         Dim mirroredPoint As ClGearPoint
-        Dim midointPos(1) As Double
+        Dim pointPos(1) As Double
         Dim StartPoint(1) As Double
-        Dim mirrorPoint(1) As Double
         Dim feetArray() As ClGearPoint = Nothing
         Dim flankArray() As ClGearPoint = Nothing
         Dim kkeArray() As ClGearPoint = Nothing
@@ -1211,7 +1210,7 @@ Friend Class ClGear
 
                     For childIndex As Integer = 0 To GearNodes(a).ChildNodes.Count - 1
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfgerade" Then
-                            KopfKantenErzeugerNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            KopfgeradeNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfabrundung" Then
                             KopfabrundungNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
@@ -1220,36 +1219,36 @@ Friend Class ClGear
                             ZusatzpunkteKopfradius = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Protuberanzgerade" Then
-                            KR2SecondNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            ProtuberanzgeradeNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "RootRelief" Then
-                            KK1secondnodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            RootReliefNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Hauptschneide" Then
-                            KK2secondnodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            HauptschneideNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                             ' Only a Hauptschneide list marks free teeth. Without it no profile is
                             ' built and SetData returns False.
                             hasFreeTeeth = True
                             XML_Data = objCalcXML
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "TipRelief" Then
-                            KR1secondnodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            TipReliefNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfkantenerzeuger" Then
                             KKE1SecondNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfkantenbruch" Then
-                            KopffasenNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            KopfkantenbruchNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopfrundung" Then
-                            Kopfradius1nodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            KopfrundungNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
 
                         If GearNodes(a).ChildNodes(childIndex).Name = "PunktAmKopfkreis" Then
                             ZPKA1secondnodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Kopffase" Then
-                            Kopfradius2nodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            KopffaseNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "ZusatzPunkteKopffase" Then
                             ZusatzpunkteKopffase = GearNodes(a).ChildNodes(childIndex).ChildNodes
@@ -1284,15 +1283,15 @@ Friend Class ClGear
                 'ZPKA anhand der ZusatzpunkteKopfgerade ermitteln falls diese überhaupt vorhanden sind. Und die Gerade größer als null
                 If Not ZusatzpunkteKopfradius Is Nothing Then
                     If ZusatzpunkteKopfradius.Count <> 0 Then
-                        midoint = New ClGearPoint
-                        StartPoint(0) = XML.GetAttrValuedbl(KK2secondnodes(0), "x")
-                        StartPoint(1) = XML.GetAttrValuedbl(KK2secondnodes(0), "y")
-                        midoint.PointK = StartPoint
+                        newPoint = New ClGearPoint
+                        StartPoint(0) = XML.GetAttrValuedbl(HauptschneideNodes(0), "x")
+                        StartPoint(1) = XML.GetAttrValuedbl(HauptschneideNodes(0), "y")
+                        newPoint.PointK = StartPoint
 
                         ' hasZPKA is True when the first Hauptschneide point lies 0.001 or more
                         ' from the evolvent end; the flank then keeps its first point. The test
                         ' runs only when ZusatzPunkteKopfabrundung has entries.
-                        If (EndeKonstruierteEvolvente.Distance(midoint) < 10 ^ -3) = True Then
+                        If (EndeKonstruierteEvolvente.Distance(newPoint) < 10 ^ -3) = True Then
                             hasZPKA = False
                         Else
                             hasZPKA = True
@@ -1305,18 +1304,18 @@ Friend Class ClGear
                 'keine berichnungsgrundlage, sondern punkte+ anlage in input datei
                 'andere werkzeuge
                 'kopfgerade
-                If Not KopfKantenErzeugerNodes Is Nothing Then
+                If Not KopfgeradeNodes Is Nothing Then
                     ' Foot sections are joined in this order: Kopfgerade, its Zusatzpunkte,
                     ' Kopfabrundung, Kopffase, its Zusatzpunkte, Protuberanzgerade.
-                    For Each tmpnode In KopfKantenErzeugerNodes
-                        midoint = New ClGearPoint
+                    For Each tmpnode In KopfgeradeNodes
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        ' Clone gives each point its own coordinate array, since midointPos is
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        ' Clone gives each point its own coordinate array, since pointPos is
                         ' reused for every point.
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
@@ -1333,12 +1332,12 @@ Friend Class ClGear
                     End If
 
                     For Each tmpnode In ZSKA1secondnodes
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
@@ -1350,29 +1349,29 @@ Friend Class ClGear
                     End If
 
                     For Each tmpnode In KopfabrundungNodes
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
 
                 'Kopffase
-                If Not Kopfradius2nodes Is Nothing Then
-                    If Kopfradius2nodes.Count > 0 And UBound(feetArray) > 0 Then
+                If Not KopffaseNodes Is Nothing Then
+                    If KopffaseNodes.Count > 0 And UBound(feetArray) > 0 Then
                         a -= 1
                     End If
 
-                    For Each tmpnode In Kopfradius2nodes
-                        midoint = New ClGearPoint
+                    For Each tmpnode In KopffaseNodes
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
@@ -1384,40 +1383,36 @@ Friend Class ClGear
                     End If
 
                     For Each tmpnode In ZusatzpunkteKopffase
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
 
                 'neue kopfkante Protuberanzgerade
-                If Not KR2SecondNodes Is Nothing Then
-                    If KR2SecondNodes.Count > 0 And UBound(feetArray) > 0 Then
+                If Not ProtuberanzgeradeNodes Is Nothing Then
+                    If ProtuberanzgeradeNodes.Count > 0 And UBound(feetArray) > 0 Then
                         a -= 1
                     End If
 
-                    For Each tmpnode In KR2SecondNodes
-                        midoint = New ClGearPoint
+                    For Each tmpnode In ProtuberanzgeradeNodes
+                        newPoint = New ClGearPoint
                         ReDim Preserve feetArray(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        feetArray(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        feetArray(a) = newPoint
                         a += 1
                     Next
                 End If
-
-                'spieglung punkte und Punte holen
-                mirrorPoint(0) = midointPos(0) * -1
-                mirrorPoint(1) = midointPos(1)
             End If
 
             'Flanke: RootRelief und Hauptschneide
-            If Not KK2secondnodes Is Nothing Then
+            If Not HauptschneideNodes Is Nothing Then
                 ' Unless hasZPKA is set, a starts at -1. That skips the first RootRelief point, or
                 ' the first Hauptschneide point when there is no RootRelief. For tools other than
                 ' 2, this method never sets hasZPKA.
@@ -1426,46 +1421,46 @@ Friend Class ClGear
                 Else
                     a = -1
                 End If
-                If Not KK1secondnodes Is Nothing Then
-                    For Each tmpnode In KK1secondnodes
+                If Not RootReliefNodes Is Nothing Then
+                    For Each tmpnode In RootReliefNodes
                         If a > -1 Then
-                            midoint = New ClGearPoint
+                            newPoint = New ClGearPoint
                             ReDim Preserve flankArray(a)
-                            midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                            midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                            midoint.PointK = midointPos.Clone
-                            flankArray(a) = midoint
+                            pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                            pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                            newPoint.PointK = pointPos.Clone
+                            flankArray(a) = newPoint
                         End If
                         a += 1
                     Next
                 End If
                 ' Hauptschneide continues the same list after RootRelief, at the current index a.
-                For Each tmpnode In KK2secondnodes
+                For Each tmpnode In HauptschneideNodes
                     If a > -1 Then
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint = New ClGearPoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint = New ClGearPoint
                         ReDim Preserve flankArray(a)
-                        midoint.PointK = midointPos.Clone
-                        flankArray(a) = midoint
+                        newPoint.PointK = pointPos.Clone
+                        flankArray(a) = newPoint
                     End If
                     a += 1
                 Next
             End If
 
             'TipRelief
-            If Not KR1secondnodes Is Nothing Then
+            If Not TipReliefNodes Is Nothing Then
                 ' TipRelief overwrites the last flank point, which it shares.
-                If KR1secondnodes.Count > 0 Then
+                If TipReliefNodes.Count > 0 Then
                     a -= 1
                 End If
-                For Each tmpnode In KR1secondnodes
-                    midoint = New ClGearPoint
+                For Each tmpnode In TipReliefNodes
+                    newPoint = New ClGearPoint
                     ReDim Preserve flankArray(a)
-                    midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                    midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                    midoint.PointK = midointPos.Clone
-                    flankArray(a) = midoint
+                    pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                    pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                    newPoint.PointK = pointPos.Clone
+                    flankArray(a) = newPoint
                     a += 1
                 Next
             End If
@@ -1475,12 +1470,12 @@ Friend Class ClGear
                 ' a restarts at 0 because the remaining lists are separate arrays.
                 a = 0
                 For Each tmpnode In KKE1SecondNodes
-                    midoint = New ClGearPoint
+                    newPoint = New ClGearPoint
                     ReDim Preserve kkeArray(a)
-                    midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                    midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                    midoint.PointK = midointPos.Clone
-                    kkeArray(a) = midoint
+                    pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                    pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                    newPoint.PointK = pointPos.Clone
+                    kkeArray(a) = newPoint
                     a += 1
                 Next
                 ' hasKopfkantenerzeuger is set only when at least one point was read.
@@ -1488,56 +1483,56 @@ Friend Class ClGear
             End If
 
             'Kopfkantenbruch, Punkte werden gespiegelt
-            If Not KopffasenNodes Is Nothing Then
+            If Not KopfkantenbruchNodes Is Nothing Then
                 ' Each chamfer point is kept together with its mirror across the y axis (x
                 ' negated). CreateKK later uses only the first two of each.
                 a = 0
-                For Each tmpnode In KopffasenNodes
-                    midoint = New ClGearPoint
+                For Each tmpnode In KopfkantenbruchNodes
+                    newPoint = New ClGearPoint
                     mirroredPoint = New ClGearPoint
                     ReDim Preserve kk1Points(a)
                     ReDim Preserve kk2Points(a)
-                    midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                    midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                    midoint.PointK = midointPos.Clone
-                    midointPos(0) = midointPos(0) * -1
-                    mirroredPoint.PointK = midointPos.Clone
-                    kk1Points(a) = midoint
+                    pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                    pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                    newPoint.PointK = pointPos.Clone
+                    pointPos(0) = pointPos(0) * -1
+                    mirroredPoint.PointK = pointPos.Clone
+                    kk1Points(a) = newPoint
                     kk2Points(a) = mirroredPoint
                     a += 1
                 Next
             End If
 
             'Kopfrundung: Mittelpunkt und Punkte
-            If Not Kopfradius1nodes Is Nothing Then
+            If Not KopfrundungNodes Is Nothing Then
                 ' Only the first CenterPoint is used; its mirror is the centre for the other side.
-                For Each tmpnode In Kopfradius1nodes
+                For Each tmpnode In KopfrundungNodes
                     If tmpnode.Name = "CenterPoint" Then
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         mirroredPoint = New ClGearPoint
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        midointPos(0) = midointPos(0) * -1
-                        mirroredPoint.PointK = midointPos.Clone
-                        krCenter1 = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        pointPos(0) = pointPos(0) * -1
+                        mirroredPoint.PointK = pointPos.Clone
+                        krCenter1 = newPoint
                         krCenter2 = mirroredPoint
                         Exit For
                     End If
                 Next
                 a = 0
-                For Each tmpnode In Kopfradius1nodes
+                For Each tmpnode In KopfrundungNodes
                     If tmpnode.Name = "point" Then
-                        midoint = New ClGearPoint
+                        newPoint = New ClGearPoint
                         mirroredPoint = New ClGearPoint
                         ReDim Preserve kr1Points(a)
                         ReDim Preserve kr2Points(a)
-                        midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                        midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
-                        midoint.PointK = midointPos.Clone
-                        midointPos(0) = midointPos(0) * -1
-                        mirroredPoint.PointK = midointPos.Clone
-                        kr1Points(a) = midoint
+                        pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                        pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                        newPoint.PointK = pointPos.Clone
+                        pointPos(0) = pointPos(0) * -1
+                        mirroredPoint.PointK = pointPos.Clone
+                        kr1Points(a) = newPoint
                         kr2Points(a) = mirroredPoint
                         a += 1
                     End If
@@ -1547,8 +1542,8 @@ Friend Class ClGear
             'neue kopfkante erzeuger Punkt am Kopf
             If Not ZPKA1secondnodes Is Nothing Then
                 For Each tmpnode In ZPKA1secondnodes
-                    midointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
-                    midointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
+                    pointPos(0) = XML.GetAttrValuedbl(tmpnode, "x")
+                    pointPos(1) = XML.GetAttrValuedbl(tmpnode, "y")
                 Next
             End If
         End If
@@ -1603,9 +1598,6 @@ Friend Class ClGear
             End If
             If found = False Then
 
-                Dim midpax, midpay As Double
-                midpax = KKEpoints(a).x
-                midpay = KKEpoints(a).y
                 pt = New ClGearPoint
                 ReDim Preserve ptArray(aa)
 
@@ -1690,38 +1682,38 @@ Friend Class ClGear
     ''' </summary>
     Private Sub CreateFeetSpline(ByRef feetpoints1() As ClGearPoint)
         Dim a As Short 'mySplineIndex
-        Dim b As Short 'max a
+        Dim lastIndex As Short 'max a
         Dim pcount As Short
-        Dim havoc As Boolean : Dim lastX : Dim lastY As Double
+        Dim skipPoint As Boolean : Dim lastX : Dim lastY As Double
         Dim tmpPoint As ClGearPoint
-        Dim havocPoint(1) As Double
+        Dim mirroredPos(1) As Double
 
-        b = UBound(feetpoints1)
+        lastIndex = UBound(feetpoints1)
         pcount = 0
-        havoc = False
-        For a = 0 To b
+        skipPoint = False
+        For a = 0 To lastIndex
             If pcount > 0 Then
                 ' A point within Accuracy of the last kept point is skipped, but the last input
-                ' point is always kept even when close. havoc is reset after each skip, so only
+                ' point is always kept even when close. skipPoint is reset after each skip, so only
                 ' that one point is lost.
                 If Sqrt((feetpoints1(a).x - lastX) ^ 2 + (feetpoints1(a).y - lastY) ^ 2) < Accuracy Then
-                    havoc = True
+                    skipPoint = True
                 End If
-                If a = b Then
-                    havoc = False
+                If a = lastIndex Then
+                    skipPoint = False
                 End If
             End If
-            If havoc = False Then
+            If skipPoint = False Then
                 lastX = feetpoints1(a).x
                 lastY = feetpoints1(a).y
-                havoc = False
+                skipPoint = False
 
 
                 ReDim Preserve feetpoints(pcount)
                 feetpoints(pcount) = feetpoints1(a)
                 pcount += 1
             Else
-                havoc = False
+                skipPoint = False
             End If
 
 
@@ -1736,10 +1728,10 @@ Friend Class ClGear
         ' Starting at 1 leaves out the mirror of feetpoints(0), which already ends the first half.
         For a = 1 To pcount - 1
             'spiegeln laufen
-            havocPoint(0) = -1 * feetpoints(a).x
-            havocPoint(1) = feetpoints(a).y
+            mirroredPos(0) = -1 * feetpoints(a).x
+            mirroredPos(1) = feetpoints(a).y
             tmpPoint = New ClGearPoint
-            tmpPoint.PointK = havocPoint.Clone
+            tmpPoint.PointK = mirroredPos.Clone
             FUarray = tmpPoint
         Next
     End Sub
@@ -1762,26 +1754,26 @@ Friend Class ClGear
         'Flanke hervorziehen
         'Zwischenpunkte entferenen
         'immer nur letzten index aufrufen
-        Dim havoc As Boolean
-        Dim havocx, havocy As Double
+        Dim skipPoint As Boolean
+        Dim lastX, lastY As Double
         a = UBound(flankpoints1)
         aa = 0
         ' As in CreateKopfkantenerzeuger, a counts down, so the flank is read from the last input
         ' point to the first.
         For Each ptp In flankpoints1
-            havoc = False
+            skipPoint = False
             ' The last point visited (input index 0) is dropped when it coincides with the foot
             ' end FUarray(0), or for tool 2 with the evolvent end, because that end is appended
             ' below.
             If a = 0 Then
                 If Not tool_index = 2 Then
                     If Sqrt((FUarray(0).x - flankpoints1(a).x) ^ 2 + (FUarray(0).y - flankpoints1(a).y) ^ 2) < Accuracy Then
-                        havoc = True
+                        skipPoint = True
                     End If
                 Else
                     'spiegelung evolvente
                     If Math.Sqrt((EndeKonstruierteEvolvente.x - flankpoints1(a).x) ^ 2 + (EndeKonstruierteEvolvente.y - flankpoints1(a).y) ^ 2) < Accuracy Then
-                        havoc = True
+                        skipPoint = True
                     End If
 
                 End If
@@ -1789,18 +1781,18 @@ Friend Class ClGear
 
             Else
                 ' Other points are dropped when they lie within Accuracy of the last kept one.
-                If Sqrt((flankpoints1(a).x - havocx) ^ 2 + (flankpoints1(a).y - havocy) ^ 2) < Accuracy Then
-                    havoc = True
+                If Sqrt((flankpoints1(a).x - lastX) ^ 2 + (flankpoints1(a).y - lastY) ^ 2) < Accuracy Then
+                    skipPoint = True
                 End If
             End If
             ' The first point visited, the last input point, is always kept.
             If a = UBound(flankpoints1) Then
-                havoc = False
+                skipPoint = False
             End If
-            If havoc = False Then
+            If skipPoint = False Then
 
-                havocx = flankpoints1(a).x
-                havocy = flankpoints1(a).y
+                lastX = flankpoints1(a).x
+                lastY = flankpoints1(a).y
                 pt = New ClGearPoint
                 ReDim Preserve ptArray(aa)
 
