@@ -88,9 +88,9 @@ Partial Module INV
         Dim nausengrundkreis_oben As Double
         Dim strecke1 As Double
 
-        ' Any runtime error jumps to L0. There the message is shown, and control then falls
-        ' through into the L1 release block.
-        On Error GoTo L0
+        ' Any runtime error jumps to Fehler. There the message is shown, and control then falls
+        ' through into the raus release block.
+        On Error GoTo Fehler
 
 
         '   Abzüge wenn absolute Verzahnung vorliegt
@@ -531,16 +531,16 @@ Partial Module INV
 
         'Reset Project
         ResetProjectObjectsAsConstructionGeometry()
-        GoTo L1
-' Reached only by error. After the message and the restored setting, execution continues at L1,
+        GoTo raus
+' Reached only by error. After the message and the restored setting, execution continues at raus,
 ' so the COM references are released on both paths.
-L0:
+Fehler:
         If Err.Number <> 0 Then
             MsgBox(Err.Description, , msgboxHeadline)
             ResetProjectObjectsAsConstructionGeometry()
             Err.Clear()
         End If
-L1:
+raus:
 
         ' ReleaseComObject drops only this add-in's runtime wrapper. The document and its features
         ' stay in Inventor.
