@@ -661,7 +661,7 @@ Partial Module INV
                     End If
 
                 End If
-                Dim EinControl As Object = 47361
+                Dim computeType As Object = Inventor.PatternComputeTypeEnum.kIdenticalCompute
 
                 ' In a new part the pattern turns about the Z axis. Otherwise origin keeps what
                 ' the face branch or SchraegaufTeil left in it.
@@ -674,11 +674,11 @@ Partial Module INV
                 If (Math.Abs(gear.z) = zaehnezahl Or useToothCount = False) Then
                     ' A full circle with |z| copies places one gap per tooth pitch. This branch
                     ' also handles a toothCount large enough to be clamped to |z|.
-                    cFeats = compDef.Features.CircularPatternFeatures.Add(Features, origin, True, Math.Abs(gear.z), 2 * Pi(), True, EinControl)
+                    cFeats = compDef.Features.CircularPatternFeatures.Add(Features, origin, True, Math.Abs(gear.z), 2 * Pi(), True, computeType)
                 Else
                     ' The angle covers zaehnezahl - 1 tooth pitches. For example, z = 20 and
                     ' toothCount = 4 give 5 copies over 2π / 20 × 4 = 72°, one 18° pitch per step.
-                    cFeats = compDef.Features.CircularPatternFeatures.Add(Features, origin, True, Math.Abs(zaehnezahl), 2 * Pi() / Math.Abs(gear.z) * (zaehnezahl - 1), True, EinControl)
+                    cFeats = compDef.Features.CircularPatternFeatures.Add(Features, origin, True, Math.Abs(zaehnezahl), 2 * Pi() / Math.Abs(gear.z) * (zaehnezahl - 1), True, computeType)
                 End If
 
                 fDim = cFeats.FeatureDimensions
