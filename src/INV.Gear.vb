@@ -279,9 +279,9 @@ Partial Module INV
                 ' added in thousandths of d_a's unit. For example, d_a = 50 and A_da_userDefined =
                 ' -100 give 49.9, which is a radius of 2.495 cm.
                 distance = Math.Abs(gear.d_a + gear.A_da_userDefined / 1000)
-                ' lochtiefe 2 marks a blank with two circles (a ring profile) and 1 marks a solid
+                ' kreisanzahl 2 marks a blank with two circles (a ring profile) and 1 marks a solid
                 ' disc. The value selects which end-face edges are collected below.
-                Dim lochtiefe As Integer = 1
+                Dim kreisanzahl As Integer = 1
 
                 Kreis = sketch.SketchCircles.AddByCenterRadius(tg.CreatePoint2d(0, 0), distance / 20)
                 ' This point only places the dimension text; it does not change the circle.
@@ -300,7 +300,7 @@ Partial Module INV
                 ' An internal gear always gets the outer rim circle.
                 If gear.z < 0 Then
                     Kreis1 = sketch.SketchCircles.AddByCenterRadius(tg.CreatePoint2d(0, 0), Math.Abs(gear.Innendurchmesser) / 20)
-                    lochtiefe = 2
+                    kreisanzahl = 2
                     point2d = tg.CreatePoint2d(gear.Innendurchmesser / 20, gear.Innendurchmesser / 20)
                     KreisDM = sketch.DimensionConstraints.AddDiameter(Kreis1, point2d)
                     Parameter = KreisDM.Parameter
@@ -316,7 +316,7 @@ Partial Module INV
                 ' neither circle is added and the blank is a plain disc.
                 If Not gear.Innendurchmesser = 0 And gear.z > 0 Then
                     Kreis1 = sketch.SketchCircles.AddByCenterRadius(tg.CreatePoint2d(0, 0), Math.Abs(gear.Innendurchmesser) / 20)
-                    lochtiefe = 2
+                    kreisanzahl = 2
                     point2d = tg.CreatePoint2d(gear.Innendurchmesser / 20, gear.Innendurchmesser / 20)
                     KreisDM = sketch.DimensionConstraints.AddDiameter(Kreis1, point2d)
                     Parameter = KreisDM.Parameter
@@ -342,7 +342,7 @@ Partial Module INV
                 text = text.Replace(" ", "")
                 Parameter.Name = text & "_eA_lw"
                 Dim Face1 As Object
-                If lochtiefe = 1 Then
+                If kreisanzahl = 1 Then
                     For Each Face1 In ausz.Faces
                         ' Only the flat end faces of a solid disc have a single edge; its cylinder
                         ' has two.
@@ -351,7 +351,7 @@ Partial Module INV
                         End If
                     Next
                 End If
-                If lochtiefe = 2 Then
+                If kreisanzahl = 2 Then
                     For Each Face1 In ausz.Faces
                         ' The cylindrical faces of a ring also have two edges, so only planar
                         ' faces (the two ends) are taken.
@@ -382,9 +382,9 @@ Partial Module INV
             Dim normal As Inventor.UnitVector
 
             Dim Y, Z As Double
-            Dim isDImX As Double = 1
+            Dim isDimX As Double = 1
             Dim isDimY As Double = 1
-            ' isDImX and isDimY flip the sketch axes to match the face's parameter direction. They
+            ' isDimX and isDimY flip the sketch axes to match the face's parameter direction. They
             ' are used only for the surface circle centres.
             If Not Face Is Nothing Then
 
@@ -392,7 +392,7 @@ Partial Module INV
                     ' Only faces whose normal lies exactly along a model axis are handled. For any
                     ' other face Z and Y stay 0 and no axis is created here.
                     If Math.Abs(Face.Geometry.Normal.x) = 1 Then
-                        If Not Face.IsParamReversed Then isDImX = -1
+                        If Not Face.IsParamReversed Then isDimX = -1
                     End If
 
                     If Math.Abs(Face.Geometry.Normal.y) = 1 Then
@@ -400,7 +400,7 @@ Partial Module INV
                     End If
 
                     If Math.Abs(Face.Geometry.Normal.z) = 1 Then
-                        If Face.IsParamReversed Then isDImX = -1
+                        If Face.IsParamReversed Then isDimX = -1
                     End If
                 End If
                 Z = 0 'WZ_Z
@@ -639,14 +639,14 @@ Partial Module INV
                     ' part centred on the origin. With a selected face, SchraegaufTeil receives
                     ' the face-based axis data instead.
                     If neueDatei = True Then
-                        Dim nzaehne, Coilanzahl, coilhoehe As Double
+                        Dim steigung, Coilanzahl, coilhoehe As Double
                         Dim direct As Short
                         ' p_x / 10 × |z| is the lead of one full helix turn in cm, and the coil
                         ' turns b / 10 divided by that lead. For example, p_x = 100 mm, z = 20 and
                         ' b = 20 mm give a lead of 200 cm and 0.01 revolutions over a height of 2
                         ' cm.
-                        nzaehne = gear.p_x / 10 * Math.Abs(gear.z)
-                        Coilanzahl = gear.b / 10 / nzaehne
+                        steigung = gear.p_x / 10 * Math.Abs(gear.z)
+                        Coilanzahl = gear.b / 10 / steigung
                         coilhoehe = gear.b / 10
                         direct = CShort(gear.schraegungsrichtung)
                         profile2Drehteil = sketch2Drehteil.Profiles.AddForSolid(True)
@@ -718,7 +718,7 @@ Partial Module INV
                 If TypeOf Face Is Inventor.Face Then
                     ' On a face the circles are centred on the face's axis point in sketch
                     ' coordinates. A selected work plane uses the sketch origin.
-                    centerPoint = tg.CreatePoint2d(Z * isDImX, Y * isDimY)
+                    centerPoint = tg.CreatePoint2d(Z * isDimX, Y * isDimY)
                 Else
                     centerPoint = tg.CreatePoint2d(0, 0)
                 End If
