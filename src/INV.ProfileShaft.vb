@@ -38,8 +38,8 @@ Partial Module INV
         Dim oSketchArc As Inventor.SketchArc = Nothing
         Dim oWaxis As Inventor.WorkAxis = Nothing
         Dim oSketch As Inventor.PlanarSketch = Nothing
-        Dim activeDocument As Object = Nothing
-        Dim activeView As Object = Nothing
+        Dim oView As Object = Nothing
+        Dim oCamera As Object = Nothing
         Dim s2 As String
         Dim X As Double
         Dim Y As Double
@@ -372,12 +372,11 @@ Partial Module INV
         ' This runs once all features exist and passes the patterned slot extrusion.
         Call SavedatatoCAD(InvApp, oPartDoc, oExtrude3, profil.XML_Data)
 
-        ' activeDocument holds the view and activeView its camera. The orientation takes effect
-        ' only after Apply, and Fit then frames the part.
-        activeDocument = InvApp.ActiveView
-        activeView = activeDocument.Camera
-        activeView.ViewOrientationType = Inventor.ViewOrientationTypeEnum.kIsoTopLeftViewOrientation
-        activeView.Apply()
+        ' The orientation takes effect only after Apply, and Fit then frames the part.
+        oView = InvApp.ActiveView
+        oCamera = oView.Camera
+        oCamera.ViewOrientationType = Inventor.ViewOrientationTypeEnum.kIsoTopLeftViewOrientation
+        oCamera.Apply()
         InvApp.ActiveView.Fit(True)
         InvApp.ActiveView.Update()
         ' Projekt-Geometrie reaktivieren.
@@ -425,8 +424,8 @@ Fehler:
         If oSketchArc IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oSketchArc) : oSketchArc = Nothing
         If oWaxis IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oWaxis) : oWaxis = Nothing
         If oSketch IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oSketch) : oSketch = Nothing
-        If activeDocument IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(activeDocument) : activeDocument = Nothing
-        If activeView IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(activeView) : activeView = Nothing
+        If oView IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oView) : oView = Nothing
+        If oCamera IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oCamera) : oCamera = Nothing
         If oSketchP IsNot Nothing Then
             For i As Integer = 0 To oSketchP.Length - 1
                 If oSketchP(i) IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oSketchP(i)) : oSketchP(i) = Nothing
