@@ -64,7 +64,7 @@ Partial Module INV
         Dim oCamera As Object = Nothing
 
 
-        Dim Mittelpunkt_abstand, nutbreite, Pcd, Zahnkopfdurchmesser, beta As Double
+        Dim Mittelpunkt_abstand, radius_d2, radius_d1, Zahnkopfdurchmesser, beta As Double
         Dim ptk_3_2d(1) As Double
         Dim ptk_4_2d(1) As Double
         Dim ptk_3_2d_neu(1) As Double
@@ -81,7 +81,7 @@ Partial Module INV
         Dim dr_strecke As Double
         Dim zahnnutwinkel As Double
         Dim halbtellerwinkel_unten_oben As Double
-        Dim y_friemeln, differenz_y, differenz_x, radius_x, grundkreis_punkt As Double
+        Dim y_friemeln, differenz_y, differenz_x, sinusWert, grundkreis_punkt As Double
         Dim x As Double
         Dim y As Double
         Dim nausengrundkreis_unten As Double
@@ -138,8 +138,8 @@ Partial Module INV
         Else
             Mittelpunkt_abstand = profil.d5 / 2
         End If
-        nutbreite = profil.d2 / 2
-        Pcd = profil.d1 / 2
+        radius_d2 = profil.d2 / 2
+        radius_d1 = profil.d1 / 2
         ' 2*(360 - this) reduces to 180/z degrees, half the tooth pitch, and 4*(360 - this) to
         ' 360/z, the full pitch. For z = 10: 351, then 18° and 36°. The sketch uses these to place
         ' the centre line and the wedge edge.
@@ -157,30 +157,30 @@ Partial Module INV
         End If
 
         ' Law of sines in the triangle made of the origin, the centre point at Mittelpunkt_abstand
-        ' and the flank's hit on the Pcd circle. Math.Asin returns NaN if the ratio leaves [-1,
+        ' and the flank's hit on the radius_d1 circle. Math.Asin returns NaN if the ratio leaves [-1,
         ' 1].
-        radius_x = Mittelpunkt_abstand / Pcd * System.Math.Sin(((180 - Winkel_oben_unten / 2) + halbtellerwinkel_unten) * Allgemeines.Pi() / 180)
-        halbtellerwinkel_oben = System.Math.Asin(radius_x) * 180 / Allgemeines.Pi()
+        sinusWert = Mittelpunkt_abstand / radius_d1 * System.Math.Sin(((180 - Winkel_oben_unten / 2) + halbtellerwinkel_unten) * Allgemeines.Pi() / 180)
+        halbtellerwinkel_oben = System.Math.Asin(sinusWert) * 180 / Allgemeines.Pi()
         beta_Radius_Nummer = (Winkel_oben_unten / 2) - halbtellerwinkel_oben - halbtellerwinkel_unten
 
 
-        ' Law of cosines gives the flank length from the centre point out to the Pcd circle. The
+        ' Law of cosines gives the flank length from the centre point out to the radius_d1 circle. The
         ' /10 below converts mm to the cm units the Inventor API uses.
-        unten = System.Math.Sqrt((Mittelpunkt_abstand ^ 2) + (Pcd ^ 2) - (2 * Mittelpunkt_abstand * Pcd * System.Math.Cos(beta_Radius_Nummer * Allgemeines.Pi() / 180)))
+        unten = System.Math.Sqrt((Mittelpunkt_abstand ^ 2) + (radius_d1 ^ 2) - (2 * Mittelpunkt_abstand * radius_d1 * System.Math.Cos(beta_Radius_Nummer * Allgemeines.Pi() / 180)))
 
         ' Allgemeines.Pi()/(360/W) equals W/2 in radians, e.g. π/6 (30°) for W = 60. The flank
-        ' therefore leans at half the profile angle. The first point lies on the Pcd circle and
-        ' the second, below, on the nutbreite circle, on opposite sides of the centre point.
+        ' therefore leans at half the profile angle. The first point lies on the radius_d1 circle and
+        ' the second, below, on the radius_d2 circle, on opposite sides of the centre point.
         Punkt_x = dSinus_pi + (unten * System.Math.Sin(Allgemeines.Pi() / (360 / Winkel_oben_unten))) / 10
         Punkt_y = dCosinus_pi + (unten * System.Math.Cos(Allgemeines.Pi() / (360 / Winkel_oben_unten))) / 10
 
 
         halbtellerwinkel_oben = (Winkel_oben_unten / 2) - halbtellerwinkel_unten
-        radius_x = Mittelpunkt_abstand / nutbreite * System.Math.Sin(halbtellerwinkel_oben * Allgemeines.Pi() / 180)
-        halbtellerwinkel_oben_unten = 180 - System.Math.Asin(radius_x) * 180 / Allgemeines.Pi()
+        sinusWert = Mittelpunkt_abstand / radius_d2 * System.Math.Sin(halbtellerwinkel_oben * Allgemeines.Pi() / 180)
+        halbtellerwinkel_oben_unten = 180 - System.Math.Asin(sinusWert) * 180 / Allgemeines.Pi()
         beta_Radius_Nummer = 180 - halbtellerwinkel_oben_unten - halbtellerwinkel_oben
 
-        unten = System.Math.Sqrt((Mittelpunkt_abstand ^ 2) + (nutbreite ^ 2) - (2 * Mittelpunkt_abstand * nutbreite * System.Math.Cos(beta_Radius_Nummer * Allgemeines.Pi() / 180)))
+        unten = System.Math.Sqrt((Mittelpunkt_abstand ^ 2) + (radius_d2 ^ 2) - (2 * Mittelpunkt_abstand * radius_d2 * System.Math.Cos(beta_Radius_Nummer * Allgemeines.Pi() / 180)))
         nausengrundkreis_unten = dSinus_pi - (unten * System.Math.Sin(Allgemeines.Pi() / (360 / Winkel_oben_unten))) / 10
         nausengrundkreis_oben = dCosinus_pi - (unten * System.Math.Cos(Allgemeines.Pi() / (360 / Winkel_oben_unten))) / 10
 
@@ -305,7 +305,7 @@ Partial Module INV
         Else
             ' Two concentric circles give a ring profile: outer radius d2/20 cm and bore
             ' D1_Nabe/20 cm.
-            oSketchCircles.AddByCenterRadius(oTG.CreatePoint2d(0, 0), nutbreite / 10)
+            oSketchCircles.AddByCenterRadius(oTG.CreatePoint2d(0, 0), radius_d2 / 10)
             oSketchCircles.AddByCenterRadius(oTG.CreatePoint2d(0, 0), profil.D1_Nabe / 20)
             oProfile = oSketch.Profiles.AddForSolid
             oExtrudeDef = oCompDef.Features.ExtrudeFeatures.AddByDistanceExtent(oProfile, profil.ltr / 10, PartFeatureExtentDirectionEnum.kNegativeExtentDirection, PartFeatureOperationEnum.kJoinOperation)
