@@ -79,9 +79,8 @@ Partial Module INV
         Dim Punkt_y As Double
         Dim Punkt_x As Double
         Dim dr_strecke As Double
-        Dim zahnnutwinkel As Double
         Dim halbtellerwinkel_unten_oben As Double
-        Dim y_friemeln, differenz_y, differenz_x, sinusWert, grundkreis_punkt As Double
+        Dim differenz_y, differenz_x, sinusWert, grundkreis_punkt As Double
         Dim x As Double
         Dim y As Double
         Dim nausengrundkreis_unten As Double
@@ -194,8 +193,6 @@ Partial Module INV
         ' the height where the root arc crosses the y axis. This value is the core radius used by
         ' the shaft cylinder, the groove and the closing wedge.
         grundkreis_punkt = dr_strecke - System.Math.Sqrt((nausengrundkreis_unten ^ 2) + (dr_strecke - nausengrundkreis_oben) ^ 2)
-        zahnnutwinkel = profil.d1 / 20 * System.Math.Sin((2 * halbtellerwinkel_unten_oben * Allgemeines.Pi()) / 180)
-        y_friemeln = profil.d1 / 20 * System.Math.Cos(2 * halbtellerwinkel_unten_oben * Allgemeines.Pi() / 180)
         ' Scaled from the root point's x coordinate. It sets the collar height, the plane offset
         ' and the groove circle radius.
         Zahnkopfdurchmesser = 30 * nausengrundkreis_unten
