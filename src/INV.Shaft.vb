@@ -30,7 +30,6 @@ Partial Module INV
         Dim oCamera As Object = Nothing
         Dim attset As Inventor.AttributeSet = Nothing
         Dim att As Inventor.Attribute = Nothing
-        Dim xmlstring As String
         Dim xmldoc As System.Xml.XmlDocument = Nothing
         Dim ElementList As System.Xml.XmlNodeList = Nothing
         Dim daten(3) As Object
@@ -43,7 +42,6 @@ Partial Module INV
         Dim length(0) As Double
         Dim diameter_1(0) As Double
         Dim diameter_2(0) As Double
-        Dim Check As Boolean
         Dim hollowsegmentid(0) As Integer
         Dim hollowlength(0) As Double
         Dim hollowdiameter_1(0) As Double
@@ -81,9 +79,8 @@ Partial Module INV
                     If Not attset Is Nothing Then
                         If Not attset.Item("GWJeA") Is Nothing Then
                             att = attset.Item("GWJeA")
-                            xmlstring = CStr(att.Value)
                             xmldoc = New System.Xml.XmlDocument
-                            xmldoc.LoadXml(xmlstring)
+                            xmldoc.LoadXml(CStr(att.Value))
 
                             ElementList = xmldoc.GetElementsByTagName("Calculation")
                             ' Only the first Calculation element is read; if there is none,
@@ -141,8 +138,7 @@ Partial Module INV
                                         ' hollow segments.
                                         versteck = Nothing
                                     End If
-                                    Check = SwShaftChange(InvApp, oRevolveFeature1, daten, versteck)
-                                    If Check = True Then
+                                    If SwShaftChange(InvApp, oRevolveFeature1, daten, versteck) Then
                                         Call SavedatatoCAD(InvApp, oPartDoc, oRevolveFeature1, shaft.XML_Data)
                                         'und aktuelle Ansicht
                                         oView = InvApp.ActiveView
