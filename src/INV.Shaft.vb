@@ -35,7 +35,7 @@ Partial Module INV
         Dim daten(3) As Object
         Dim choice As Integer
         Dim oRevolveFeature1 As Inventor.RevolveFeature = Nothing
-        Dim versteck(3) As Object
+        Dim hohlDaten(3) As Object
         Dim xmldata As String = ""
         Dim i1 As Integer
         Dim segmentid(0) As Integer
@@ -129,16 +129,16 @@ Partial Module INV
                                             hollowdiameter_1(i1) = XML.GetAttrValuedbl(ElementList.Item(i1), "diameter_1")
                                             hollowdiameter_2(i1) = XML.GetAttrValuedbl(ElementList.Item(i1), "diameter_2")
                                         Next
-                                        versteck(0) = hollowsegmentid
-                                        versteck(1) = hollowlength
-                                        versteck(2) = hollowdiameter_1
-                                        versteck(3) = hollowdiameter_2
+                                        hohlDaten(0) = hollowsegmentid
+                                        hohlDaten(1) = hollowlength
+                                        hohlDaten(2) = hollowdiameter_1
+                                        hohlDaten(3) = hollowdiameter_2
                                     Else
                                         ' Nothing here tells SwShaftChange that the shaft has no
                                         ' hollow segments.
-                                        versteck = Nothing
+                                        hohlDaten = Nothing
                                     End If
-                                    If SwShaftChange(InvApp, oRevolveFeature1, daten, versteck) Then
+                                    If SwShaftChange(InvApp, oRevolveFeature1, daten, hohlDaten) Then
                                         Call SavedatatoCAD(InvApp, oPartDoc, oRevolveFeature1, shaft.XML_Data)
                                         'und aktuelle Ansicht
                                         oView = InvApp.ActiveView
@@ -316,10 +316,10 @@ Cleanup:
     ''' <summary>
     ''' Changes a shaft that Swshaft built to the segments of shaft, through the dimensions that
     ''' MakeSkizzeWelle and MakeSkizzeBohrung named on its sketches. Only the values change, so the
-    ''' segment and hollow segment ids in daten(0) and versteck(0) (stored with the shaft) must be
+    ''' segment and hollow segment ids in daten(0) and hohlDaten(0) (stored with the shaft) must be
     ''' those of shaft, in the same order; otherwise nothing is changed and False is returned.
     ''' </summary>
-    Public Function SwShaftChange(ByRef app As Inventor.Application, ByRef feature As Inventor.RevolveFeature, ByRef daten As Object(), ByRef versteck As Object()) As Boolean
+    Public Function SwShaftChange(ByRef app As Inventor.Application, ByRef feature As Inventor.RevolveFeature, ByRef daten As Object(), ByRef hohlDaten As Object()) As Boolean
         Dim segments As New List(Of ClShaftSegment)
         Dim hollowSegments As New List(Of ClShaftSegment)
         Dim i As Short
@@ -331,7 +331,7 @@ Cleanup:
         For i = 0 To shaft.CountHollowSegments() - 1
             hollowSegments.Add(shaft.GetHollowSegment(i))
         Next
-        If Not SameSegmentIds(daten, segments) Or Not SameSegmentIds(versteck, hollowSegments) Then Return False
+        If Not SameSegmentIds(daten, segments) Or Not SameSegmentIds(hohlDaten, hollowSegments) Then Return False
 
         ' The shaft sketch holds the segment dimensions, every other sketch of the part those of
         ' the bores.
