@@ -214,13 +214,12 @@ raus:
 
 
         Dim oAdoc As Object = Nothing
-        Dim g As AttributeSetsEnumerator = Nothing
-        Dim o As String
+        Dim oAsetsEnum As AttributeSetsEnumerator = Nothing
+        Dim typeAttr As String
         Dim i, u As Short
 
-        Dim druck() As String
+        Dim berechnungen() As String
         Dim durchgaenge As Short
-        Dim typstring As String
 
         On Error GoTo Fehler
         If Not InvApp Is Nothing Then
@@ -242,26 +241,26 @@ raus:
 
 
             durchgaenge = 1
-            ' Starts with druck(1) as an empty slot. The first stored calculation is written into
+            ' Starts with berechnungen(1) as an empty slot. The first stored calculation is written into
             ' index 1, so the array is used 1-based.
-            ReDim Preserve druck(durchgaenge)
+            ReDim Preserve berechnungen(durchgaenge)
 
             If Not oAdoc Is Nothing And oAdoc.DocumentType = Inventor.DocumentTypeEnum.kPartDocumentObject Then
 
                 ' Runs before FindAttributeSets so the search sees the purged attribute sets.
                 oAdoc.AttributeManager.PurgeAttributeSets()
 
-                g = oAdoc.AttributeManager.FindAttributeSets("AttribNameGALBEDOR")
+                oAsetsEnum = oAdoc.AttributeManager.FindAttributeSets("AttribNameGALBEDOR")
 
-                For Each oAset In g
+                For Each oAset In oAsetsEnum
                     If oAset.NameIsUsed("GWJeA") Then
                         If Not oAset.Item("GWJeA") Is Nothing Then
 
-                            ReDim Preserve druck(durchgaenge)
+                            ReDim Preserve berechnungen(durchgaenge)
 
                             oAtt = oAset.Item("GWJeA")
 
-                            druck(durchgaenge) = oAtt.Value
+                            berechnungen(durchgaenge) = oAtt.Value
                             durchgaenge = durchgaenge + 1S
 
                         End If
@@ -273,16 +272,16 @@ raus:
                 If durchgaenge = 1 Then LoaddataCAD = "---"
 
                 i = 0
-                For u = 1 To UBound(druck)
+                For u = 1 To UBound(berechnungen)
                     ' Counts the stored calculations of this type, e.g. calctype "Shaft" looks for
                     ' type="Shaft". When hstype is not 0, typ="<hstype>" must also occur. Matching
                     ' is by substring in the raw XML text.
-                    o = "type=" & Chr(34) & calctype & Chr(34)
-                    If InStr(druck(u), o) > 0 Then
+                    typeAttr = "type=" & Chr(34) & calctype & Chr(34)
+                    If InStr(berechnungen(u), typeAttr) > 0 Then
                         If hstype <> 0 Then
-                            Dim ht As String
-                            ht = "typ=" & Chr(34) & hstype & Chr(34)
-                            If InStr(druck(u), ht) > 0 Then
+                            Dim typAttr As String
+                            typAttr = "typ=" & Chr(34) & hstype & Chr(34)
+                            If InStr(berechnungen(u), typAttr) > 0 Then
                                 i = i + 1S
                             End If
                         Else
@@ -309,13 +308,13 @@ raus:
                     If Not oAset Is Nothing Then
                         If Not oAset.Item("GWJeA") Is Nothing Then
                             oAtt = oAset.Item("GWJeA")
-                            o = "type=" & Chr(34) & calctype & Chr(34)
+                            typeAttr = "type=" & Chr(34) & calctype & Chr(34)
 
-                            If InStr(oAtt.Value, o) > 0 Then 'store ist korrekt
+                            If InStr(oAtt.Value, typeAttr) > 0 Then 'store ist korrekt
                                 If hstype <> 0 Then
-                                    Dim ht As String
-                                    ht = "typ=" & Chr(34) & hstype & Chr(34)
-                                    If InStr(oAtt.Value, ht) > 0 Then
+                                    Dim typAttr As String
+                                    typAttr = "typ=" & Chr(34) & hstype & Chr(34)
+                                    If InStr(oAtt.Value, typAttr) > 0 Then
                                         ' 36 is Yes/No buttons (4) plus the question icon (32).
                                         If MsgBox(lang.GetText("msg_opencalcfrompart"), 36, lang.GetText("msg_loadcalc")) = MsgBoxResult.Yes Then
                                             LoaddataCAD = oAtt.Value
@@ -354,16 +353,16 @@ raus:
 
                     ' Entries that do not match set "---" and the loop continues. The first match
                     ' sets the result and exits, so only one dialog appears.
-                    For u = 1 To UBound(druck)
+                    For u = 1 To UBound(berechnungen)
 
-                        o = "type=" & Chr(34) & calctype & Chr(34)
-                        If InStr(druck(u), o) > 0 Then
+                        typeAttr = "type=" & Chr(34) & calctype & Chr(34)
+                        If InStr(berechnungen(u), typeAttr) > 0 Then
                             If hstype <> 0 Then
-                                Dim ht As String
-                                ht = "typ=" & Chr(34) & hstype & Chr(34)
-                                If InStr(druck(u), ht) > 0 Then
+                                Dim typAttr As String
+                                typAttr = "typ=" & Chr(34) & hstype & Chr(34)
+                                If InStr(berechnungen(u), typAttr) > 0 Then
                                     If MsgBox(lang.GetText("msg_opencalcfrompart"), 36, lang.GetText("msg_loadcalc")) = MsgBoxResult.Yes Then
-                                        LoaddataCAD = druck(u)
+                                        LoaddataCAD = berechnungen(u)
                                     Else
                                         LoaddataCAD = "---"
                                     End If
@@ -373,10 +372,10 @@ raus:
                                 End If
                             Else
                                 If FromDrawing Then
-                                    LoaddataCAD = druck(u)
+                                    LoaddataCAD = berechnungen(u)
                                 Else
                                     If MsgBox(lang.GetText("msg_opencalcfrompart"), 36, lang.GetText("msg_loadcalc")) = MsgBoxResult.Yes Then
-                                        LoaddataCAD = druck(u)
+                                        LoaddataCAD = berechnungen(u)
                                     Else
                                         LoaddataCAD = "---"
                                     End If
@@ -435,17 +434,17 @@ raus:
             Marshal.ReleaseComObject(oAtt)
             oAtt = Nothing
         End If
-        If Not g Is Nothing Then
+        If Not oAsetsEnum Is Nothing Then
 
             ' Releases every enumerated set. i is reused as the counter here.
-            For i = 1 To g.Count
+            For i = 1 To oAsetsEnum.Count
 
-                If Not g(i) Is Nothing Then
-                    Marshal.ReleaseComObject(g(i))
+                If Not oAsetsEnum(i) Is Nothing Then
+                    Marshal.ReleaseComObject(oAsetsEnum(i))
                 End If
 
             Next
-            g = Nothing
+            oAsetsEnum = Nothing
         End If
 
     End Function
