@@ -497,7 +497,7 @@ Partial Module INV
             ' tooth gap.
             Features = InvApp.TransientObjects.CreateObjectCollection
 
-            Dim arraycount As Integer
+            Dim ebenenIndex As Integer
             If gear.z > 0 Or gear.z < 0 Then
                 'The normal sketch 2D
                 If gear.beta = 0 Then
@@ -533,8 +533,8 @@ Partial Module INV
                             ' Count - 1 picks the one offset by +auslauf1 and Count the one beyond
                             ' the far face. Adding any work plane between their creation and this
                             ' point would put the run-out sketches on the wrong planes.
-                            arraycount = Doc.ComponentDefinition.WorkPlanes.Count - 1
-                            sketchAuslauf1 = compDef.Sketches.Add(Doc.ComponentDefinition.WorkPlanes(arraycount), False)
+                            ebenenIndex = Doc.ComponentDefinition.WorkPlanes.Count - 1
+                            sketchAuslauf1 = compDef.Sketches.Add(Doc.ComponentDefinition.WorkPlanes(ebenenIndex), False)
                             Sketch2Drehteilpoints = sketchAuslauf1.SketchPoints
                             Sketch2DrehteilCollection = InvApp.TransientObjects.CreateObjectCollection
 
@@ -592,8 +592,8 @@ Partial Module INV
 
                         End If
                         If auslaufEnde Then
-                            arraycount = Doc.ComponentDefinition.WorkPlanes.Count
-                            sketchAuslauf2 = compDef.Sketches.Add(Doc.ComponentDefinition.WorkPlanes(arraycount), False)
+                            ebenenIndex = Doc.ComponentDefinition.WorkPlanes.Count
+                            sketchAuslauf2 = compDef.Sketches.Add(Doc.ComponentDefinition.WorkPlanes(ebenenIndex), False)
                             Sketch2Drehteilpoints = sketchAuslauf2.SketchPoints
                             Sketch2DrehteilCollection = InvApp.TransientObjects.CreateObjectCollection
                             For Each spline In sketchsplines
