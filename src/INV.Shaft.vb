@@ -30,20 +30,18 @@ Partial Module INV
         Dim oCamera As Object = Nothing
         Dim attset As Inventor.AttributeSet = Nothing
         Dim att As Inventor.Attribute = Nothing
-        Dim xmlstring As String
         Dim xmldoc As System.Xml.XmlDocument = Nothing
         Dim ElementList As System.Xml.XmlNodeList = Nothing
         Dim daten(3) As Object
         Dim choice As Integer
         Dim oRevolveFeature1 As Inventor.RevolveFeature = Nothing
-        Dim versteck(3) As Object
+        Dim hohlDaten(3) As Object
         Dim xmldata As String = ""
         Dim i1 As Integer
         Dim segmentid(0) As Integer
         Dim length(0) As Double
         Dim diameter_1(0) As Double
         Dim diameter_2(0) As Double
-        Dim Check As Boolean
         Dim hollowsegmentid(0) As Integer
         Dim hollowlength(0) As Double
         Dim hollowdiameter_1(0) As Double
@@ -81,9 +79,8 @@ Partial Module INV
                     If Not attset Is Nothing Then
                         If Not attset.Item("GWJeA") Is Nothing Then
                             att = attset.Item("GWJeA")
-                            xmlstring = CStr(att.Value)
                             xmldoc = New System.Xml.XmlDocument
-                            xmldoc.LoadXml(xmlstring)
+                            xmldoc.LoadXml(CStr(att.Value))
 
                             ElementList = xmldoc.GetElementsByTagName("Calculation")
                             ' Only the first Calculation element is read; if there is none,
@@ -132,17 +129,16 @@ Partial Module INV
                                             hollowdiameter_1(i1) = XML.GetAttrValuedbl(ElementList.Item(i1), "diameter_1")
                                             hollowdiameter_2(i1) = XML.GetAttrValuedbl(ElementList.Item(i1), "diameter_2")
                                         Next
-                                        versteck(0) = hollowsegmentid
-                                        versteck(1) = hollowlength
-                                        versteck(2) = hollowdiameter_1
-                                        versteck(3) = hollowdiameter_2
+                                        hohlDaten(0) = hollowsegmentid
+                                        hohlDaten(1) = hollowlength
+                                        hohlDaten(2) = hollowdiameter_1
+                                        hohlDaten(3) = hollowdiameter_2
                                     Else
                                         ' Nothing here tells SwShaftChange that the shaft has no
                                         ' hollow segments.
-                                        versteck = Nothing
+                                        hohlDaten = Nothing
                                     End If
-                                    Check = SwShaftChange(InvApp, oRevolveFeature1, daten, versteck)
-                                    If Check = True Then
+                                    If SwShaftChange(InvApp, oRevolveFeature1, daten, hohlDaten) Then
                                         Call SavedatatoCAD(InvApp, oPartDoc, oRevolveFeature1, shaft.XML_Data)
                                         'und aktuelle Ansicht
                                         oView = InvApp.ActiveView
@@ -320,10 +316,10 @@ Cleanup:
     ''' <summary>
     ''' Changes a shaft that Swshaft built to the segments of shaft, through the dimensions that
     ''' MakeSkizzeWelle and MakeSkizzeBohrung named on its sketches. Only the values change, so the
-    ''' segment and hollow segment ids in daten(0) and versteck(0) (stored with the shaft) must be
+    ''' segment and hollow segment ids in daten(0) and hohlDaten(0) (stored with the shaft) must be
     ''' those of shaft, in the same order; otherwise nothing is changed and False is returned.
     ''' </summary>
-    Public Function SwShaftChange(ByRef app As Inventor.Application, ByRef feature As Inventor.RevolveFeature, ByRef daten As Object(), ByRef versteck As Object()) As Boolean
+    Public Function SwShaftChange(ByRef app As Inventor.Application, ByRef feature As Inventor.RevolveFeature, ByRef daten As Object(), ByRef hohlDaten As Object()) As Boolean
         Dim segments As New List(Of ClShaftSegment)
         Dim hollowSegments As New List(Of ClShaftSegment)
         Dim i As Short
@@ -335,7 +331,7 @@ Cleanup:
         For i = 0 To shaft.CountHollowSegments() - 1
             hollowSegments.Add(shaft.GetHollowSegment(i))
         Next
-        If Not SameSegmentIds(daten, segments) Or Not SameSegmentIds(versteck, hollowSegments) Then Return False
+        If Not SameSegmentIds(daten, segments) Or Not SameSegmentIds(hohlDaten, hollowSegments) Then Return False
 
         ' The shaft sketch holds the segment dimensions, every other sketch of the part those of
         ' the bores.
