@@ -31,7 +31,7 @@ Partial Module INV
         Dim SketchedSymbolDefinition As SketchedSymbolDefinition = Nothing
         Dim doc As XmlDocument
         Dim tableContentNodeList As XmlNodeList
-        Dim dataNode As XmlNodeList
+        Dim dataNodes As XmlNodeList
         Dim tableContentColumnNodes As List(Of XmlNode) = Nothing
         Dim tableContentRowNodes As List(Of XmlNode) = Nothing
         Dim tableContentCellNodes As List(Of XmlNode) = Nothing
@@ -40,7 +40,7 @@ Partial Module INV
         Dim tableContentNode As XmlNode = Nothing
         Dim tableContentNodeColumn As XmlNode = Nothing
         Dim tableContentNodeCell As XmlNode = Nothing
-        Dim dataNodes As XmlNode = Nothing
+        Dim dataNode As XmlNode = Nothing
         Dim templatePath As String
         Dim caption As String = ""
         Dim img As String = ""
@@ -219,33 +219,33 @@ Partial Module INV
                                         End If
 
                                     Else
-                                        dataNode = tableContentNode.ChildNodes
-                                        If Not dataNode Is Nothing Then
-                                            For col = 0 To dataNode.Count - 1
-                                                dataNodes = dataNode.Item(col)
-                                                If dataNodes.Name = "HEADLINE" Then
-                                                    headings = CBool(dataNodes.Attributes.GetNamedItem("visible").Value)
+                                        dataNodes = tableContentNode.ChildNodes
+                                        If Not dataNodes Is Nothing Then
+                                            For col = 0 To dataNodes.Count - 1
+                                                dataNode = dataNodes.Item(col)
+                                                If dataNode.Name = "HEADLINE" Then
+                                                    headings = CBool(dataNode.Attributes.GetNamedItem("visible").Value)
                                                     If headings Then
-                                                        headlinetype = dataNodes.Attributes.GetNamedItem("type").Value
-                                                        caption = dataNodes.Attributes.GetNamedItem("value").Value
+                                                        headlinetype = dataNode.Attributes.GetNamedItem("type").Value
+                                                        caption = dataNode.Attributes.GetNamedItem("value").Value
                                                         Select Case headlinetype
                                                             Case "lang"
-                                                                caption = Allgemeines.lang.GetText(dataNodes.Attributes.GetNamedItem("value").Value)
+                                                                caption = Allgemeines.lang.GetText(dataNode.Attributes.GetNamedItem("value").Value)
                                                             Case "text"
-                                                                caption = dataNodes.Attributes.GetNamedItem("value").Value
+                                                                caption = dataNode.Attributes.GetNamedItem("value").Value
                                                             Case "xpath"
                                                                 ' Control characters are replaced, depending on typ,
                                                                 ' before the expression is evaluated.
-                                                                xPath = ReplaceControlCharacter(dataNodes.Attributes.GetNamedItem("value").Value, typ)
+                                                                xPath = ReplaceControlCharacter(dataNode.Attributes.GetNamedItem("value").Value, typ)
 
                                                                 caption = GetValueFromXpath(Allgemeines.xPathNavigator, xPath)
                                                             Case Else
-                                                                caption = dataNodes.Attributes.GetNamedItem("value").Value
+                                                                caption = dataNode.Attributes.GetNamedItem("value").Value
                                                         End Select
 
                                                     End If
 
-                                                    fontID = Convert.ToInt32(dataNodes.Attributes.GetNamedItem("font").Value)
+                                                    fontID = Convert.ToInt32(dataNode.Attributes.GetNamedItem("font").Value)
                                                     ' "fontcontent" is read from the TABLE node, not
                                                     ' from HEADLINE. An absent value stays 0 and is
                                                     ' resolved from the cell fonts later.
@@ -255,10 +255,10 @@ Partial Module INV
                                                     Else
                                                         fontIDContent = Convert.ToInt32(textcollector.Value)
                                                     End If
-                                                ElseIf (dataNodes.Name = "IMAGE") Then
-                                                    img = dataNodes.Attributes.GetNamedItem("filename").Value
+                                                ElseIf (dataNode.Name = "IMAGE") Then
+                                                    img = dataNode.Attributes.GetNamedItem("filename").Value
 
-                                                    textcollector = dataNodes.Attributes.GetNamedItem("width")
+                                                    textcollector = dataNode.Attributes.GetNamedItem("width")
 
                                                     If Not textcollector Is Nothing Then
                                                         ' A size given as 50 becomes 5. Each dimension stays
@@ -266,7 +266,7 @@ Partial Module INV
                                                         imgWidth = Val(textcollector.Value) / 10
                                                     End If
 
-                                                    textcollector = dataNodes.Attributes.GetNamedItem("height")
+                                                    textcollector = dataNode.Attributes.GetNamedItem("height")
 
                                                     If Not textcollector Is Nothing Then
                                                         imgHeight = Val(textcollector.Value) / 10
@@ -300,29 +300,29 @@ Partial Module INV
                                     End If
                                 Case "COLUMNTYPE"
                                     tableContentNodeColumn = tableContentNode
-                                    dataNode = tableContentNode.ChildNodes
+                                    dataNodes = tableContentNode.ChildNodes
                                     tableContentColumnNodes = New List(Of XmlNode)
 
-                                    For Each dataNodes In dataNode
-                                        If dataNodes.Name = "COLUMN" Then
-                                            tableContentColumnNodes.Add(dataNodes)
+                                    For Each dataNode In dataNodes
+                                        If dataNode.Name = "COLUMN" Then
+                                            tableContentColumnNodes.Add(dataNode)
                                         End If
                                     Next
                                 Case "ROWTYPE"
-                                    dataNode = tableContentNode.ChildNodes
+                                    dataNodes = tableContentNode.ChildNodes
                                     tableContentRowNodes = New List(Of XmlNode)
 
-                                    For Each dataNodes In dataNode
-                                        If dataNodes.Name = "ROW" Then
-                                            tableContentRowNodes.Add(dataNodes)
+                                    For Each dataNode In dataNodes
+                                        If dataNode.Name = "ROW" Then
+                                            tableContentRowNodes.Add(dataNode)
                                         End If
                                     Next
                                 Case "CELLTYPE"
-                                    dataNode = tableContentNode.ChildNodes
+                                    dataNodes = tableContentNode.ChildNodes
                                     tableContentCellNodes = New List(Of XmlNode)
 
-                                    For Each dataNodes In dataNode
-                                        If dataNodes.Name = "CELL" Then tableContentCellNodes.Add(dataNodes)
+                                    For Each dataNode In dataNodes
+                                        If dataNode.Name = "CELL" Then tableContentCellNodes.Add(dataNode)
                                     Next
                             End Select
                         Next
@@ -363,12 +363,12 @@ Partial Module INV
                 If columnCount > 4 And version <= 1 Then columnCount = 4
 
                 'Anzahl der Zeilen:
-                dataNode = doc.GetElementsByTagName("DATA")
-                If Not dataNode Is Nothing Then
-                    dataNode = dataNode(0).ChildNodes
+                dataNodes = doc.GetElementsByTagName("DATA")
+                If Not dataNodes Is Nothing Then
+                    dataNodes = dataNodes(0).ChildNodes
                     tableContentNodeInsert = New List(Of XmlNode)
 
-                    For Each tableContentNode In dataNode
+                    For Each tableContentNode In dataNodes
                         If tableContentNode.Name = "INSERT" Then
 
                             ' Only visible INSERT nodes become rows, in document order.
@@ -383,8 +383,8 @@ Partial Module INV
                         rowCount = rowCount + 1
                         insertRow = Convert.ToInt32(tableContentNode.Attributes.GetNamedItem("row").Value)
 
-                        For Each dataNodes In tableContentRowNodes
-                            If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = insertRow Then
+                        For Each dataNode In tableContentRowNodes
+                            If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = insertRow Then
                                 Exit For
                             End If
                         Next
@@ -414,11 +414,11 @@ Partial Module INV
                     For col = 0 To columnCount - 1
 
                         If version <= 1 Then
-                            dataNodes = tableContentColumnNodes(col)
+                            dataNode = tableContentColumnNodes(col)
                             ' In version 1 templates, the column id plus one names the INSERT
                             ' attribute, so id 0 reads "col1". "col1" is translated, "col2" is
                             ' used as is, and any other column is resolved through GetTableData.
-                            cel = Convert.ToInt16(dataNodes.Attributes.GetNamedItem("id").Value)
+                            cel = Convert.ToInt16(dataNode.Attributes.GetNamedItem("id").Value)
                             cel = cel + 1
                             tmp = "col" + CStr(cel)
                             value = tableContentNode.Attributes.GetNamedItem(tmp).Value
@@ -435,13 +435,13 @@ Partial Module INV
                             ' Cells are taken by position: the col-th child of the INSERT fills
                             ' column col. The child order must therefore match the column order,
                             ' and a missing child leaves the cell empty.
-                            dataNodes = tableContentNode.ChildNodes.Item(col)
+                            dataNode = tableContentNode.ChildNodes.Item(col)
 
-                            If Not dataNodes Is Nothing Then
+                            If Not dataNode Is Nothing Then
 
-                                headlinetype = dataNodes.Attributes.GetNamedItem("type").Value
+                                headlinetype = dataNode.Attributes.GetNamedItem("type").Value
 
-                                tableContentNodeCell = dataNodes.Attributes.GetNamedItem("format")
+                                tableContentNodeCell = dataNode.Attributes.GetNamedItem("format")
                                 If tableContentNodeCell Is Nothing Then
                                     format = ""
                                 Else
@@ -451,14 +451,14 @@ Partial Module INV
                                 Select Case headlinetype
                                     Case "lang"
 
-                                        value = Allgemeines.lang.GetText(dataNodes.Attributes.GetNamedItem("value").Value)
+                                        value = Allgemeines.lang.GetText(dataNode.Attributes.GetNamedItem("value").Value)
 
                                     Case "text"
 
-                                        value = dataNodes.Attributes.GetNamedItem("value").Value
+                                        value = dataNode.Attributes.GetNamedItem("value").Value
 
                                     Case "xpath"
-                                        xPath = ReplaceControlCharacter(dataNodes.Attributes.GetNamedItem("value").Value, typ)
+                                        xPath = ReplaceControlCharacter(dataNode.Attributes.GetNamedItem("value").Value, typ)
                                         value = GetValueFromXpath(Allgemeines.xPathNavigator, xPath)
                                         ' Only numeric XPath results are reformatted when a format
                                         ' is given. "xPathError" and non-numeric text pass through
@@ -470,7 +470,7 @@ Partial Module INV
                                             End If
                                         End If
                                     Case Else
-                                        value = dataNodes.Attributes.GetNamedItem("value").Value
+                                        value = dataNode.Attributes.GetNamedItem("value").Value
                                 End Select
                             Else
                                 value = ""
@@ -497,15 +497,15 @@ Partial Module INV
 
                     ' After Exit For the loop variable keeps the matching ROW. If no id matches,
                     ' it holds the last ROW, and that row's height is used.
-                    For Each dataNodes In tableContentRowNodes
-                        If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = insertRow Then
+                    For Each dataNode In tableContentRowNodes
+                        If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = insertRow Then
                             Exit For
                         End If
                     Next
 
                     ' Template sizes are divided by 10 for the Inventor API. For example, a height
                     ' of 8 becomes 0.8.
-                    heights(row) = Val(dataNodes.Attributes.GetNamedItem("height").Value) / 10
+                    heights(row) = Val(dataNode.Attributes.GetNamedItem("height").Value) / 10
                 Next
 
                 ' The table is created with hidden columns included. They are removed further down
@@ -543,19 +543,19 @@ Partial Module INV
                         If textcollector Is Nothing Then
                             insertRow = Convert.ToInt32(tableContentColumnNodes(0).Attributes.GetNamedItem("row").Value)
 
-                            For Each dataNodes In tableContentRowNodes
-                                If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = insertRow Then
+                            For Each dataNode In tableContentRowNodes
+                                If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = insertRow Then
                                     Exit For
                                 End If
                             Next
-                            cellNo = Convert.ToInt32(dataNodes.Attributes.GetNamedItem("cell").Value)
+                            cellNo = Convert.ToInt32(dataNode.Attributes.GetNamedItem("cell").Value)
 
-                            For Each dataNodes In tableContentCellNodes
-                                If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = cellNo Then
+                            For Each dataNode In tableContentCellNodes
+                                If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = cellNo Then
                                     Exit For
                                 End If
                             Next
-                            fontList = dataNodes.Attributes.GetNamedItem("font").Value
+                            fontList = dataNode.Attributes.GetNamedItem("font").Value
                             ' For example, the list "3;5" gives 3. With no ";" in the list, fontID
                             ' keeps the title font.
                             For row = 0 To fontList.Length - 1
@@ -591,19 +591,19 @@ Partial Module INV
 
                         insertRow = Convert.ToInt32(Inserts(0).Attributes.GetNamedItem("row").Value)
 
-                        For Each dataNodes In tableContentRowNodes
-                            If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = insertRow Then
+                        For Each dataNode In tableContentRowNodes
+                            If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = insertRow Then
                                 Exit For
                             End If
                         Next
-                        cellNo = Convert.ToInt32(dataNodes.Attributes.GetNamedItem("cell").Value)
+                        cellNo = Convert.ToInt32(dataNode.Attributes.GetNamedItem("cell").Value)
 
-                        For Each dataNodes In tableContentCellNodes
-                            If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = cellNo Then
+                        For Each dataNode In tableContentCellNodes
+                            If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = cellNo Then
                                 Exit For
                             End If
                         Next
-                        fontList = dataNodes.Attributes.GetNamedItem("font").Value
+                        fontList = dataNode.Attributes.GetNamedItem("font").Value
                         For row = 0 To fontList.Length - 1
                             If fontList(row) = ";" Then
                                 fontIDContent = Convert.ToInt32(fontList.Substring(0, row - 0))
