@@ -39,7 +39,7 @@ Partial Module INV
         Dim tableContentNodeInsert As List(Of XmlNode) = Nothing
         Dim tableContentNode As XmlNode = Nothing
         Dim tableContentNodeColumn As XmlNode = Nothing
-        Dim tableContentNodeCell As XmlNode = Nothing
+        Dim formatAttribute As XmlNode = Nothing
         Dim dataNode As XmlNode = Nothing
         Dim templatePath As String
         Dim caption As String = ""
@@ -66,7 +66,7 @@ Partial Module INV
         Dim linewidth As Double
         Dim heads(), vals() As String
         Dim widths(), heights() As Double
-        Dim WidthOfImage As Double
+        Dim widthOfTable As Double
         Dim oTableFormat As TableFormat = Nothing
         Dim DrawingStylesManager As DrawingStylesManager = Nothing
         Dim TextStyles As TextStylesEnumerator = Nothing
@@ -345,7 +345,7 @@ Partial Module INV
                                 ' Only visible columns add to this total width, which is used to
                                 ' place the symbol just right of the table. For example, widths 40
                                 ' and 60 give 10.
-                                widthOfImage = widthOfImage + (Val(tableContentNode.Attributes.GetNamedItem("width").Value) / 10)
+                                widthOfTable = widthOfTable + (Val(tableContentNode.Attributes.GetNamedItem("width").Value) / 10)
                             Else
                                 ' The ids of hidden columns are collected here, and those columns
                                 ' are deleted only after the table has been created and formatted.
@@ -441,11 +441,11 @@ Partial Module INV
 
                                 headlinetype = dataNode.Attributes.GetNamedItem("type").Value
 
-                                tableContentNodeCell = dataNode.Attributes.GetNamedItem("format")
-                                If tableContentNodeCell Is Nothing Then
+                                formatAttribute = dataNode.Attributes.GetNamedItem("format")
+                                If formatAttribute Is Nothing Then
                                     format = ""
                                 Else
-                                    format = tableContentNodeCell.Value
+                                    format = formatAttribute.Value
                                 End If
 
                                 Select Case headlinetype
@@ -733,10 +733,10 @@ Partial Module INV
                             ' The symbol is placed 0.1 to the right of the summed visible column
                             ' widths, level with the insert point. For example, pnt.X 2 with width
                             ' 10 gives X 12.1.
-                            oSheet.SketchedSymbols.Add(SketchedSymbolDefinition, oGeometry.CreatePoint2d(pnt.X + widthOfImage + 0.1, pnt.Y))
+                            oSheet.SketchedSymbols.Add(SketchedSymbolDefinition, oGeometry.CreatePoint2d(pnt.X + widthOfTable + 0.1, pnt.Y))
                         End If
                     Else
-                        oSheet.SketchedSymbols.Add(img, oGeometry.CreatePoint2d(pnt.X + widthOfImage + 0.1, pnt.Y))
+                        oSheet.SketchedSymbols.Add(img, oGeometry.CreatePoint2d(pnt.X + widthOfTable + 0.1, pnt.Y))
                     End If
 
                 End If
