@@ -59,7 +59,7 @@ Partial Module INV
         Dim heading As Boolean
         Dim templateFile As String
         Dim nullIDS As New List(Of String)
-        Dim textcollector As XmlAttribute = Nothing
+        Dim optionalAttribute As XmlAttribute = Nothing
         Dim tmp As String = ""
         Dim fontList As String
         Dim fontID, fontIDContent As Integer
@@ -202,18 +202,18 @@ Partial Module INV
                                             caption = caption + ": " + GetTableData("bevelgear_toothTraceName", typ)
                                         End If
                                         fontID = Convert.ToInt32(tableContentNode.Attributes.GetNamedItem("font").Value)
-                                        textcollector = tableContentNode.Attributes.GetNamedItem("fontcontent")
-                                        If textcollector Is Nothing Then
+                                        optionalAttribute = tableContentNode.Attributes.GetNamedItem("fontcontent")
+                                        If optionalAttribute Is Nothing Then
                                             fontIDContent = 0
                                         Else
-                                            fontIDContent = Convert.ToInt32(textcollector.Value)
+                                            fontIDContent = Convert.ToInt32(optionalAttribute.Value)
                                         End If
                                         ' "showheadline" is read from the first child of
                                         ' TABLETYPE, not from the current TABLE node. When the
                                         ' attribute is missing, the title is shown.
-                                        textcollector = tableContentNodeList(0).Attributes.GetNamedItem("showheadline")
-                                        If Not textcollector Is Nothing Then
-                                            headings = CBool(textcollector.Value)
+                                        optionalAttribute = tableContentNodeList(0).Attributes.GetNamedItem("showheadline")
+                                        If Not optionalAttribute Is Nothing Then
+                                            headings = CBool(optionalAttribute.Value)
                                         Else
                                             headings = True
                                         End If
@@ -249,27 +249,27 @@ Partial Module INV
                                                     ' "fontcontent" is read from the TABLE node, not
                                                     ' from HEADLINE. An absent value stays 0 and is
                                                     ' resolved from the cell fonts later.
-                                                    textcollector = tableContentNode.Attributes.GetNamedItem("fontcontent")
-                                                    If textcollector Is Nothing Then
+                                                    optionalAttribute = tableContentNode.Attributes.GetNamedItem("fontcontent")
+                                                    If optionalAttribute Is Nothing Then
                                                         fontIDContent = 0
                                                     Else
-                                                        fontIDContent = Convert.ToInt32(textcollector.Value)
+                                                        fontIDContent = Convert.ToInt32(optionalAttribute.Value)
                                                     End If
                                                 ElseIf (dataNode.Name = "IMAGE") Then
                                                     img = dataNode.Attributes.GetNamedItem("filename").Value
 
-                                                    textcollector = dataNode.Attributes.GetNamedItem("width")
+                                                    optionalAttribute = dataNode.Attributes.GetNamedItem("width")
 
-                                                    If Not textcollector Is Nothing Then
+                                                    If Not optionalAttribute Is Nothing Then
                                                         ' A size given as 50 becomes 5. Each dimension stays
                                                         ' 0 when its attribute is missing.
-                                                        imgWidth = Val(textcollector.Value) / 10
+                                                        imgWidth = Val(optionalAttribute.Value) / 10
                                                     End If
 
-                                                    textcollector = dataNode.Attributes.GetNamedItem("height")
+                                                    optionalAttribute = dataNode.Attributes.GetNamedItem("height")
 
-                                                    If Not textcollector Is Nothing Then
-                                                        imgHeight = Val(textcollector.Value) / 10
+                                                    If Not optionalAttribute Is Nothing Then
+                                                        imgHeight = Val(optionalAttribute.Value) / 10
                                                     End If
                                                 End If
                                             Next
@@ -291,10 +291,10 @@ Partial Module INV
 
                                     ' "gridwidth" is also read from the first child of TABLETYPE.
                                     ' It defaults to 1 when absent.
-                                    textcollector = tableContentNodeList(0).Attributes.GetNamedItem("gridwidth")
+                                    optionalAttribute = tableContentNodeList(0).Attributes.GetNamedItem("gridwidth")
 
-                                    If Not textcollector Is Nothing Then
-                                        linewidth = Val(textcollector.Value)
+                                    If Not optionalAttribute Is Nothing Then
+                                        linewidth = Val(optionalAttribute.Value)
                                     Else
                                         linewidth = 1
                                     End If
@@ -539,8 +539,8 @@ Partial Module INV
                         ' The header font comes from the COLUMNTYPE "font" attribute. Otherwise it
                         ' is looked up through the first column's ROW, then its CELL, taking the
                         ' first entry of the ";"-separated font list.
-                        textcollector = tableContentNodeColumn.Attributes.GetNamedItem("font")
-                        If textcollector Is Nothing Then
+                        optionalAttribute = tableContentNodeColumn.Attributes.GetNamedItem("font")
+                        If optionalAttribute Is Nothing Then
                             insertRow = Convert.ToInt32(tableContentColumnNodes(0).Attributes.GetNamedItem("row").Value)
 
                             For Each dataNode In tableContentRowNodes
@@ -565,7 +565,7 @@ Partial Module INV
                                 End If
                             Next
                         Else
-                            fontID = Convert.ToInt32(textcollector.Value)
+                            fontID = Convert.ToInt32(optionalAttribute.Value)
                         End If
 
                         ' A style whose name is GALBEDOR_FontID plus the same id is reused rather
@@ -647,14 +647,14 @@ Partial Module INV
                 ' Inventor's Columns collection is 1-based, hence col - 1 into the node list.
                 ' Missing or unknown justification values fall back to left.
                 For col = 1 To columnCount
-                    textcollector = tableContentColumnNodes(col - 1).Attributes.GetNamedItem("contentjustification")
-                    If Not textcollector Is Nothing Then
+                    optionalAttribute = tableContentColumnNodes(col - 1).Attributes.GetNamedItem("contentjustification")
+                    If Not optionalAttribute Is Nothing Then
 
-                        If textcollector.Value = "left" Then
+                        If optionalAttribute.Value = "left" Then
                             cTable.Columns.Item(col).ValueHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextLeft
-                        ElseIf textcollector.Value = "center" Then
+                        ElseIf optionalAttribute.Value = "center" Then
                             cTable.Columns.Item(col).ValueHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextCenter
-                        ElseIf textcollector.Value = "right" Then
+                        ElseIf optionalAttribute.Value = "right" Then
                             cTable.Columns.Item(col).ValueHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextRight
                         Else
                             cTable.Columns.Item(col).ValueHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextLeft
@@ -663,14 +663,14 @@ Partial Module INV
                         cTable.Columns.Item(col).ValueHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextLeft
                     End If
                     If heading Then
-                        textcollector = tableContentColumnNodes(col - 1).Attributes.GetNamedItem("headerjustification")
+                        optionalAttribute = tableContentColumnNodes(col - 1).Attributes.GetNamedItem("headerjustification")
 
-                        If Not textcollector Is Nothing Then
-                            If textcollector.Value = "left" Then
+                        If Not optionalAttribute Is Nothing Then
+                            If optionalAttribute.Value = "left" Then
                                 cTable.Columns.Item(col).TitleHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextLeft
-                            ElseIf textcollector.Value = "center" Then
+                            ElseIf optionalAttribute.Value = "center" Then
                                 cTable.Columns.Item(col).TitleHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextCenter
-                            ElseIf textcollector.Value = "right" Then
+                            ElseIf optionalAttribute.Value = "right" Then
                                 cTable.Columns.Item(col).TitleHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextRight
                             Else
                                 cTable.Columns.Item(col).TitleHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextLeft
