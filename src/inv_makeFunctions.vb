@@ -136,8 +136,7 @@ Partial Module INV
             ' user template is never overwritten. If the install file is absent, the copy throws
             ' and the Catch below shows the message.
             If System.IO.File.Exists(templatePath) = False Then
-                Dim currentTemplate As String = My.Application.Info.DirectoryPath + "\" + templateFile
-                System.IO.File.Copy(currentTemplate, templatePath)
+                System.IO.File.Copy(My.Application.Info.DirectoryPath + "\" + templateFile, templatePath)
             End If
 
             'Test für Dir-Befehl: Kein Verzeichnis bei Ordnername übergeben!
@@ -560,7 +559,7 @@ Partial Module INV
                             ' keeps the title font.
                             For row = 0 To fontList.Length - 1
                                 If fontList(row) = ";" Then
-                                    fontID = Convert.ToInt32(fontList.Substring(0, row - 0))
+                                    fontID = Convert.ToInt32(fontList.Substring(0, row))
                                     Exit For
                                 End If
                             Next
@@ -606,7 +605,7 @@ Partial Module INV
                         fontList = dataNode.Attributes.GetNamedItem("font").Value
                         For row = 0 To fontList.Length - 1
                             If fontList(row) = ";" Then
-                                fontIDContent = Convert.ToInt32(fontList.Substring(0, row - 0))
+                                fontIDContent = Convert.ToInt32(fontList.Substring(0, row))
                                 Exit For
                             End If
                         Next
@@ -713,8 +712,7 @@ Partial Module INV
                     If SketchedSymbolDefinition Is Nothing Then
                         If Not System.IO.File.Exists(templateDirectory + img) Then
                             If System.IO.File.Exists(My.Application.Info.DirectoryPath + "\" + img) Then
-                                Dim currentTemplate As String = My.Application.Info.DirectoryPath + "\" + img
-                                System.IO.File.Copy(currentTemplate, templateDirectory + img)
+                                System.IO.File.Copy(My.Application.Info.DirectoryPath + "\" + img, templateDirectory + img)
                             End If
                         End If
 
