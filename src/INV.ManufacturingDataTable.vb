@@ -21,12 +21,12 @@ Partial Module INV
         Dim X2 As Double = gear.EndeKonstruierteEvolvente.x * -1.0
         Dim Y2 As Double = gear.EndeKonstruierteEvolvente.y
 
-        Dim L1 As Double = X1 ^ 2
-        Dim L2 As Double = Y1 ^ 2
-        Dim L3 As Double = X2 ^ 2
-        Dim L4 As Double = Y2 ^ 2
+        Dim X1sq As Double = X1 ^ 2
+        Dim Y1sq As Double = Y1 ^ 2
+        Dim X2sq As Double = X2 ^ 2
+        Dim Y2sq As Double = Y2 ^ 2
         'Quadratische Ergänzung
-        Dim M1 As Double = L1 + L2 - L3 - L4
+        Dim M1 As Double = X1sq + Y1sq - X2sq - Y2sq
         ' Subtracting the two circle equations leaves the line M2*u - M3*v + M1 = 0, with u paired
         ' with X1/X2 and v with Y1/Y2. If Y1 equals Y2, M3 is zero and the divisions below give
         ' Infinity or NaN.
@@ -37,20 +37,19 @@ Partial Module INV
         ' Rq = 0, normalised to p and q.
         Dim Pq As Double = 1 + M2 / M3 * (M2 / M3)
         Dim Qq As Double = -2 * X1 - 2 * Y1 * (M2 / M3) + 2 * (M1 / M3) * (M2 / M3)
-        Dim Rq As Double = L1 + L2 - 2 * Y1 * (M1 / M3) + M1 / M3 * (M1 / M3) - r * r
+        Dim Rq As Double = X1sq + Y1sq - 2 * Y1 * (M1 / M3) + M1 / M3 * (M1 / M3) - r * r
         Dim p As Double = Qq / Pq
         Dim q As Double = Rq / Pq
         ' The minus root takes the smaller u of the two intersections. If the points lie more than
         ' 2r apart the radicand is negative and Math.Sqrt returns NaN.
-        Dim y001 As Double = -(p / 2) - Math.Sqrt(p / 2 * (p / 2) - q)               'P/Q-Formel
+        Dim u As Double = -(p / 2) - Math.Sqrt(p / 2 * (p / 2) - q)               'P/Q-Formel
 
-        ' Despite the names, y001 holds u (paired with X1/X2) and x001 holds v.
-        Dim x001 As Double = M1 / M3 + M2 * y001 / M3
+        Dim v As Double = M1 / M3 + M2 * u / M3
 
         ' Example: mirrored points (0,0) and (0,2) with r = sqrt 2 give M1 = -4, M2 = 0, M3 = -4,
         ' p = 0, q = -1, so u = -1 and v = 1, which is sqrt 2 from both points.
-        array(0) = y001
-        array(1) = x001
+        array(0) = u
+        array(1) = v
 
     End Sub
 
