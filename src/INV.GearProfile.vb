@@ -23,8 +23,8 @@ Partial Module INV
         Dim Linien As Inventor.SketchLines
 
         Dim oSketchPoints As Inventor.ObjectCollection = Nothing
-        Dim oSketchPoints_Fus As Inventor.ObjectCollection = Nothing
-        Dim oSketchPoints_Kopf As Inventor.ObjectCollection = Nothing
+        Dim oSketchPoints_KKE2 As Inventor.ObjectCollection = Nothing
+        Dim oSketchPoints_FL1 As Inventor.ObjectCollection = Nothing
         Dim oSketchPoints_UT As Inventor.ObjectCollection = Nothing
         Dim oSketchPoints_OT As Inventor.ObjectCollection = Nothing
 
@@ -221,7 +221,7 @@ Partial Module INV
         Else
             Dim pointcounter As Int16 = 0
             Dim point(Allgemeines.gear.FL1length - 1) As Object
-            oSketchPoints_Kopf = InvApp.TransientObjects.CreateObjectCollection
+            oSketchPoints_FL1 = InvApp.TransientObjects.CreateObjectCollection
 
             If Allgemeines.gear.hasKopfkantenrundung Then
                 point(0) = objTG.CreatePoint2d(Allgemeines.gear.KR1array(2).x / 10, Allgemeines.gear.KR1array(2).y / 10)
@@ -236,10 +236,10 @@ Partial Module INV
                 If pointcounter > 0 Or (Not Allgemeines.gear.hasKopfkantenrundung And Not Allgemeines.gear.hasKopfkantenerzeuger) Then
                     point(pointcounter) = objTG.CreatePoint2d(Wert.x / 10, Wert.y / 10)
                 End If
-                oSketchPoints_Kopf.Add(point(pointcounter))
+                oSketchPoints_FL1.Add(point(pointcounter))
                 pointcounter += 1
             Next
-            objSplineArray(0) = sketch.SketchSplines.Add(oSketchPoints_Kopf, SplineFitMethodEnum.kSweetSplineFit)
+            objSplineArray(0) = sketch.SketchSplines.Add(oSketchPoints_FL1, SplineFitMethodEnum.kSweetSplineFit)
             objSplineArray(0).FitMethod = SplineFitMethodEnum.kACADSplineFit
         End If
 
@@ -640,14 +640,14 @@ Partial Module INV
                     Else
                         Dim pointcounter As Int16 = 0
                         Dim point(Allgemeines.gear.KKE2length - 1) As Object
-                        oSketchPoints_Fus = InvApp.TransientObjects.CreateObjectCollection
+                        oSketchPoints_KKE2 = InvApp.TransientObjects.CreateObjectCollection
 
                         For Each Wert As Object In Allgemeines.gear.KKE2array
                             point(pointcounter) = objTG.CreatePoint2d(Wert.x / 10, Wert.y / 10)
-                            oSketchPoints_Fus.Add(point(pointcounter))
+                            oSketchPoints_KKE2.Add(point(pointcounter))
                             pointcounter += 1
                         Next
-                        objSplineArray(5) = sketch.SketchSplines.Add(oSketchPoints_Fus, SplineFitMethodEnum.kSweetSplineFit)
+                        objSplineArray(5) = sketch.SketchSplines.Add(oSketchPoints_KKE2, SplineFitMethodEnum.kSweetSplineFit)
                         objSplineArray(5).FitMethod = SplineFitMethodEnum.kACADSplineFit
                     End If
 
@@ -894,22 +894,22 @@ Partial Module INV
             oSketchPoints = Nothing
         End If
 
-        If Not oSketchPoints_Fus Is Nothing Then
-            For j = 1 To oSketchPoints_Fus.Count
-                If Not oSketchPoints_Fus.Item(j) Is Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oSketchPoints_Fus.Item(j))
+        If Not oSketchPoints_KKE2 Is Nothing Then
+            For j = 1 To oSketchPoints_KKE2.Count
+                If Not oSketchPoints_KKE2.Item(j) Is Nothing Then
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oSketchPoints_KKE2.Item(j))
                 End If
             Next
-            oSketchPoints_Fus = Nothing
+            oSketchPoints_KKE2 = Nothing
         End If
 
-        If Not oSketchPoints_Kopf Is Nothing Then
-            For j = 1 To oSketchPoints_Kopf.Count
-                If Not oSketchPoints_Kopf.Item(j) Is Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oSketchPoints_Kopf.Item(j))
+        If Not oSketchPoints_FL1 Is Nothing Then
+            For j = 1 To oSketchPoints_FL1.Count
+                If Not oSketchPoints_FL1.Item(j) Is Nothing Then
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oSketchPoints_FL1.Item(j))
                 End If
             Next
-            oSketchPoints_Kopf = Nothing
+            oSketchPoints_FL1 = Nothing
         End If
 
         If Not oSketchPoints_UT Is Nothing Then
