@@ -70,7 +70,7 @@ Partial Module INV
                 ' other tolerance standard shows "---". Other gear types always print it. Equals
                 ' is ordinal and case-sensitive, and it throws if gear.type is Nothing.
                 If gear.type.Equals("Zahnwelle") Then
-                    If gear.toleranznormID = 0 Then
+                    If gear.toleranznormID = ClGear.DIN5480_ID Then
                         GetTableData = CStr(Math.Round(gear.f_p_einzel, nodecimalplaces))
                     Else
                         GetTableData = "---"
@@ -84,7 +84,7 @@ Partial Module INV
                 ' Same rule as gear_f_p_einzel: for "Zahnwelle", F_r is printed only under
                 ' toleranznormID 0.
                 If gear.type.Equals("Zahnwelle") Then
-                    If gear.toleranznormID = 0 Then
+                    If gear.toleranznormID = ClGear.DIN5480_ID Then
                         GetTableData = CStr(Math.Round(gear.F_r, nodecimalplaces))
                     Else
                         GetTableData = "---"
@@ -117,7 +117,7 @@ Partial Module INV
                     ' The meaning of schraegungsrichtung is inverted for typ 4. False means left
                     ' here, while True means left for every other typ. Keep both branches in step
                     ' when touching either one.
-                    If typ = 4 Then 'Zahnstange
+                    If typ = GEARRACK Then 'Zahnstange
                         If gear.schraegungsrichtung = False Then
                             ' Direction words come from the language table, so the cell follows
                             ' the UI language.

@@ -15,11 +15,11 @@ Partial Module INV
         ' Type 7 reads hirth data, type 2 bevelgear data, and the listed types gear data. Any
         ' other type clears the navigator, so lookups return "xPathError".
         Select Case typ
-            Case 0, 1, 3, 4, 5, 6, 8
+            Case GEARS, ZAHNWELLEN, SINGLEGEAR, GEARRACK, GEARRACKPINION, GEARTRAIN, PLANETARYGEARTRAIN
                 dataSourceString = gear.XML_Data.OuterXml
-            Case 7
+            Case HIRTHCONNECTION
                 dataSourceString = hirth.XML_Data.OuterXml
-            Case 2
+            Case BEVELGEARS
                 dataSourceString = bevelgear.XML_Data.OuterXml
             Case Else
                 dataSourceString = Nothing
@@ -111,7 +111,7 @@ Partial Module INV
 
         'Steuersymbole ersetzen
         Select Case typ
-            Case 0, 1, 3, 4, 5, 6, 8
+            Case GEARS, ZAHNWELLEN, SINGLEGEAR, GEARRACK, GEARRACKPINION, GEARTRAIN, PLANETARYGEARTRAIN
                 If xPath.Contains("%0%") Then
                     xPath = xPath.Replace("%0%", gear.steuerungszeichen0Replacement)
                 End If
@@ -149,7 +149,7 @@ Partial Module INV
                     End If
                 End If
 
-            Case 7
+            Case HIRTHCONNECTION
                 ' Hirth and bevel gear data handle only %0% and %1%. Other tokens stay in the
                 ' expression.
                 If xPath.Contains("%0%") Then
@@ -159,7 +159,7 @@ Partial Module INV
                 If xPath.Contains("%1%") Then
                     xPath = xPath.Replace("%1%", hirth.steuerungszeichen1Replacement)
                 End If
-            Case 2
+            Case BEVELGEARS
                 If xPath.Contains("%0%") Then
                     xPath = xPath.Replace("%0%", bevelgear.steuerungszeichen0Replacement)
                 End If

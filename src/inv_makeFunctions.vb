@@ -88,21 +88,21 @@ Partial Module INV
             Else
 
 
-                If typ = 0 Then
+                If typ = GEARS Then
                     templateFile = "Manufacturingdata"
-                ElseIf typ = 1 Then
+                ElseIf typ = ZAHNWELLEN Then
                     templateFile = "ManufacturingdataZW"
-                ElseIf typ = 3 Then
+                ElseIf typ = SINGLEGEAR Then
                     templateFile = "ManufacturingdataEinzelrad"
-                ElseIf typ = 4 Then
+                ElseIf typ = GEARRACK Then
                     templateFile = "ManufacturingdataZahnstange"
-                ElseIf typ = 5 Then
+                ElseIf typ = GEARRACKPINION Then
                     templateFile = "ManufacturingdataZahnstangeRitzel"
-                ElseIf typ = 6 Then
+                ElseIf typ = GEARTRAIN Then
                     templateFile = "ManufacturingdataGearTrain"
-                ElseIf typ = 8 Then
+                ElseIf typ = PLANETARYGEARTRAIN Then
                     templateFile = "Manufacturingdata"
-                ElseIf typ = 7 Then
+                ElseIf typ = HIRTHCONNECTION Then
                     templateFile = "ManufacturingdataHirth"
                 Else
                     ' Every typ not listed above, including 2, takes the bevel gear templates. The
@@ -195,7 +195,7 @@ Partial Module INV
                                     ' child.
                                     If version <= 1 Then
                                         caption = Allgemeines.lang.GetText(tableContentNode.Attributes.GetNamedItem("headline").Value)
-                                        If typ = 2 Then
+                                        If typ = BEVELGEARS Then
                                             ' Only typ 2 appends the tooth trace name to the
                                             ' caption.
                                             caption = caption + ": " + GetTableData("bevelgear_toothTraceName", typ)
