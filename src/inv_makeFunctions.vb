@@ -31,7 +31,7 @@ Partial Module INV
         Dim SketchedSymbolDefinition As SketchedSymbolDefinition = Nothing
         Dim doc As XmlDocument
         Dim tableContentNodeList As XmlNodeList
-        Dim dataNode As XmlNodeList
+        Dim dataNodes As XmlNodeList
         Dim tableContentColumnNodes As List(Of XmlNode) = Nothing
         Dim tableContentRowNodes As List(Of XmlNode) = Nothing
         Dim tableContentCellNodes As List(Of XmlNode) = Nothing
@@ -39,8 +39,8 @@ Partial Module INV
         Dim tableContentNodeInsert As List(Of XmlNode) = Nothing
         Dim tableContentNode As XmlNode = Nothing
         Dim tableContentNodeColumn As XmlNode = Nothing
-        Dim tableContentNodeCell As XmlNode = Nothing
-        Dim dataNodes As XmlNode = Nothing
+        Dim formatAttribute As XmlNode = Nothing
+        Dim dataNode As XmlNode = Nothing
         Dim templatePath As String
         Dim caption As String = ""
         Dim img As String = ""
@@ -59,14 +59,14 @@ Partial Module INV
         Dim heading As Boolean
         Dim templateFile As String
         Dim nullIDS As New List(Of String)
-        Dim textcollector As XmlAttribute = Nothing
+        Dim optionalAttribute As XmlAttribute = Nothing
         Dim tmp As String = ""
         Dim fontList As String
         Dim fontID, fontIDContent As Integer
         Dim linewidth As Double
         Dim heads(), vals() As String
         Dim widths(), heights() As Double
-        Dim WidthOfImage As Double
+        Dim widthOfTable As Double
         Dim oTableFormat As TableFormat = Nothing
         Dim DrawingStylesManager As DrawingStylesManager = Nothing
         Dim TextStyles As TextStylesEnumerator = Nothing
@@ -88,21 +88,21 @@ Partial Module INV
             Else
 
 
-                If typ = 0 Then
+                If typ = GEARS Then
                     templateFile = "Manufacturingdata"
-                ElseIf typ = 1 Then
+                ElseIf typ = ZAHNWELLEN Then
                     templateFile = "ManufacturingdataZW"
-                ElseIf typ = 3 Then
+                ElseIf typ = SINGLEGEAR Then
                     templateFile = "ManufacturingdataEinzelrad"
-                ElseIf typ = 4 Then
+                ElseIf typ = GEARRACK Then
                     templateFile = "ManufacturingdataZahnstange"
-                ElseIf typ = 5 Then
+                ElseIf typ = GEARRACKPINION Then
                     templateFile = "ManufacturingdataZahnstangeRitzel"
-                ElseIf typ = 6 Then
+                ElseIf typ = GEARTRAIN Then
                     templateFile = "ManufacturingdataGearTrain"
-                ElseIf typ = 8 Then
+                ElseIf typ = PLANETARYGEARTRAIN Then
                     templateFile = "Manufacturingdata"
-                ElseIf typ = 7 Then
+                ElseIf typ = HIRTHCONNECTION Then
                     templateFile = "ManufacturingdataHirth"
                 Else
                     ' Every typ not listed above, including 2, takes the bevel gear templates. The
@@ -136,8 +136,7 @@ Partial Module INV
             ' user template is never overwritten. If the install file is absent, the copy throws
             ' and the Catch below shows the message.
             If System.IO.File.Exists(templatePath) = False Then
-                Dim currentTemplate As String = My.Application.Info.DirectoryPath + "\" + templateFile
-                System.IO.File.Copy(currentTemplate, templatePath)
+                System.IO.File.Copy(My.Application.Info.DirectoryPath + "\" + templateFile, templatePath)
             End If
 
             'Test für Dir-Befehl: Kein Verzeichnis bei Ordnername übergeben!
@@ -196,80 +195,80 @@ Partial Module INV
                                     ' child.
                                     If version <= 1 Then
                                         caption = Allgemeines.lang.GetText(tableContentNode.Attributes.GetNamedItem("headline").Value)
-                                        If typ = 2 Then
+                                        If typ = BEVELGEARS Then
                                             ' Only typ 2 appends the tooth trace name to the
                                             ' caption.
                                             caption = caption + ": " + GetTableData("bevelgear_toothTraceName", typ)
                                         End If
                                         fontID = Convert.ToInt32(tableContentNode.Attributes.GetNamedItem("font").Value)
-                                        textcollector = tableContentNode.Attributes.GetNamedItem("fontcontent")
-                                        If textcollector Is Nothing Then
+                                        optionalAttribute = tableContentNode.Attributes.GetNamedItem("fontcontent")
+                                        If optionalAttribute Is Nothing Then
                                             fontIDContent = 0
                                         Else
-                                            fontIDContent = Convert.ToInt32(textcollector.Value)
+                                            fontIDContent = Convert.ToInt32(optionalAttribute.Value)
                                         End If
                                         ' "showheadline" is read from the first child of
                                         ' TABLETYPE, not from the current TABLE node. When the
                                         ' attribute is missing, the title is shown.
-                                        textcollector = tableContentNodeList(0).Attributes.GetNamedItem("showheadline")
-                                        If Not textcollector Is Nothing Then
-                                            headings = CBool(textcollector.Value)
+                                        optionalAttribute = tableContentNodeList(0).Attributes.GetNamedItem("showheadline")
+                                        If Not optionalAttribute Is Nothing Then
+                                            headings = CBool(optionalAttribute.Value)
                                         Else
                                             headings = True
                                         End If
 
                                     Else
-                                        dataNode = tableContentNode.ChildNodes
-                                        If Not dataNode Is Nothing Then
-                                            For col = 0 To dataNode.Count - 1
-                                                dataNodes = dataNode.Item(col)
-                                                If dataNodes.Name = "HEADLINE" Then
-                                                    headings = CBool(dataNodes.Attributes.GetNamedItem("visible").Value)
+                                        dataNodes = tableContentNode.ChildNodes
+                                        If Not dataNodes Is Nothing Then
+                                            For col = 0 To dataNodes.Count - 1
+                                                dataNode = dataNodes.Item(col)
+                                                If dataNode.Name = "HEADLINE" Then
+                                                    headings = CBool(dataNode.Attributes.GetNamedItem("visible").Value)
                                                     If headings Then
-                                                        headlinetype = dataNodes.Attributes.GetNamedItem("type").Value
-                                                        caption = dataNodes.Attributes.GetNamedItem("value").Value
+                                                        headlinetype = dataNode.Attributes.GetNamedItem("type").Value
+                                                        caption = dataNode.Attributes.GetNamedItem("value").Value
                                                         Select Case headlinetype
                                                             Case "lang"
-                                                                caption = Allgemeines.lang.GetText(dataNodes.Attributes.GetNamedItem("value").Value)
+                                                                caption = Allgemeines.lang.GetText(dataNode.Attributes.GetNamedItem("value").Value)
                                                             Case "text"
-                                                                caption = dataNodes.Attributes.GetNamedItem("value").Value
+                                                                caption = dataNode.Attributes.GetNamedItem("value").Value
                                                             Case "xpath"
                                                                 ' Control characters are replaced, depending on typ,
                                                                 ' before the expression is evaluated.
-                                                                xPath = ReplaceControlCharacter(dataNodes.Attributes.GetNamedItem("value").Value, typ)
+                                                                xPath = ReplaceControlCharacter(dataNode.Attributes.GetNamedItem("value").Value, typ)
 
                                                                 caption = GetValueFromXpath(Allgemeines.xPathNavigator, xPath)
                                                             Case Else
-                                                                caption = dataNodes.Attributes.GetNamedItem("value").Value
+                                                                caption = dataNode.Attributes.GetNamedItem("value").Value
                                                         End Select
 
                                                     End If
 
-                                                    fontID = Convert.ToInt32(dataNodes.Attributes.GetNamedItem("font").Value)
+                                                    fontID = Convert.ToInt32(dataNode.Attributes.GetNamedItem("font").Value)
                                                     ' "fontcontent" is read from the TABLE node, not
                                                     ' from HEADLINE. An absent value stays 0 and is
                                                     ' resolved from the cell fonts later.
-                                                    textcollector = tableContentNode.Attributes.GetNamedItem("fontcontent")
-                                                    If textcollector Is Nothing Then
+                                                    optionalAttribute = tableContentNode.Attributes.GetNamedItem("fontcontent")
+                                                    If optionalAttribute Is Nothing Then
                                                         fontIDContent = 0
                                                     Else
-                                                        fontIDContent = Convert.ToInt32(textcollector.Value)
+                                                        fontIDContent = Convert.ToInt32(optionalAttribute.Value)
                                                     End If
-                                                ElseIf (dataNodes.Name = "IMAGE") Then
-                                                    img = dataNodes.Attributes.GetNamedItem("filename").Value
+                                                ElseIf (dataNode.Name = "IMAGE") Then
+                                                    img = dataNode.Attributes.GetNamedItem("filename").Value
 
-                                                    textcollector = dataNodes.Attributes.GetNamedItem("width")
+                                                    optionalAttribute = dataNode.Attributes.GetNamedItem("width")
 
-                                                    If Not textcollector Is Nothing Then
+                                                    If Not optionalAttribute Is Nothing Then
                                                         ' A size given as 50 becomes 5. Each dimension stays
                                                         ' 0 when its attribute is missing.
-                                                        imgWidth = Val(textcollector.Value) / 10
+                                                        imgWidth = Val(optionalAttribute.Value) / 10
                                                     End If
 
-                                                    textcollector = dataNodes.Attributes.GetNamedItem("height")
+                                                    optionalAttribute = dataNode.Attributes.GetNamedItem("height")
 
-                                                    If Not textcollector Is Nothing Then
-                                                        imgHeight = Val(textcollector.Value) / 10
+                                                    If Not optionalAttribute Is Nothing Then
+                                                        imgHeight = Val(optionalAttribute.Value) / 10
                                                     End If
                                                 End If
                                             Next
@@ -291,38 +290,38 @@ Partial Module INV
 
                                     ' "gridwidth" is also read from the first child of TABLETYPE.
                                     ' It defaults to 1 when absent.
-                                    textcollector = tableContentNodeList(0).Attributes.GetNamedItem("gridwidth")
+                                    optionalAttribute = tableContentNodeList(0).Attributes.GetNamedItem("gridwidth")
 
-                                    If Not textcollector Is Nothing Then
-                                        linewidth = Val(textcollector.Value)
+                                    If Not optionalAttribute Is Nothing Then
+                                        linewidth = Val(optionalAttribute.Value)
                                     Else
                                         linewidth = 1
                                     End If
                                 Case "COLUMNTYPE"
                                     tableContentNodeColumn = tableContentNode
-                                    dataNode = tableContentNode.ChildNodes
+                                    dataNodes = tableContentNode.ChildNodes
                                     tableContentColumnNodes = New List(Of XmlNode)
 
-                                    For Each dataNodes In dataNode
-                                        If dataNodes.Name = "COLUMN" Then
-                                            tableContentColumnNodes.Add(dataNodes)
+                                    For Each dataNode In dataNodes
+                                        If dataNode.Name = "COLUMN" Then
+                                            tableContentColumnNodes.Add(dataNode)
                                         End If
                                     Next
                                 Case "ROWTYPE"
-                                    dataNode = tableContentNode.ChildNodes
+                                    dataNodes = tableContentNode.ChildNodes
                                     tableContentRowNodes = New List(Of XmlNode)
 
-                                    For Each dataNodes In dataNode
-                                        If dataNodes.Name = "ROW" Then
-                                            tableContentRowNodes.Add(dataNodes)
+                                    For Each dataNode In dataNodes
+                                        If dataNode.Name = "ROW" Then
+                                            tableContentRowNodes.Add(dataNode)
                                         End If
                                     Next
                                 Case "CELLTYPE"
-                                    dataNode = tableContentNode.ChildNodes
+                                    dataNodes = tableContentNode.ChildNodes
                                     tableContentCellNodes = New List(Of XmlNode)
 
-                                    For Each dataNodes In dataNode
-                                        If dataNodes.Name = "CELL" Then tableContentCellNodes.Add(dataNodes)
+                                    For Each dataNode In dataNodes
+                                        If dataNode.Name = "CELL" Then tableContentCellNodes.Add(dataNode)
                                     Next
                             End Select
                         Next
@@ -345,7 +344,7 @@ Partial Module INV
                                 ' Only visible columns add to this total width, which is used to
                                 ' place the symbol just right of the table. For example, widths 40
                                 ' and 60 give 10.
-                                widthOfImage = widthOfImage + (Val(tableContentNode.Attributes.GetNamedItem("width").Value) / 10)
+                                widthOfTable = widthOfTable + (Val(tableContentNode.Attributes.GetNamedItem("width").Value) / 10)
                             Else
                                 ' The ids of hidden columns are collected here, and those columns
                                 ' are deleted only after the table has been created and formatted.
@@ -363,12 +362,12 @@ Partial Module INV
                 If columnCount > 4 And version <= 1 Then columnCount = 4
 
                 'Anzahl der Zeilen:
-                dataNode = doc.GetElementsByTagName("DATA")
-                If Not dataNode Is Nothing Then
-                    dataNode = dataNode(0).ChildNodes
+                dataNodes = doc.GetElementsByTagName("DATA")
+                If Not dataNodes Is Nothing Then
+                    dataNodes = dataNodes(0).ChildNodes
                     tableContentNodeInsert = New List(Of XmlNode)
 
-                    For Each tableContentNode In dataNode
+                    For Each tableContentNode In dataNodes
                         If tableContentNode.Name = "INSERT" Then
 
                             ' Only visible INSERT nodes become rows, in document order.
@@ -383,8 +382,8 @@ Partial Module INV
                         rowCount = rowCount + 1
                         insertRow = Convert.ToInt32(tableContentNode.Attributes.GetNamedItem("row").Value)
 
-                        For Each dataNodes In tableContentRowNodes
-                            If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = insertRow Then
+                        For Each dataNode In tableContentRowNodes
+                            If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = insertRow Then
                                 Exit For
                             End If
                         Next
@@ -414,11 +413,11 @@ Partial Module INV
                     For col = 0 To columnCount - 1
 
                         If version <= 1 Then
-                            dataNodes = tableContentColumnNodes(col)
+                            dataNode = tableContentColumnNodes(col)
                             ' In version 1 templates, the column id plus one names the INSERT
                             ' attribute, so id 0 reads "col1". "col1" is translated, "col2" is
                             ' used as is, and any other column is resolved through GetTableData.
-                            cel = Convert.ToInt16(dataNodes.Attributes.GetNamedItem("id").Value)
+                            cel = Convert.ToInt16(dataNode.Attributes.GetNamedItem("id").Value)
                             cel = cel + 1
                             tmp = "col" + CStr(cel)
                             value = tableContentNode.Attributes.GetNamedItem(tmp).Value
@@ -435,30 +434,30 @@ Partial Module INV
                             ' Cells are taken by position: the col-th child of the INSERT fills
                             ' column col. The child order must therefore match the column order,
                             ' and a missing child leaves the cell empty.
-                            dataNodes = tableContentNode.ChildNodes.Item(col)
+                            dataNode = tableContentNode.ChildNodes.Item(col)
 
-                            If Not dataNodes Is Nothing Then
+                            If Not dataNode Is Nothing Then
 
-                                headlinetype = dataNodes.Attributes.GetNamedItem("type").Value
+                                headlinetype = dataNode.Attributes.GetNamedItem("type").Value
 
-                                tableContentNodeCell = dataNodes.Attributes.GetNamedItem("format")
-                                If tableContentNodeCell Is Nothing Then
+                                formatAttribute = dataNode.Attributes.GetNamedItem("format")
+                                If formatAttribute Is Nothing Then
                                     format = ""
                                 Else
-                                    format = tableContentNodeCell.Value
+                                    format = formatAttribute.Value
                                 End If
 
                                 Select Case headlinetype
                                     Case "lang"
 
-                                        value = Allgemeines.lang.GetText(dataNodes.Attributes.GetNamedItem("value").Value)
+                                        value = Allgemeines.lang.GetText(dataNode.Attributes.GetNamedItem("value").Value)
 
                                     Case "text"
 
-                                        value = dataNodes.Attributes.GetNamedItem("value").Value
+                                        value = dataNode.Attributes.GetNamedItem("value").Value
 
                                     Case "xpath"
-                                        xPath = ReplaceControlCharacter(dataNodes.Attributes.GetNamedItem("value").Value, typ)
+                                        xPath = ReplaceControlCharacter(dataNode.Attributes.GetNamedItem("value").Value, typ)
                                         value = GetValueFromXpath(Allgemeines.xPathNavigator, xPath)
                                         ' Only numeric XPath results are reformatted when a format
                                         ' is given. "xPathError" and non-numeric text pass through
@@ -470,7 +469,7 @@ Partial Module INV
                                             End If
                                         End If
                                     Case Else
-                                        value = dataNodes.Attributes.GetNamedItem("value").Value
+                                        value = dataNode.Attributes.GetNamedItem("value").Value
                                 End Select
                             Else
                                 value = ""
@@ -497,15 +496,15 @@ Partial Module INV
 
                     ' After Exit For the loop variable keeps the matching ROW. If no id matches,
                     ' it holds the last ROW, and that row's height is used.
-                    For Each dataNodes In tableContentRowNodes
-                        If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = insertRow Then
+                    For Each dataNode In tableContentRowNodes
+                        If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = insertRow Then
                             Exit For
                         End If
                     Next
 
                     ' Template sizes are divided by 10 for the Inventor API. For example, a height
                     ' of 8 becomes 0.8.
-                    heights(row) = Val(dataNodes.Attributes.GetNamedItem("height").Value) / 10
+                    heights(row) = Val(dataNode.Attributes.GetNamedItem("height").Value) / 10
                 Next
 
                 ' The table is created with hidden columns included. They are removed further down
@@ -539,33 +538,33 @@ Partial Module INV
                         ' The header font comes from the COLUMNTYPE "font" attribute. Otherwise it
                         ' is looked up through the first column's ROW, then its CELL, taking the
                         ' first entry of the ";"-separated font list.
-                        textcollector = tableContentNodeColumn.Attributes.GetNamedItem("font")
-                        If textcollector Is Nothing Then
+                        optionalAttribute = tableContentNodeColumn.Attributes.GetNamedItem("font")
+                        If optionalAttribute Is Nothing Then
                             insertRow = Convert.ToInt32(tableContentColumnNodes(0).Attributes.GetNamedItem("row").Value)
 
-                            For Each dataNodes In tableContentRowNodes
-                                If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = insertRow Then
+                            For Each dataNode In tableContentRowNodes
+                                If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = insertRow Then
                                     Exit For
                                 End If
                             Next
-                            cellNo = Convert.ToInt32(dataNodes.Attributes.GetNamedItem("cell").Value)
+                            cellNo = Convert.ToInt32(dataNode.Attributes.GetNamedItem("cell").Value)
 
-                            For Each dataNodes In tableContentCellNodes
-                                If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = cellNo Then
+                            For Each dataNode In tableContentCellNodes
+                                If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = cellNo Then
                                     Exit For
                                 End If
                             Next
-                            fontList = dataNodes.Attributes.GetNamedItem("font").Value
+                            fontList = dataNode.Attributes.GetNamedItem("font").Value
                             ' For example, the list "3;5" gives 3. With no ";" in the list, fontID
                             ' keeps the title font.
                             For row = 0 To fontList.Length - 1
                                 If fontList(row) = ";" Then
-                                    fontID = Convert.ToInt32(fontList.Substring(0, row - 0))
+                                    fontID = Convert.ToInt32(fontList.Substring(0, row))
                                     Exit For
                                 End If
                             Next
                         Else
-                            fontID = Convert.ToInt32(textcollector.Value)
+                            fontID = Convert.ToInt32(optionalAttribute.Value)
                         End If
 
                         ' A style whose name is GALBEDOR_FontID plus the same id is reused rather
@@ -591,22 +590,22 @@ Partial Module INV
 
                         insertRow = Convert.ToInt32(Inserts(0).Attributes.GetNamedItem("row").Value)
 
-                        For Each dataNodes In tableContentRowNodes
-                            If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = insertRow Then
+                        For Each dataNode In tableContentRowNodes
+                            If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = insertRow Then
                                 Exit For
                             End If
                         Next
-                        cellNo = Convert.ToInt32(dataNodes.Attributes.GetNamedItem("cell").Value)
+                        cellNo = Convert.ToInt32(dataNode.Attributes.GetNamedItem("cell").Value)
 
-                        For Each dataNodes In tableContentCellNodes
-                            If Convert.ToInt32(dataNodes.Attributes.GetNamedItem("id").Value) = cellNo Then
+                        For Each dataNode In tableContentCellNodes
+                            If Convert.ToInt32(dataNode.Attributes.GetNamedItem("id").Value) = cellNo Then
                                 Exit For
                             End If
                         Next
-                        fontList = dataNodes.Attributes.GetNamedItem("font").Value
+                        fontList = dataNode.Attributes.GetNamedItem("font").Value
                         For row = 0 To fontList.Length - 1
                             If fontList(row) = ";" Then
-                                fontIDContent = Convert.ToInt32(fontList.Substring(0, row - 0))
+                                fontIDContent = Convert.ToInt32(fontList.Substring(0, row))
                                 Exit For
                             End If
                         Next
@@ -647,14 +646,14 @@ Partial Module INV
                 ' Inventor's Columns collection is 1-based, hence col - 1 into the node list.
                 ' Missing or unknown justification values fall back to left.
                 For col = 1 To columnCount
-                    textcollector = tableContentColumnNodes(col - 1).Attributes.GetNamedItem("contentjustification")
-                    If Not textcollector Is Nothing Then
+                    optionalAttribute = tableContentColumnNodes(col - 1).Attributes.GetNamedItem("contentjustification")
+                    If Not optionalAttribute Is Nothing Then
 
-                        If textcollector.Value = "left" Then
+                        If optionalAttribute.Value = "left" Then
                             cTable.Columns.Item(col).ValueHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextLeft
-                        ElseIf textcollector.Value = "center" Then
+                        ElseIf optionalAttribute.Value = "center" Then
                             cTable.Columns.Item(col).ValueHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextCenter
-                        ElseIf textcollector.Value = "right" Then
+                        ElseIf optionalAttribute.Value = "right" Then
                             cTable.Columns.Item(col).ValueHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextRight
                         Else
                             cTable.Columns.Item(col).ValueHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextLeft
@@ -663,14 +662,14 @@ Partial Module INV
                         cTable.Columns.Item(col).ValueHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextLeft
                     End If
                     If heading Then
-                        textcollector = tableContentColumnNodes(col - 1).Attributes.GetNamedItem("headerjustification")
+                        optionalAttribute = tableContentColumnNodes(col - 1).Attributes.GetNamedItem("headerjustification")
 
-                        If Not textcollector Is Nothing Then
-                            If textcollector.Value = "left" Then
+                        If Not optionalAttribute Is Nothing Then
+                            If optionalAttribute.Value = "left" Then
                                 cTable.Columns.Item(col).TitleHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextLeft
-                            ElseIf textcollector.Value = "center" Then
+                            ElseIf optionalAttribute.Value = "center" Then
                                 cTable.Columns.Item(col).TitleHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextCenter
-                            ElseIf textcollector.Value = "right" Then
+                            ElseIf optionalAttribute.Value = "right" Then
                                 cTable.Columns.Item(col).TitleHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextRight
                             Else
                                 cTable.Columns.Item(col).TitleHorizontalJustification = HorizontalTextAlignmentEnum.kAlignTextLeft
@@ -713,8 +712,7 @@ Partial Module INV
                     If SketchedSymbolDefinition Is Nothing Then
                         If Not System.IO.File.Exists(templateDirectory + img) Then
                             If System.IO.File.Exists(My.Application.Info.DirectoryPath + "\" + img) Then
-                                Dim currentTemplate As String = My.Application.Info.DirectoryPath + "\" + img
-                                System.IO.File.Copy(currentTemplate, templateDirectory + img)
+                                System.IO.File.Copy(My.Application.Info.DirectoryPath + "\" + img, templateDirectory + img)
                             End If
                         End If
 
@@ -733,10 +731,10 @@ Partial Module INV
                             ' The symbol is placed 0.1 to the right of the summed visible column
                             ' widths, level with the insert point. For example, pnt.X 2 with width
                             ' 10 gives X 12.1.
-                            oSheet.SketchedSymbols.Add(SketchedSymbolDefinition, oGeometry.CreatePoint2d(pnt.X + widthOfImage + 0.1, pnt.Y))
+                            oSheet.SketchedSymbols.Add(SketchedSymbolDefinition, oGeometry.CreatePoint2d(pnt.X + widthOfTable + 0.1, pnt.Y))
                         End If
                     Else
-                        oSheet.SketchedSymbols.Add(img, oGeometry.CreatePoint2d(pnt.X + widthOfImage + 0.1, pnt.Y))
+                        oSheet.SketchedSymbols.Add(img, oGeometry.CreatePoint2d(pnt.X + widthOfTable + 0.1, pnt.Y))
                     End If
 
                 End If
