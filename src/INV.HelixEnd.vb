@@ -134,8 +134,8 @@ Partial Module INV
                 For i = 0 To arrayGrnd - 1
                     yHilf = pfadArray(i, richtungsArray(1))
                     y = pfadArray(i, richtungsArray(2))
-                    pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(1.5707963267948966) + y * Math.Sin(1.5707963267948966)
-                    pfadArray(i, richtungsArray(2)) = y * Math.Cos(1.5707963267948966) - yHilf * Math.Sin(1.5707963267948966)
+                    pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(Math.PI / 2) + y * Math.Sin(Math.PI / 2)
+                    pfadArray(i, richtungsArray(2)) = y * Math.Cos(Math.PI / 2) - yHilf * Math.Sin(Math.PI / 2)
 
                 Next
             ElseIf richtungsArray(0) = 1 Then       'Nullpunkt muss X abhängig sein richtung y
@@ -146,11 +146,11 @@ Partial Module INV
                     ' 3π/2, which gives (-b, a). In the breite ≤ 0 branch this test is the other
                     ' way round.
                     If richtung = 1 Then
-                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(1.5707963267948966) + y * Math.Sin(1.5707963267948966)
-                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(1.5707963267948966) - yHilf * Math.Sin(1.5707963267948966)
+                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(Math.PI / 2) + y * Math.Sin(Math.PI / 2)
+                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(Math.PI / 2) - yHilf * Math.Sin(Math.PI / 2)
                     Else
-                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(4.71238898038469) + y * Math.Sin(4.71238898038469)
-                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(4.71238898038469) - yHilf * Math.Sin(4.71238898038469)
+                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(3 * Math.PI / 2) + y * Math.Sin(3 * Math.PI / 2)
+                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(3 * Math.PI / 2) - yHilf * Math.Sin(3 * Math.PI / 2)
                     End If
                 Next
             End If
@@ -267,8 +267,8 @@ Partial Module INV
                 For i = 0 To arrayGrnd - 1
                     yHilf = pfadArray(i, richtungsArray(1))
                     y = pfadArray(i, richtungsArray(2))
-                    pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(1.5707963267948966) + y * Math.Sin(1.5707963267948966)
-                    pfadArray(i, richtungsArray(2)) = y * Math.Cos(1.5707963267948966) - yHilf * Math.Sin(1.5707963267948966)
+                    pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(Math.PI / 2) + y * Math.Sin(Math.PI / 2)
+                    pfadArray(i, richtungsArray(2)) = y * Math.Cos(Math.PI / 2) - yHilf * Math.Sin(Math.PI / 2)
 
                 Next
             ElseIf richtungsArray(0) = 1 Then       'Nullpunkt muss X abhängig sein richtung y
@@ -278,11 +278,11 @@ Partial Module INV
                     ' This is the reverse of the breite > 0 branch: here richtung = -1 gets π/2
                     ' and richtung = 1 gets 3π/2.
                     If richtung = -1 Then
-                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(1.5707963267948966) + y * Math.Sin(1.5707963267948966)
-                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(1.5707963267948966) - yHilf * Math.Sin(1.5707963267948966)
+                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(Math.PI / 2) + y * Math.Sin(Math.PI / 2)
+                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(Math.PI / 2) - yHilf * Math.Sin(Math.PI / 2)
                     Else
-                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(4.71238898038469) + y * Math.Sin(4.71238898038469)
-                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(4.71238898038469) - yHilf * Math.Sin(4.71238898038469)
+                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(3 * Math.PI / 2) + y * Math.Sin(3 * Math.PI / 2)
+                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(3 * Math.PI / 2) - yHilf * Math.Sin(3 * Math.PI / 2)
                     End If
                 Next
             End If
@@ -407,8 +407,8 @@ Partial Module INV
                 For i = 0 To arrayGrnd - 1
                     yHilf = pfadArray(i, richtungsArray(1))
                     y = pfadArray(i, richtungsArray(2))
-                    pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(1.5707963267948966) + y * Math.Sin(1.5707963267948966)
-                    pfadArray(i, richtungsArray(2)) = y * Math.Cos(1.5707963267948966) - yHilf * Math.Sin(1.5707963267948966)
+                    pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(Math.PI / 2) + y * Math.Sin(Math.PI / 2)
+                    pfadArray(i, richtungsArray(2)) = y * Math.Cos(Math.PI / 2) - yHilf * Math.Sin(Math.PI / 2)
 
                 Next
             ElseIf richtungsArray(0) = 1 Then       'Nullpunkt muss X abhängig sein richtung y
@@ -416,11 +416,11 @@ Partial Module INV
                     yHilf = pfadArray(i, richtungsArray(1))
                     y = pfadArray(i, richtungsArray(2))
                     If richtung = 1 Then
-                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(1.5707963267948966) + y * Math.Sin(1.5707963267948966)
-                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(1.5707963267948966) - yHilf * Math.Sin(1.5707963267948966)
+                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(Math.PI / 2) + y * Math.Sin(Math.PI / 2)
+                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(Math.PI / 2) - yHilf * Math.Sin(Math.PI / 2)
                     Else
-                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(4.71238898038469) + y * Math.Sin(4.71238898038469)
-                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(4.71238898038469) - yHilf * Math.Sin(4.71238898038469)
+                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(3 * Math.PI / 2) + y * Math.Sin(3 * Math.PI / 2)
+                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(3 * Math.PI / 2) - yHilf * Math.Sin(3 * Math.PI / 2)
                     End If
                 Next
             End If
@@ -570,8 +570,8 @@ Partial Module INV
                 For i = 0 To arrayGrnd - 1
                     yHilf = pfadArray(i, richtungsArray(1))
                     y = pfadArray(i, richtungsArray(2))
-                    pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(1.5707963267948966) + y * Math.Sin(1.5707963267948966)
-                    pfadArray(i, richtungsArray(2)) = y * Math.Cos(1.5707963267948966) - yHilf * Math.Sin(1.5707963267948966)
+                    pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(Math.PI / 2) + y * Math.Sin(Math.PI / 2)
+                    pfadArray(i, richtungsArray(2)) = y * Math.Cos(Math.PI / 2) - yHilf * Math.Sin(Math.PI / 2)
 
                 Next
             ElseIf richtungsArray(0) = 1 Then       'Nullpunkt muss X abhängig sein richtung y
@@ -579,11 +579,11 @@ Partial Module INV
                     yHilf = pfadArray(i, richtungsArray(1))
                     y = pfadArray(i, richtungsArray(2))
                     If richtung = -1 Then
-                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(1.5707963267948966) + y * Math.Sin(1.5707963267948966)
-                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(1.5707963267948966) - yHilf * Math.Sin(1.5707963267948966)
+                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(Math.PI / 2) + y * Math.Sin(Math.PI / 2)
+                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(Math.PI / 2) - yHilf * Math.Sin(Math.PI / 2)
                     Else
-                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(4.71238898038469) + y * Math.Sin(4.71238898038469)
-                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(4.71238898038469) - yHilf * Math.Sin(4.71238898038469)
+                        pfadArray(i, richtungsArray(1)) = yHilf * Math.Cos(3 * Math.PI / 2) + y * Math.Sin(3 * Math.PI / 2)
+                        pfadArray(i, richtungsArray(2)) = y * Math.Cos(3 * Math.PI / 2) - yHilf * Math.Sin(3 * Math.PI / 2)
                     End If
                 Next
             End If
