@@ -17,7 +17,7 @@ Partial Module INV
 
         'EP: Anzahl der Durchläufe
         'z: momentane aktuelle Zeile von Pfadarray
-        Dim Endpunkt As Double
+        Dim radiusVerhaeltnis As Double
         Dim EP As Integer
         ' z is Short, so EP − 1 must stay within 32767, which means a path under about 3276 long
         ' at 0.1 per row. Larger bounds throw an OverflowException on the loop counter.
@@ -188,22 +188,22 @@ Partial Module INV
                 'Kreisumfang / Schraegung -> Kreisschleifen
                 Dim schraegeAnzahl1 As Double
                 Dim ParallelfahrtJ1 As Double
-                Dim Winkel2 As Double
+                Dim HorizontalverschiebeJ1 As Double
 
                 ' This ratio turns the travelled length into hJ below. It needs breite > 0, which
                 ' the outer test ensures.
-                Endpunkt = fraeserRadius / breite
+                radiusVerhaeltnis = fraeserRadius / breite
                 schraegeAnzahl1 = EP - zaehler
                 ' The *10 and /10 cancel. The step is fraeserRadius − breite spread over the
                 ' schraegeAnzahl1 rows from zaehler to EP − 1.
                 ParallelfahrtJ1 = ((fraeserRadius - breite) * 10 / schraegeAnzahl1) / 10
-                ' Winkel2 is applied before it grows, so row zaehler gets no shift and the last
+                ' HorizontalverschiebeJ1 is applied before it grows, so row zaehler gets no shift and the last
                 ' row gets (schraegeAnzahl1 − 1) steps. For richtung 1 or −1 every branch below
                 ' moves the axial coordinate against richtung, shortening the travel along the
                 ' axis. Example: fraeserRadius 3, breite 1 and auslauf 0.25 give EP 33, zaehler 2
                 ' and 31 rows. The step is 2/31 ≈ 0.065, and the last row is pulled back by 30
                 ' steps ≈ 1.94.
-                Winkel2 = 0
+                HorizontalverschiebeJ1 = 0
 
 
                 '---------------------------------------------------------------
@@ -217,7 +217,7 @@ Partial Module INV
                     ' Example: fraeserRadius 3 and breite 1 give 1.5/3 = 0.5 fifteen rows in, and
                     ' 3.0/3 = 1 thirty rows in.
                     hJ = (z - zaehler) / 10 'Fahrtanteil während der Schraeung
-                    hJ = hJ / Endpunkt
+                    hJ = hJ / radiusVerhaeltnis
                     If hJ > breite Then
                         hJ = breite 'Cornerradius ganz durchfahren
                     End If
@@ -232,12 +232,12 @@ Partial Module INV
                     If richtungsArray(0) = 0 Then
                         If linksschraeg = True Then
                             If schraegungsrichtung = True Then
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                             Else
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                             End If
                             'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                            Winkel2 += ParallelfahrtJ1
+                            HorizontalverschiebeJ1 += ParallelfahrtJ1
                             ' This angle equals the helix angle seite2·PI of the same row,
                             ' 2π·(z/10)/helPitch (9° per row for helPitch 4), and it is taken from
                             ' z, not z − zaehler. With the rotation above, every branch adds
@@ -247,12 +247,12 @@ Partial Module INV
                             pfadArray(z, richtungsArray(2)) -= hDelta * Sin(((360 / (helPitch * 10)) * z) * PI / 180)
                         Else
                             If schraegungsrichtung = True Then
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                             Else
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                             End If
                             'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                            Winkel2 += ParallelfahrtJ1
+                            HorizontalverschiebeJ1 += ParallelfahrtJ1
                             pfadArray(z, richtungsArray(1)) += hDelta * Cos(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
                             pfadArray(z, richtungsArray(2)) -= hDelta * Sin(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
                         End If
@@ -260,32 +260,32 @@ Partial Module INV
                     ElseIf richtungsArray(0) = 1 Then
                         If schraegungsrichtung = True Then
                             If linksschraeg = True Then
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                                 'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                                Winkel2 += ParallelfahrtJ1
+                                HorizontalverschiebeJ1 += ParallelfahrtJ1
                                 pfadArray(z, richtungsArray(1)) -= hDelta * Cos(((360 / (helPitch * 10)) * z) * PI / 180)
                                 pfadArray(z, richtungsArray(2)) += hDelta * Sin(((360 / (helPitch * 10)) * z) * PI / 180)
 
                             Else
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                                 'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                                Winkel2 += ParallelfahrtJ1
+                                HorizontalverschiebeJ1 += ParallelfahrtJ1
                                 pfadArray(z, richtungsArray(1)) += hDelta * Cos(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
                                 pfadArray(z, richtungsArray(2)) -= hDelta * Sin(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
 
                             End If
                         Else
                             If linksschraeg = True Then
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                                 'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                                Winkel2 += ParallelfahrtJ1
+                                HorizontalverschiebeJ1 += ParallelfahrtJ1
                                 pfadArray(z, richtungsArray(1)) += hDelta * Cos(((360 / (helPitch * 10)) * z) * PI / 180)
                                 pfadArray(z, richtungsArray(2)) -= hDelta * Sin(((360 / (helPitch * 10)) * z) * PI / 180)
 
                             Else
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                                 'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                                Winkel2 += ParallelfahrtJ1
+                                HorizontalverschiebeJ1 += ParallelfahrtJ1
                                 pfadArray(z, richtungsArray(1)) -= hDelta * Cos(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
                                 pfadArray(z, richtungsArray(2)) += hDelta * Sin(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
 
@@ -296,22 +296,22 @@ Partial Module INV
                     ElseIf richtungsArray(0) = 2 Then
                         If linksschraeg = True Then
                             If schraegungsrichtung = True Then
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                             Else
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                             End If
                             'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                            Winkel2 += ParallelfahrtJ1
+                            HorizontalverschiebeJ1 += ParallelfahrtJ1
                             pfadArray(z, richtungsArray(1)) += hDelta * Sin(((360 / (helPitch * 10)) * z) * PI / 180)
                             pfadArray(z, richtungsArray(2)) += hDelta * Cos(((360 / (helPitch * 10)) * z) * PI / 180)
                         Else
                             If schraegungsrichtung = True Then
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                             Else
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                             End If
                             'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                            Winkel2 += ParallelfahrtJ1
+                            HorizontalverschiebeJ1 += ParallelfahrtJ1
                             pfadArray(z, richtungsArray(1)) += hDelta * Sin((-1) * ((360 / (helPitch * 10)) * z * PI / 180))
                             pfadArray(z, richtungsArray(2)) += hDelta * Cos((-1) * ((360 / (helPitch * 10)) * z * PI / 180))
 
@@ -412,22 +412,22 @@ Partial Module INV
                 'Kreisumfang / Schraegung -> Kreisschleifen
                 Dim schraegeAnzahl1 As Double
                 Dim ParallelfahrtJ1 As Double
-                Dim Winkel2 As Double
+                Dim HorizontalverschiebeJ1 As Double
 
 
-                Endpunkt = fraeserRadius / breite
+                radiusVerhaeltnis = fraeserRadius / breite
 
                 ' zaehler keeps its default of 0 in this branch. So the count spans all EP rows,
                 ' and the shift and hJ below start at row 0.
                 schraegeAnzahl1 = EP - zaehler
                 ParallelfahrtJ1 = ((fraeserRadius - breite) * 10 / schraegeAnzahl1) / 10
-                Winkel2 = 0
+                HorizontalverschiebeJ1 = 0
 
                 For z = 0 To EP - 1
 
                     ' Without run-out the corner starts at row 0, so hJ is measured from there.
                     hJ = (z / 10)   'Fahrtanteil während der Schraeung
-                    hJ = hJ / Endpunkt
+                    hJ = hJ / radiusVerhaeltnis
                     If hJ > breite Then
                         hJ = breite 'Cornerradius ganz durchfahren
                     End If
@@ -438,22 +438,22 @@ Partial Module INV
                     If richtungsArray(0) = 0 Then
                         If linksschraeg = True Then
                             If schraegungsrichtung = True Then
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                             Else
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                             End If
                             'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                            Winkel2 += ParallelfahrtJ1
+                            HorizontalverschiebeJ1 += ParallelfahrtJ1
                             pfadArray(z, richtungsArray(1)) += hDelta * Cos(((360 / (helPitch * 10)) * z) * PI / 180)
                             pfadArray(z, richtungsArray(2)) -= hDelta * Sin(((360 / (helPitch * 10)) * z) * PI / 180)
                         Else
                             If schraegungsrichtung = True Then
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                             Else
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                             End If
                             'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                            Winkel2 += ParallelfahrtJ1
+                            HorizontalverschiebeJ1 += ParallelfahrtJ1
                             pfadArray(z, richtungsArray(1)) += hDelta * Cos(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
                             pfadArray(z, richtungsArray(2)) -= hDelta * Sin(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
                         End If
@@ -461,32 +461,32 @@ Partial Module INV
                     ElseIf richtungsArray(0) = 1 Then
                         If schraegungsrichtung = True Then
                             If linksschraeg = True Then
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                                 'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                                Winkel2 += ParallelfahrtJ1
+                                HorizontalverschiebeJ1 += ParallelfahrtJ1
                                 pfadArray(z, richtungsArray(1)) -= hDelta * Cos(((360 / (helPitch * 10)) * z) * PI / 180)
                                 pfadArray(z, richtungsArray(2)) += hDelta * Sin(((360 / (helPitch * 10)) * z) * PI / 180)
 
                             Else
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                                 'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                                Winkel2 += ParallelfahrtJ1
+                                HorizontalverschiebeJ1 += ParallelfahrtJ1
                                 pfadArray(z, richtungsArray(1)) += hDelta * Cos(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
                                 pfadArray(z, richtungsArray(2)) -= hDelta * Sin(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
 
                             End If
                         Else
                             If linksschraeg = True Then
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                                 'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                                Winkel2 += ParallelfahrtJ1
+                                HorizontalverschiebeJ1 += ParallelfahrtJ1
                                 pfadArray(z, richtungsArray(1)) += hDelta * Cos(((360 / (helPitch * 10)) * z) * PI / 180)
                                 pfadArray(z, richtungsArray(2)) -= hDelta * Sin(((360 / (helPitch * 10)) * z) * PI / 180)
 
                             Else
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                                 'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                                Winkel2 += ParallelfahrtJ1
+                                HorizontalverschiebeJ1 += ParallelfahrtJ1
                                 pfadArray(z, richtungsArray(1)) -= hDelta * Cos(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
                                 pfadArray(z, richtungsArray(2)) += hDelta * Sin(((-1) * ((360 / (helPitch * 10)) * z)) * PI / 180)
 
@@ -497,22 +497,22 @@ Partial Module INV
                     ElseIf richtungsArray(0) = 2 Then
                         If linksschraeg = True Then
                             If schraegungsrichtung = True Then
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                             Else
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                             End If
                             'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                            Winkel2 += ParallelfahrtJ1
+                            HorizontalverschiebeJ1 += ParallelfahrtJ1
                             pfadArray(z, richtungsArray(1)) += hDelta * Sin(((360 / (helPitch * 10)) * z) * PI / 180)
                             pfadArray(z, richtungsArray(2)) += hDelta * Cos(((360 / (helPitch * 10)) * z) * PI / 180)
                         Else
                             If schraegungsrichtung = True Then
-                                pfadArray(z, richtungsArray(0)) += Winkel2
+                                pfadArray(z, richtungsArray(0)) += HorizontalverschiebeJ1
                             Else
-                                pfadArray(z, richtungsArray(0)) -= Winkel2
+                                pfadArray(z, richtungsArray(0)) -= HorizontalverschiebeJ1
                             End If
                             'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
-                            Winkel2 += ParallelfahrtJ1
+                            HorizontalverschiebeJ1 += ParallelfahrtJ1
                             pfadArray(z, richtungsArray(1)) += hDelta * Sin((-1) * ((360 / (helPitch * 10)) * z * PI / 180))
                             pfadArray(z, richtungsArray(2)) += hDelta * Cos((-1) * ((360 / (helPitch * 10)) * z * PI / 180))
 
