@@ -307,10 +307,10 @@ Partial Module INV
         Dim polWinkelGZ As Double
         Dim arrayGrnd As Integer
         Dim i As Short, j As Double, y As Double, yHilf As Double
-        Dim schraegungswinkelX As Double
-        Dim schraegungswinkelY As Double
-        Dim neigungswinkel As Double
-        Dim neigungswinkelJ As Double
+        Dim ParallelfahrtJ1 As Double
+        Dim HorizontalverschiebeJ1 As Double
+        Dim radiusVerhaeltnis As Double
+        Dim schraegeAnzahl1 As Double
         Dim schrRichtung As Boolean
 
         If richtung = 1 Then
@@ -429,20 +429,20 @@ Partial Module INV
             ' past the tooth end. With fraeserRadius 3 and breite 2 it is 1.5, so a point 1.5 past
             ' the end gets j = 1 and a sag of 0.268. The branch ensures breite > 0, so this
             ' division is defined.
-            neigungswinkel = (fraeserRadius) / breite
-            neigungswinkelJ = ((arrayGrnd - Übergangspunkt))
+            radiusVerhaeltnis = (fraeserRadius) / breite
+            schraegeAnzahl1 = ((arrayGrnd - Übergangspunkt))
             ' This is the axial shift per run-out point, (fraeserRadius - breite) / (arrayGrnd -
-            ' Übergangspunkt); the ·10 and /10 cancel. neigungswinkelJ counts the run-out points
+            ' Übergangspunkt); the ·10 and /10 cancel. schraegeAnzahl1 counts the run-out points
             ' including the tooth-end point. With fraeserRadius 3, breite 2 and ZahnBreite 10
             ' there are 31 points, so the step is 1/31 ≈ 0.032.
-            schraegungswinkelX = (((fraeserRadius - breite) * 10) / neigungswinkelJ) / 10
+            ParallelfahrtJ1 = (((fraeserRadius - breite) * 10) / schraegeAnzahl1) / 10
             ' The shift starts at zero and accumulates across the loop below.
-            schraegungswinkelY = 0
+            HorizontalverschiebeJ1 = 0
 
             For i = Übergangspunkt To arrayGrnd - 1
                 ' Linear
                 j = (i - Übergangspunkt) / 10
-                j = j / neigungswinkel
+                j = j / radiusVerhaeltnis
                 If j > breite Then j = breite
                 y = Math.Sqrt(breite * breite - j * j)
                 y = breite - y
@@ -453,20 +453,20 @@ Partial Module INV
                             ' The shift is applied before it grows, so the tooth-end point moves
                             ' by 0 and the last point by (count - 1) steps, about 0.97 in the
                             ' example above. Its sign is set by the two hand flags together.
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + schraegungswinkelY
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + HorizontalverschiebeJ1
                         Else
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - schraegungswinkelY
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - HorizontalverschiebeJ1
                         End If
-                        schraegungswinkelY = schraegungswinkelY + schraegungswinkelX
+                        HorizontalverschiebeJ1 = HorizontalverschiebeJ1 + ParallelfahrtJ1
                         pfadArray(i, richtungsArray(1)) = pfadArray(i, richtungsArray(1)) + y * Math.Cos(((360 / (helPitch * 10) * (i)) * -1) * Math.PI / 180)
                         pfadArray(i, richtungsArray(2)) = pfadArray(i, richtungsArray(2)) - y * Math.Sin(((360 / (helPitch * 10) * (i)) * -1) * Math.PI / 180)
                     Else
                         If schraegungsrichtung Then
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - schraegungswinkelY
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - HorizontalverschiebeJ1
                         Else
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + schraegungswinkelY
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + HorizontalverschiebeJ1
                         End If
-                        schraegungswinkelY = schraegungswinkelY + schraegungswinkelX
+                        HorizontalverschiebeJ1 = HorizontalverschiebeJ1 + ParallelfahrtJ1
                         pfadArray(i, richtungsArray(1)) = pfadArray(i, richtungsArray(1)) + y * Math.Cos((360 / (helPitch * 10) * (i)) * Math.PI / 180)
                         pfadArray(i, richtungsArray(2)) = pfadArray(i, richtungsArray(2)) - y * Math.Sin((360 / (helPitch * 10) * (i)) * Math.PI / 180)
                     End If
@@ -474,25 +474,25 @@ Partial Module INV
                 ElseIf richtungsArray(0) = 1 Then 'y
                     If schraegungsrichtung Then 'Schraegungsrichtung links
                         If schrRichtung Then
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + schraegungswinkelY
-                            schraegungswinkelY = schraegungswinkelY + schraegungswinkelX
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + HorizontalverschiebeJ1
+                            HorizontalverschiebeJ1 = HorizontalverschiebeJ1 + ParallelfahrtJ1
                             pfadArray(i, richtungsArray(1)) = pfadArray(i, richtungsArray(1)) - y * Math.Cos(((360 / (helPitch * 10) * (i)) * -1) * Math.PI / 180)
                             pfadArray(i, richtungsArray(2)) = pfadArray(i, richtungsArray(2)) + y * Math.Sin(((360 / (helPitch * 10) * (i)) * -1) * Math.PI / 180)
                         Else
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - schraegungswinkelY
-                            schraegungswinkelY = schraegungswinkelY + schraegungswinkelX
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - HorizontalverschiebeJ1
+                            HorizontalverschiebeJ1 = HorizontalverschiebeJ1 + ParallelfahrtJ1
                             pfadArray(i, richtungsArray(1)) = pfadArray(i, richtungsArray(1)) + y * Math.Cos((360 / (helPitch * 10) * (i)) * Math.PI / 180)
                             pfadArray(i, richtungsArray(2)) = pfadArray(i, richtungsArray(2)) - y * Math.Sin((360 / (helPitch * 10) * (i)) * Math.PI / 180)
                         End If
                     Else
                         If schrRichtung Then
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - schraegungswinkelY
-                            schraegungswinkelY = schraegungswinkelY + schraegungswinkelX
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - HorizontalverschiebeJ1
+                            HorizontalverschiebeJ1 = HorizontalverschiebeJ1 + ParallelfahrtJ1
                             pfadArray(i, richtungsArray(1)) = pfadArray(i, richtungsArray(1)) + y * Math.Cos(((360 / (helPitch * 10) * (i)) * -1) * Math.PI / 180)
                             pfadArray(i, richtungsArray(2)) = pfadArray(i, richtungsArray(2)) - y * Math.Sin(((360 / (helPitch * 10) * (i)) * -1) * Math.PI / 180)
                         Else
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + schraegungswinkelY
-                            schraegungswinkelY = schraegungswinkelY + schraegungswinkelX
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + HorizontalverschiebeJ1
+                            HorizontalverschiebeJ1 = HorizontalverschiebeJ1 + ParallelfahrtJ1
                             pfadArray(i, richtungsArray(1)) = pfadArray(i, richtungsArray(1)) - y * Math.Cos((360 / (helPitch * 10) * (i)) * Math.PI / 180)
                             pfadArray(i, richtungsArray(2)) = pfadArray(i, richtungsArray(2)) + y * Math.Sin((360 / (helPitch * 10) * (i)) * Math.PI / 180)
                         End If
@@ -500,20 +500,20 @@ Partial Module INV
                 ElseIf richtungsArray(0) = 2 Then   'z
                     If schrRichtung Then 'Schraegungsrichtung links
                         If schraegungsrichtung Then
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + schraegungswinkelY
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + HorizontalverschiebeJ1
                         Else
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - schraegungswinkelY
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - HorizontalverschiebeJ1
                         End If
-                        schraegungswinkelY = schraegungswinkelY + schraegungswinkelX
+                        HorizontalverschiebeJ1 = HorizontalverschiebeJ1 + ParallelfahrtJ1
                         pfadArray(i, richtungsArray(1)) = pfadArray(i, richtungsArray(1)) + y * Math.Sin(((360 / (helPitch * 10) * (i)) * -1) * Math.PI / 180)
                         pfadArray(i, richtungsArray(2)) = pfadArray(i, richtungsArray(2)) + y * Math.Cos(((360 / (helPitch * 10) * (i)) * -1) * Math.PI / 180)
                     Else
                         If schraegungsrichtung Then
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - schraegungswinkelY
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) - HorizontalverschiebeJ1
                         Else
-                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + schraegungswinkelY
+                            pfadArray(i, richtungsArray(0)) = pfadArray(i, richtungsArray(0)) + HorizontalverschiebeJ1
                         End If
-                        schraegungswinkelY = schraegungswinkelY + schraegungswinkelX
+                        HorizontalverschiebeJ1 = HorizontalverschiebeJ1 + ParallelfahrtJ1
                         pfadArray(i, richtungsArray(1)) = pfadArray(i, richtungsArray(1)) + y * Math.Sin((360 / (helPitch * 10) * (i)) * Math.PI / 180)
                         pfadArray(i, richtungsArray(2)) = pfadArray(i, richtungsArray(2)) + y * Math.Cos((360 / (helPitch * 10) * (i)) * Math.PI / 180)
                     End If
