@@ -42,7 +42,7 @@ Partial Module INV
         Dim pocket_up_down As Boolean
         Dim rechtsdrehend As Boolean
         Dim axe As Integer() = New Integer(2) {}
-        Dim f As Double
+        Dim richtung As Double
         Dim x As Double
         Dim y As Double
         Dim XArray(,) As Double = New Double(0, 0) {}
@@ -57,7 +57,7 @@ Partial Module INV
         ' rootY. These defaults apply when oface is neither a face nor a work plane, or when its
         ' normal is not axis-aligned.
         axe(0) = 2 : axe(1) = 0 : axe(2) = 1
-        f = -1
+        richtung = -1
         ' Values from gear are in millimetres and the API works in centimetres, hence /10. The
         ' sign of z is dropped. Example: p_x = 12.5 and z = -8 give 1.25 * 8 = 10 cm of height per
         ' revolution.
@@ -68,19 +68,19 @@ Partial Module INV
 
         'Richtung des Auszuges
         If TypeOf oface Is Face Then
-            ' Only a face whose normal lies exactly on a model axis changes axe and f; an oblique
+            ' Only a face whose normal lies exactly on a model axis changes axe and richtung; an oblique
             ' face keeps the Z defaults set above. A unit normal has at most one component of
             ' magnitude 1, so at most one of these three blocks takes effect.
             If Math.Abs(oface.Geometry.Normal.x) = 1 Then
                 axe(0) = 0 : axe(1) = 1 : axe(2) = 2
-                ' For a face, f ends up as the negated outward normal component in both branches.
+                ' For a face, richtung ends up as the negated outward normal component in both branches.
                 ' When IsParamReversed is set, the face's outward normal is opposite to the
                 ' surface normal, so taking the sign unchanged gives the same result.
                 ' pocket_up_down only records which case applied.
                 If Math.Abs(oface.Geometry.Normal.x) = 1 And Not oface.IsParamReversed Then
-                    pocket_up_down = True : f = oface.Geometry.Normal.x * -1
+                    pocket_up_down = True : richtung = oface.Geometry.Normal.x * -1
                 Else
-                    pocket_up_down = False : f = oface.Geometry.Normal.x
+                    pocket_up_down = False : richtung = oface.Geometry.Normal.x
                 End If
             End If
 
@@ -88,31 +88,31 @@ Partial Module INV
             If Math.Abs(oface.Geometry.Normal.y) = 1 Then
                 axe(0) = 1 : axe(1) = 2 : axe(2) = 0
                 If Math.Abs(oface.Geometry.Normal.y) = 1 And Not oface.IsParamReversed Then
-                    pocket_up_down = True : f = oface.Geometry.Normal.y * -1
+                    pocket_up_down = True : richtung = oface.Geometry.Normal.y * -1
                 Else
-                    pocket_up_down = False : f = oface.Geometry.Normal.y
+                    pocket_up_down = False : richtung = oface.Geometry.Normal.y
                 End If
             End If
 
             If Math.Abs(oface.Geometry.Normal.z) = 1 Then
                 axe(0) = 2 : axe(1) = 0 : axe(2) = 1
                 If Math.Abs(oface.Geometry.Normal.z) = 1 And Not oface.IsParamReversed Then
-                    pocket_up_down = True : f = oface.Geometry.Normal.z * -1
+                    pocket_up_down = True : richtung = oface.Geometry.Normal.z * -1
                 Else
-                    pocket_up_down = False : f = oface.Geometry.Normal.z
+                    pocket_up_down = False : richtung = oface.Geometry.Normal.z
                 End If
             End If
         ElseIf TypeOf oface Is WorkPlane Then
             ' A work plane has no material side, so the sign of its normal alone decides: +1 gives
-            ' f = -1, and -1 gives f = 1.
+            ' richtung = -1, and -1 gives richtung = 1.
             If Math.Abs(oface.Plane.Normal.x) = 1 Then
                 axe(0) = 0 : axe(1) = 1 : axe(2) = 2
                 If oface.Plane.Normal.x = 1 Then
                     pocket_up_down = True
-                    f = -1
+                    richtung = -1
                 ElseIf oface.Plane.Normal.x = -1 Then
                     pocket_up_down = False
-                    f = 1
+                    richtung = 1
                 End If
             End If
 
@@ -120,10 +120,10 @@ Partial Module INV
                 axe(0) = 1 : axe(1) = 2 : axe(2) = 0
                 If oface.Plane.Normal.y = 1 Then
                     pocket_up_down = True
-                    f = -1
+                    richtung = -1
                 ElseIf oface.Plane.Normal.y = -1 Then
                     pocket_up_down = False
-                    f = 1
+                    richtung = 1
                 End If
             End If
 
@@ -131,10 +131,10 @@ Partial Module INV
                 axe(0) = 2 : axe(1) = 0 : axe(2) = 1
                 If oface.Plane.Normal.z = 1 Then
                     pocket_up_down = True
-                    f = -1
+                    richtung = -1
                 ElseIf oface.Plane.Normal.z = -1 Then
                     pocket_up_down = False
-                    f = 1
+                    richtung = 1
                 End If
             End If
 
@@ -171,10 +171,10 @@ Partial Module INV
                     y = gear.FUarray(gear.FUlength / 2).y / 10
                 End If
 
-                ' The start spiral is computed with -f, while the end spiral further down uses f.
+                ' The start spiral is computed with -richtung, while the end spiral further down uses richtung.
                 ' The start run-out is therefore built in the opposite axial sense to the width
                 ' part.
-                Call SpiralberechnungAnfangFuss(y, pitch, fraeserRadius, gear.schraegungsrichtung, XArray, auslauf1, f * -1, axe)
+                Call SpiralberechnungAnfangFuss(y, pitch, fraeserRadius, gear.schraegungsrichtung, XArray, auslauf1, richtung * -1, axe)
 
                 ' The anchor is added to the 2D tooth sketch and then included in a 3D sketch,
                 ' because the included point gives its position in model space. 2D sketch
@@ -377,7 +377,7 @@ Partial Module INV
 
                 ' XArray is refilled here for the tip curve. The root splines are unaffected
                 ' because their coordinates were already copied into point objects.
-                Call SpiralberechnungAnfangKopf(minusAbstand, pitch, spiel, gear.schraegungsrichtung, XArray, auslauf1, f * -1, axe)
+                Call SpiralberechnungAnfangKopf(minusAbstand, pitch, spiel, gear.schraegungsrichtung, XArray, auslauf1, richtung * -1, axe)
 
                 If gear.tool_index = 2 Then 'Schaufelradfräser
                     x = gear.StartKonstruierteEvolvente.x / 10
@@ -581,7 +581,7 @@ Partial Module INV
             End If
             ' The end spiral covers hoehe, which is the width plus auslauf2. Example: b = 30 and
             ' auslauf2 = 0.5 give hoehe 3.5.
-            Call SpiralberechnungEndeFuss(Y2, pitch, fraeserRadius, gear.schraegungsrichtung, XArray, hoehe, f, axe)
+            Call SpiralberechnungEndeFuss(Y2, pitch, fraeserRadius, gear.schraegungsrichtung, XArray, hoehe, richtung, axe)
 
             objNewPoint = objTG.CreatePoint2d(X2, Y2)
             objSketchPoint(0) = objPoints.Add(objNewPoint, True)
@@ -764,8 +764,8 @@ Partial Module INV
             ' branch for spiel above but keeps its radius positive here.
             If gear.z < 0 Then : minusAbstand1 = minusAbstand1 * -1 : End If
 
-            ' The tip spiral uses f, matching the root spiral of this part.
-            Call SpiralberechnungEndeKopf(minusAbstand1, pitch, spiel, gear.schraegungsrichtung, XArray, hoehe, f, axe)
+            ' The tip spiral uses richtung, matching the root spiral of this part.
+            Call SpiralberechnungEndeKopf(minusAbstand1, pitch, spiel, gear.schraegungsrichtung, XArray, hoehe, richtung, axe)
 
             If (gear.tool_index = 2) Then
                 x = gear.StartKonstruierteEvolvente.x / 10
