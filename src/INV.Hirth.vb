@@ -66,8 +66,8 @@ Partial Module INV
                 Document = InvApp.Documents.Add(DocumentTypeEnum.kPartDocumentObject, InvApp.GetTemplateFile(DocumentTypeEnum.kPartDocumentObject, SystemOfMeasureEnum.kDefaultSystemOfMeasure, DraftingStandardEnum.kDefault_DraftingStandard), True)
             End If
 
-            ' Projected curves must stay normal geometry to form the profile at 133. The user's
-            ' setting is restored at 161.
+            ' Projected curves must stay normal geometry to form the profile below. The user's
+            ' setting is restored at the end.
             DeactivateProjectObjectsAsConstructionGeometry()
 
             Durchmesserdifferenz_radien = hirth.zahnspitzenSpiel + hirth.zahnfussradius 'vorher zahnflankenspiel
