@@ -35,7 +35,7 @@ Partial Module INV
     ''' Inventor stores lengths in centimetres.
     ''' </summary>
     Sub SwgearChange(ByRef InvApp As Inventor.Application, ByRef gobjDocument As Inventor.PartDocument, ByRef zahnFeature As Object)
-        Dim objdeBaseProfile As Profile
+        Dim objBaseProfile As Profile
         Dim intI As Integer
         Dim intMax As Integer
         Dim objBaseSketch As PlanarSketch
@@ -62,7 +62,7 @@ Partial Module INV
         Dim oAttrib As Inventor.Attribute = Nothing
         Dim txt As String = ""
         Dim d1d2 As Double
-        Dim eRad As Double
+        Dim bohrungDurchmesser As Double
         Dim RD As Boolean
         Dim Innen_RD As Boolean
         Dim zahnAnz_Tg As Integer
@@ -101,8 +101,8 @@ Partial Module INV
         RD = False
 
         Innen_RD = False
-        objdeBaseProfile = zahnFeature.Profile
-        objBaseSketch = objdeBaseProfile.Parent
+        objBaseProfile = zahnFeature.Profile
+        objBaseSketch = objBaseProfile.Parent
         ' Only splines, lines and arcs are removed here. Circles and points stay in the sketch.
         For Each objSkSpline As SketchSpline In objBaseSketch.SketchSplines
             objSkSpline.Delete()
@@ -129,29 +129,29 @@ Partial Module INV
             objParameter.Value = gear.b / 10
         Else
 
-            ' par2_tg is p_x times the tooth count in cm, and par1_tg is the number of revolutions
+            ' steigung is p_x times the tooth count in cm, and umdrehungen is the number of revolutions
             ' over the face width. With b 20, p_x 10 and z 20 this gives 20 cm and 0.1. p_x and z
             ' must be non-zero.
-            Dim par2_tg As Double = gear.p_x / 10 * Abs(gear.z)
+            Dim steigung As Double = gear.p_x / 10 * Abs(gear.z)
 
-            Dim par1_tg As Double = gear.b / 10 / par2_tg
-            zahnFeature.SetRevolutionAndHeightExtent(par1_tg, gear.b / 10)
+            Dim umdrehungen As Double = gear.b / 10 / steigung
+            zahnFeature.SetRevolutionAndHeightExtent(umdrehungen, gear.b / 10)
             zahnFeature.ClockwiseRotation = gear.schraegungsrichtung
         End If
 
         objPartCompDef = gobjDocument.ComponentDefinition
         objPlanarSketches = objPartCompDef.Sketches
 
-        Dim weitenname As String
+        Dim paramPrefix As String
 
         For Each objSketch As PlanarSketch In objPlanarSketches
             intMax = objSketch.DimensionConstraints.Count
             For intI = 1 To intMax
                 objDimensionConstraint = objSketch.DimensionConstraints.Item(intI)
                 objParameter = objDimensionConstraint.Parameter
-                weitenname = objSketch.Name
-                weitenname = weitenname.Replace(" ", "")
-                If objParameter.Name = weitenname + "_eA_dk" Then
+                paramPrefix = objSketch.Name
+                paramPrefix = paramPrefix.Replace(" ", "")
+                If objParameter.Name = paramPrefix + "_eA_dk" Then
                     ' A_da_userDefined is divided by 1000 before it is added to d_a, so it is
                     ' given on a scale 1000 times finer.
                     d1d2 = Abs(gear.d_a + gear.A_da_userDefined / 1000)
@@ -160,7 +160,7 @@ Partial Module INV
                     ' bore blocks below need this sketch, and they also need objExtrudeFeature
                     ' from an _eA_lw parameter.
                     objPlanarSketch = objSketch
-                ElseIf objParameter.Name = weitenname + "_eA_di" Then
+                ElseIf objParameter.Name = paramPrefix + "_eA_di" Then
                     Innen_RD = True
                     If gear.Innendurchmesser > 0 Then
                         objParameter.Value = gear.Innendurchmesser / 10
@@ -168,7 +168,7 @@ Partial Module INV
                         ' No bore is requested, so the current bore diameter (in cm) is kept so
                         ' that its circle can be found and removed below.
                         RD = True
-                        eRad = objParameter.Value
+                        bohrungDurchmesser = objParameter.Value
 
                     End If
                 End If
@@ -182,16 +182,16 @@ Partial Module INV
             For intI = 1 To intMax
                 objFeatureDimension = objPartFeature.FeatureDimensions.Item(intI)
                 objParameter = objFeatureDimension.Parameter
-                weitenname = objPartFeature.Name
-                weitenname = weitenname.Replace(" ", "")
-                If objParameter.Name = weitenname + "_eA_lw" Then
+                paramPrefix = objPartFeature.Name
+                paramPrefix = paramPrefix.Replace(" ", "")
+                If objParameter.Name = paramPrefix + "_eA_lw" Then
                     objParameter.Value = gear.b / 10
                     objExtrudeFeature = objPartFeature
                 End If
-                If objParameter.Name = weitenname + "_eA_Anz" Then
+                If objParameter.Name = paramPrefix + "_eA_Anz" Then
                     objParameter.Value = zahnAnz_Tg
                 End If
-                If objParameter.Name = weitenname + "_eA_Angle" Then
+                If objParameter.Name = paramPrefix + "_eA_Angle" Then
                     If Abs(gear.z) = zahnAnz_Tg Or Not useToothCount Then
                         objParameter.Value = 2 * Pi()
                     Else
@@ -200,7 +200,7 @@ Partial Module INV
                         objParameter.Value = (2 * Pi()) / Abs(gear.z) * (zahnAnz_Tg - 1)
                     End If
                 End If
-                If objParameter.Name = weitenname + "_eA_surface_b" Then
+                If objParameter.Name = paramPrefix + "_eA_surface_b" Then
                     objParameter.Value = gear.b / 10
                 End If
 
@@ -212,14 +212,14 @@ Partial Module INV
             For Each kreis As SketchCircle In objPlanarSketch.SketchCircles
                 ' Radius and parameter value are both in cm, so half the stored diameter
                 ' identifies the bore circle. All other circles form the new profile.
-                If kreis.Radius = eRad / 2 Then
+                If kreis.Radius = bohrungDurchmesser / 2 Then
                     kreis.Delete()
                 Else
                     objProfileKreisCollection.Add(kreis)
                 End If
             Next
-            objdeBaseProfile = objPlanarSketch.Profiles.AddForSolid(False, objProfileKreisCollection)
-            objExtrudeFeature.Profile = objdeBaseProfile
+            objBaseProfile = objPlanarSketch.Profiles.AddForSolid(False, objProfileKreisCollection)
+            objExtrudeFeature.Profile = objBaseProfile
         End If
 
         ' A bore is requested but the sketch has no _eA_di yet. The circle is drawn at the origin
@@ -230,15 +230,15 @@ Partial Module INV
             objCenterPoint2d = objTG.CreatePoint2d(gear.Innendurchmesser / 20, gear.Innendurchmesser / 20)
             objDiameterDimConstraint = objPlanarSketch.DimensionConstraints.AddDiameter(objSkCircleKreis, objCenterPoint2d, False)
             objParameter = objDiameterDimConstraint.Parameter
-            weitenname = objPlanarSketch.Name
-            weitenname = weitenname.Replace(" ", "")
-            objParameter.Name = weitenname + "_eA_di"
+            paramPrefix = objPlanarSketch.Name
+            paramPrefix = paramPrefix.Replace(" ", "")
+            objParameter.Name = paramPrefix + "_eA_di"
             objPlanarSketch.GeometricConstraints.AddGround(objSkCircleKreis.CenterSketchPoint)
 
             objProfileKreisCollection = InvApp.TransientObjects.CreateObjectCollection()
             objProfileKreisCollection.Add(objSkCircleKreis)
-            objdeBaseProfile = objPlanarSketch.Profiles.AddForSolid(True, objProfileKreisCollection)
-            objExtrudeFeature.Profile = objdeBaseProfile
+            objBaseProfile = objPlanarSketch.Profiles.AddForSolid(True, objProfileKreisCollection)
+            objExtrudeFeature.Profile = objBaseProfile
         End If
 
         ' The base sketch is entered and left while the tooth feature is still suppressed. Keep
@@ -264,13 +264,13 @@ Partial Module INV
                 For intI = 1 To objSketch.DimensionConstraints.Count
                     objDimensionConstraint = objSketch.DimensionConstraints.Item(intI)
                     objParameter = objDimensionConstraint.Parameter
-                    weitenname = objSketch.Name
-                    weitenname = weitenname.Replace(" ", "")
-                    If objParameter.Name = weitenname & "_eA_surface_d_f" Then
+                    paramPrefix = objSketch.Name
+                    paramPrefix = paramPrefix.Replace(" ", "")
+                    If objParameter.Name = paramPrefix & "_eA_surface_d_f" Then
                         objParameter.Value = Abs(gear.d_f) / 10
-                    ElseIf objParameter.Name = weitenname & "_eA_surface_d" Then
+                    ElseIf objParameter.Name = paramPrefix & "_eA_surface_d" Then
                         objParameter.Value = Abs(gear.d) / 10
-                    ElseIf objParameter.Name = weitenname & "_eA_surface_d_a" Then
+                    ElseIf objParameter.Name = paramPrefix & "_eA_surface_d_a" Then
                         objParameter.Value = Abs(gear.d_a) / 10
 
                     End If
@@ -287,9 +287,9 @@ Partial Module INV
         ' method.
         ResetProjectObjectsAsConstructionGeometry()
 
-        If Not (objdeBaseProfile Is Nothing) Then
-            Marshal.ReleaseComObject(objdeBaseProfile)
-            objdeBaseProfile = Nothing
+        If Not (objBaseProfile Is Nothing) Then
+            Marshal.ReleaseComObject(objBaseProfile)
+            objBaseProfile = Nothing
         End If
         If Not (objBaseSketch Is Nothing) Then
             Marshal.ReleaseComObject(objBaseSketch)
