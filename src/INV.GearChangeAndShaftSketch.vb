@@ -61,7 +61,6 @@ Partial Module INV
         Dim oAttribSet As AttributeSet = Nothing
         Dim oAttrib As Inventor.Attribute = Nothing
         Dim txt As String = ""
-        Dim d1d2 As Double
         Dim bohrungDurchmesser As Double
         Dim RD As Boolean
         Dim Innen_RD As Boolean
@@ -154,8 +153,7 @@ Partial Module INV
                 If objParameter.Name = paramPrefix + "_eA_dk" Then
                     ' A_da_userDefined is divided by 1000 before it is added to d_a, so it is
                     ' given on a scale 1000 times finer.
-                    d1d2 = Abs(gear.d_a + gear.A_da_userDefined / 1000)
-                    objParameter.Value = d1d2 / 10
+                    objParameter.Value = Abs(gear.d_a + gear.A_da_userDefined / 1000) / 10
                     ' The last sketch holding an _eA_dk parameter becomes objPlanarSketch. The
                     ' bore blocks below need this sketch, and they also need objExtrudeFeature
                     ' from an _eA_lw parameter.
