@@ -424,7 +424,7 @@ Partial Module INV
         Dim objSkLines(0) As SketchLine
         Dim objAusgangsPunkt As SketchPoint
         Dim objCentr2DPt As Point2d = Nothing
-        Dim objDiaConstraint As TwoPointDistanceDimConstraint = Nothing
+        Dim objLengthConstraint As TwoPointDistanceDimConstraint = Nothing
         Dim objParameter As Parameter = Nothing
         Dim objDimConstraint As DimensionConstraint = Nothing
         Dim i As Short
@@ -434,10 +434,10 @@ Partial Module INV
         Dim z As Short
         Dim txt As String
         Dim hoe As Double
-        Dim tmp_d1, tmp_d2, d1, d2, eX As Double
-        Dim plst(0) As Integer
+        Dim segHoehe, segBreite, d1, d2, eX As Double
+        Dim segIDs(0) As Integer
         Dim contextID As Integer
-        Dim dala(0) As Byte
+        Dim keyBuffer(0) As Byte
 
         objTG = InvApp.TransientGeometry
         objSkPts = objBaseSketch.SketchPoints
@@ -478,12 +478,12 @@ Partial Module INV
             xmlAttribute = xmlDoc.CreateAttribute("ID")
             xmlAttribute.Value = shaft.GetSegment(i).SegID
             xmlElement.SetAttributeNode(xmlAttribute)
-            tmp_d2 = shaft.GetSegment(i).SegLength / 10
-            tmp_d1 = shaft.GetSegment(i).SegD1 / 20
+            segBreite = shaft.GetSegment(i).SegLength / 10
+            segHoehe = shaft.GetSegment(i).SegD1 / 20
             ' hoe is the end radius in cm. A segment with SegD1 40 and SegD2 50 runs from 2 to 2.5
             ' cm.
             If shaft.GetSegment(i).SegD1 = shaft.GetSegment(i).SegD2 Then
-                hoe = tmp_d1
+                hoe = segHoehe
             Else
                 hoe = shaft.GetSegment(i).SegD2 / 20
             End If
@@ -494,8 +494,8 @@ Partial Module INV
             ' A vertical step line is drawn only when this segment starts at a different radius
             ' than the previous one ended. For the first segment precD is 0, so a zero start
             ' diameter draws no step.
-            If Not precD = tmp_d1 Then
-                objSkPt(0) = objSkPts.Add(objTG.CreatePoint2d(eX, tmp_d1))
+            If Not precD = segHoehe Then
+                objSkPt(0) = objSkPts.Add(objTG.CreatePoint2d(eX, segHoehe))
                 If i = 0 Then
                     objSkLKreis(j) = objSkLPts.AddByTwoPoints(objAusgangsPunkt, objSkPt(0))
                 Else
@@ -505,47 +505,47 @@ Partial Module INV
                 ' Each key is taken in its own new key context, and only the key string goes into
                 ' the XML.
                 contextID = oDoc.ReferenceKeyManager.CreateKeyContext()
-                objSkLKreis(j).GetReferenceKey(dala, contextID)
-                xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(dala)
+                objSkLKreis(j).GetReferenceKey(keyBuffer, contextID)
+                xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(keyBuffer)
                 j = j + 1
                 ReDim Preserve objSkLKreis(j)
             End If
             ' vID is attached even when no step line was made, and it then stays empty.
             xmlElement.SetAttributeNode(xmlAttribute)
-            objSkPt(1) = objSkPts.Add(objTG.CreatePoint2d(eX + tmp_d2, hoe))
+            objSkPt(1) = objSkPts.Add(objTG.CreatePoint2d(eX + segBreite, hoe))
             ' A first segment that starts on the axis has no step line and objSkPt(0) is still
             ' Nothing, so its contour line starts at the origin point.
-            If (i = 0 And tmp_d1 = 0) Then
+            If (i = 0 And segHoehe = 0) Then
                 objSkLKreis(j) = objSkLPts.AddByTwoPoints(objAusgangsPunkt, objSkPt(1))
             Else
                 objSkLKreis(j) = objSkLPts.AddByTwoPoints(objSkPt(0), objSkPt(1))
             End If
             xmlAttribute = xmlDoc.CreateAttribute("hID")
             contextID = oDoc.ReferenceKeyManager.CreateKeyContext()
-            objSkLKreis(j).GetReferenceKey(dala, contextID)
-            xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(dala)
+            objSkLKreis(j).GetReferenceKey(keyBuffer, contextID)
+            xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(keyBuffer)
             xmlElement.SetAttributeNode(xmlAttribute)
 
             ' xmlDoc must already have a document element.
             xmlDoc.DocumentElement.AppendChild(xmlElement)
-            ' objSkLines and plst are parallel arrays. Index z holds a segment's contour line and
+            ' objSkLines and segIDs are parallel arrays. Index z holds a segment's contour line and
             ' its SegID for the radius dimensions below.
             ReDim Preserve objSkLines(z)
-            ReDim Preserve plst(z)
+            ReDim Preserve segIDs(z)
             objSkLines(z) = objSkLKreis(j)
-            plst(z) = shaft.GetSegment(i).SegID
+            segIDs(z) = shaft.GetSegment(i).SegID
             z = z + 1
             objCentr2DPt = objTG.CreatePoint2d(d1, d2)
             ' The length dimension runs from the origin to this segment's end, so it is
             ' cumulative. Segments of 30 and 50 mm give 3 and 8 cm.
-            objDiaConstraint = objBaseSketch.DimensionConstraints.AddTwoPointDistance(objSkLKreis(0).StartSketchPoint, objSkLKreis(j).EndSketchPoint, DimensionOrientationEnum.kHorizontalDim, objCentr2DPt, False)
-            objParameter = objDiaConstraint.Parameter
+            objLengthConstraint = objBaseSketch.DimensionConstraints.AddTwoPointDistance(objSkLKreis(0).StartSketchPoint, objSkLKreis(j).EndSketchPoint, DimensionOrientationEnum.kHorizontalDim, objCentr2DPt, False)
+            objParameter = objLengthConstraint.Parameter
             objParameter.Name = txt & "_eA_ID" & shaft.GetSegment(i).SegID & "_l"
-            d1 = d1 + tmp_d2
+            d1 = d1 + segBreite
             d2 = d2 + 2
             j = j + 1
             ReDim Preserve objSkLKreis(j)
-            eX = eX + tmp_d2
+            eX = eX + segBreite
             precD = hoe
         Next
 
@@ -557,8 +557,8 @@ Partial Module INV
         xmlElement = xmlDoc.CreateElement("ende")
         xmlAttribute = xmlDoc.CreateAttribute("vID")
         contextID = oDoc.ReferenceKeyManager.CreateKeyContext()
-        objSkLKreis(j).GetReferenceKey(dala, contextID)
-        xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(dala)
+        objSkLKreis(j).GetReferenceKey(keyBuffer, contextID)
+        xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(keyBuffer)
         xmlElement.SetAttributeNode(xmlAttribute)
 
         objBaseSketch.GeometricConstraints.AddVertical(objSkLKreis(j))
@@ -566,8 +566,8 @@ Partial Module INV
         objSkL = objSkLPts.AddByTwoPoints(objSkPt(0), objAusgangsPunkt)
         xmlAttribute = xmlDoc.CreateAttribute("hID")
         contextID = oDoc.ReferenceKeyManager.CreateKeyContext()
-        objSkL.GetReferenceKey(dala, contextID)
-        xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(dala)
+        objSkL.GetReferenceKey(keyBuffer, contextID)
+        xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(keyBuffer)
         xmlElement.SetAttributeNode(xmlAttribute)
 
         xmlDoc.DocumentElement.AppendChild(xmlElement)
@@ -577,7 +577,7 @@ Partial Module INV
             ' in cm, for example 2 for a 40 mm diameter.
             objDimConstraint = objBaseSketch.DimensionConstraints.AddOffset(objSkL, objSkLines(lineNr).StartSketchPoint, objCentr2DPt, False, False)
             objParameter = objDimConstraint.Parameter
-            objParameter.Name = txt & "_eA_ID" & plst(lineNr) & "_d1"
+            objParameter.Name = txt & "_eA_ID" & segIDs(lineNr) & "_d1"
 
             If lineNr < z - 1 Then
                 ' When the next segment starts at this line's end height, both lines share one end
@@ -587,13 +587,13 @@ Partial Module INV
                     objCentr2DPt = objTG.CreatePoint2d(objSkLines(lineNr).EndSketchPoint.Geometry.X - 1, -2)
                     objDimConstraint = objBaseSketch.DimensionConstraints.AddOffset(objSkL, objSkLines(lineNr).EndSketchPoint, objCentr2DPt, False, False)
                     objParameter = objDimConstraint.Parameter
-                    objParameter.Name = txt & "_eA_ID" & plst(lineNr) & "_d2"
+                    objParameter.Name = txt & "_eA_ID" & segIDs(lineNr) & "_d2"
                 End If
             Else
                 objCentr2DPt = objTG.CreatePoint2d(objSkLines(lineNr).EndSketchPoint.Geometry.X, -1)
                 objDimConstraint = objBaseSketch.DimensionConstraints.AddOffset(objSkL, objSkLines(lineNr).EndSketchPoint, objCentr2DPt, False, False)
                 objParameter = objDimConstraint.Parameter
-                objParameter.Name = txt & "_eA_ID" & plst(lineNr) & "_d2"
+                objParameter.Name = txt & "_eA_ID" & segIDs(lineNr) & "_d2"
             End If
         Next
 
@@ -624,9 +624,9 @@ Partial Module INV
             objCentr2DPt = Nothing
         End If
 
-        If Not (objDiaConstraint Is Nothing) Then
-            Marshal.ReleaseComObject(objDiaConstraint)
-            objDiaConstraint = Nothing
+        If Not (objLengthConstraint Is Nothing) Then
+            Marshal.ReleaseComObject(objLengthConstraint)
+            objLengthConstraint = Nothing
 
         End If
         If Not (objParameter Is Nothing) Then
