@@ -155,11 +155,11 @@ Partial Friend Module INV
         Dim ht_t As Double
         Dim keyContext As Integer
         Dim hbuffer(0) As Byte
-        Dim c As String
+        Dim paramPrefix As String
         Dim HSeg As Short
         Dim pt_nr As Short
         Dim k As Short
-        Dim key(0) As Integer
+        Dim segIDs(0) As Integer
         Dim keyString As String = ""
 
         objInvDoc = InvApp.ActiveDocument
@@ -173,10 +173,10 @@ Partial Friend Module INV
         myUrsprung = objInvSkPts.Add(objInvTransGeo.CreatePoint2d(0, 0), False) 'Konstruktionspunkt
         objBaseSketch.GeometricConstraints.AddGround(myUrsprung)
 
-        c = objBaseSketch.Name
+        paramPrefix = objBaseSketch.Name
         ' The sketch name prefixes every parameter name below, and Inventor parameter names may
         ' not contain spaces.
-        c = c.Replace(" ", "")
+        paramPrefix = paramPrefix.Replace(" ", "")
         x_start = 0   'x-Startpunkt
         y_start = 0    'y-Startpunkt
         z = 0
@@ -262,12 +262,12 @@ Partial Friend Module INV
                 ' xmlDoc needs a root element, since every element is appended to DocumentElement.
                 xmlDoc.DocumentElement.AppendChild(xmlElement)
 
-                ' objHASP and key are parallel arrays holding the profile line and SegID of each
+                ' objHASP and segIDs are parallel arrays holding the profile line and SegID of each
                 ' segment with bore; k is their length.
                 ReDim Preserve objHASP(k)
-                ReDim Preserve key(k)
+                ReDim Preserve segIDs(k)
                 objHASP(k) = objLinien(HSeg)
-                key(k) = shaft.GetHollowSegment(i).SegID
+                segIDs(k) = shaft.GetHollowSegment(i).SegID
                 k = k + 1
                 '-------
 
@@ -279,7 +279,7 @@ Partial Friend Module INV
                     dimension = objBaseSketch.DimensionConstraints.AddTwoPointDistance(myUrsprung, objLinien(HSeg).StartSketchPoint, _
                                 DimensionOrientationEnum.kHorizontalDim, pt, False)
                     para = dimension.Parameter
-                    para.Name = c + "_eA_ID" + CStr(shaft.GetHollowSegment(i - 1).SegID) + "_l"
+                    para.Name = paramPrefix + "_eA_ID" + CStr(shaft.GetHollowSegment(i - 1).SegID) + "_l"
                     ht = ht + 1
                 End If
 
@@ -287,7 +287,7 @@ Partial Friend Module INV
                 dimension = objBaseSketch.DimensionConstraints.AddTwoPointDistance(myUrsprung, objLinien(HSeg).EndSketchPoint, _
                             DimensionOrientationEnum.kHorizontalDim, pt, False)
                 para = dimension.Parameter
-                para.Name = c + "_eA_ID" + CStr(shaft.GetHollowSegment(i).SegID) + "_l"
+                para.Name = paramPrefix + "_eA_ID" + CStr(shaft.GetHollowSegment(i).SegID) + "_l"
 
 
                 HSeg = HSeg + 1
@@ -422,7 +422,7 @@ Partial Friend Module INV
                 dcons = objBaseSketch.DimensionConstraints.AddOffset(endlinie, _
                                                          objHASP(d).StartSketchPoint, pt, False, False)
                 para = dcons.Parameter
-                para.Name = c & "_eA_ID" & CStr(key(d)) & "_d1"
+                para.Name = paramPrefix & "_eA_ID" & CStr(segIDs(d)) & "_d1"
             End If
 
             'Endpunkt 
@@ -444,7 +444,7 @@ Partial Friend Module INV
                     dcons = objBaseSketch.DimensionConstraints.AddOffset(endlinie, _
                                                                  objHASP(d).EndSketchPoint, pt, False, False)
                     para = dcons.Parameter
-                    para.Name = c & "_eA_ID" & CStr(key(d)) & "_d2"
+                    para.Name = paramPrefix & "_eA_ID" & CStr(segIDs(d)) & "_d2"
                 End If
 
             Else
@@ -461,7 +461,7 @@ Partial Friend Module INV
                                                                 objHASP(d).EndSketchPoint, pt, False, False)
 
                     para = dcons.Parameter
-                    para.Name = c & "_eA_ID" & CStr(key(d)) & "_d2"
+                    para.Name = paramPrefix & "_eA_ID" & CStr(segIDs(d)) & "_d2"
                 End If
             End If
         Next d
