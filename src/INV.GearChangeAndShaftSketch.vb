@@ -432,7 +432,7 @@ Partial Module INV
         Dim j As Integer
         Dim oDoc As Document
         Dim z As Short
-        Dim txt As String
+        Dim paramPrefix As String
         Dim hoe As Double
         Dim segHoehe, segBreite, d1, d2, eX As Double
         Dim segIDs(0) As Integer
@@ -470,8 +470,8 @@ Partial Module INV
 
         objAusgangsPunkt = objSkPts.Add(objTG.CreatePoint2d(0, 0))
 
-        txt = objBaseSketch.Name
-        txt = txt.Replace(" ", "")
+        paramPrefix = objBaseSketch.Name
+        paramPrefix = paramPrefix.Replace(" ", "")
 
         For i = 0 To shaft.CountSegments() - 1
             xmlElement = xmlDoc.CreateElement("Segment")
@@ -540,7 +540,7 @@ Partial Module INV
             ' cumulative. Segments of 30 and 50 mm give 3 and 8 cm.
             objLengthConstraint = objBaseSketch.DimensionConstraints.AddTwoPointDistance(objSkLKreis(0).StartSketchPoint, objSkLKreis(j).EndSketchPoint, DimensionOrientationEnum.kHorizontalDim, objCentr2DPt, False)
             objParameter = objLengthConstraint.Parameter
-            objParameter.Name = txt & "_eA_ID" & shaft.GetSegment(i).SegID & "_l"
+            objParameter.Name = paramPrefix & "_eA_ID" & shaft.GetSegment(i).SegID & "_l"
             d1 = d1 + segBreite
             d2 = d2 + 2
             j = j + 1
@@ -577,7 +577,7 @@ Partial Module INV
             ' in cm, for example 2 for a 40 mm diameter.
             objDimConstraint = objBaseSketch.DimensionConstraints.AddOffset(objSkL, objSkLines(lineNr).StartSketchPoint, objCentr2DPt, False, False)
             objParameter = objDimConstraint.Parameter
-            objParameter.Name = txt & "_eA_ID" & segIDs(lineNr) & "_d1"
+            objParameter.Name = paramPrefix & "_eA_ID" & segIDs(lineNr) & "_d1"
 
             If lineNr < z - 1 Then
                 ' When the next segment starts at this line's end height, both lines share one end
@@ -587,13 +587,13 @@ Partial Module INV
                     objCentr2DPt = objTG.CreatePoint2d(objSkLines(lineNr).EndSketchPoint.Geometry.X - 1, -2)
                     objDimConstraint = objBaseSketch.DimensionConstraints.AddOffset(objSkL, objSkLines(lineNr).EndSketchPoint, objCentr2DPt, False, False)
                     objParameter = objDimConstraint.Parameter
-                    objParameter.Name = txt & "_eA_ID" & segIDs(lineNr) & "_d2"
+                    objParameter.Name = paramPrefix & "_eA_ID" & segIDs(lineNr) & "_d2"
                 End If
             Else
                 objCentr2DPt = objTG.CreatePoint2d(objSkLines(lineNr).EndSketchPoint.Geometry.X, -1)
                 objDimConstraint = objBaseSketch.DimensionConstraints.AddOffset(objSkL, objSkLines(lineNr).EndSketchPoint, objCentr2DPt, False, False)
                 objParameter = objDimConstraint.Parameter
-                objParameter.Name = txt & "_eA_ID" & segIDs(lineNr) & "_d2"
+                objParameter.Name = paramPrefix & "_eA_ID" & segIDs(lineNr) & "_d2"
             End If
         Next
 
