@@ -33,7 +33,7 @@ Partial Module INV
         Dim invWorkAxis As WorkAxis
         Dim Invview As Object
         Dim InvCamera As Object
-        Dim invSketchEck As PlanarSketch = Nothing
+        Dim invSketchBohrung As PlanarSketch = Nothing
         Dim invCircle As SketchCircle = Nothing
         Dim invBohrprofile As Profile = Nothing
         Dim invSketchSurface As PlanarSketch = Nothing
@@ -299,11 +299,11 @@ Partial Module INV
 
             ' erstellt eine Bohrung
             If bevelgear.bohrungsdurchmesser <> 0 Then
-                invSketchEck = invComponentDef.Sketches.Add(invComponentDef.WorkPlanes(2), False)
+                invSketchBohrung = invComponentDef.Sketches.Add(invComponentDef.WorkPlanes(2), False)
                 ' The radius is bohrungsdurchmesser / 20, half the diameter in centimetres,
                 ' centred on the axis. A diameter of 0 skips the bore.
-                invCircle = invSketchEck.SketchCircles.AddByCenterRadius(invTransGeom.CreatePoint2d(0, 0), bevelgear.bohrungsdurchmesser / 20)
-                invBohrprofile = invSketchEck.Profiles.AddForSolid()
+                invCircle = invSketchBohrung.SketchCircles.AddByCenterRadius(invTransGeom.CreatePoint2d(0, 0), bevelgear.bohrungsdurchmesser / 20)
+                invBohrprofile = invSketchBohrung.Profiles.AddForSolid()
                 ' The cut runs through all only in the positive direction of WorkPlanes(2).
                 invComponentDef.Features.ExtrudeFeatures.AddByThroughAllExtent(invBohrprofile, PartFeatureExtentDirectionEnum.kPositiveExtentDirection, PartFeatureOperationEnum.kCutOperation)
             End If
@@ -438,9 +438,9 @@ Partial Module INV
             Marshal.ReleaseComObject(invRevFeature)
             invRevFeature = Nothing
         End If
-        If Not invSketchEck Is Nothing Then
-            Marshal.ReleaseComObject(invSketchEck)
-            invSketchEck = Nothing
+        If Not invSketchBohrung Is Nothing Then
+            Marshal.ReleaseComObject(invSketchBohrung)
+            invSketchBohrung = Nothing
         End If
         If Not invCircle Is Nothing Then
             Marshal.ReleaseComObject(invCircle)

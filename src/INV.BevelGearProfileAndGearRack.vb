@@ -173,7 +173,7 @@ Partial Module INV
         Dim objextrude As Object = Nothing
 
 
-        Dim gs As PlanarSketch = Nothing
+        Dim profilSkizze As PlanarSketch = Nothing
         Dim lines(8) As SketchLine
         Dim splines(5) As SketchSpline
         Dim arcs(4) As SketchArc
@@ -313,11 +313,11 @@ Partial Module INV
             End If
 
             'Erstellen eines 2 Skizze zum Anbringen des Profils
-            gs = objCompDef.Sketches.Add(objCompDef.WorkPlanes(3), False)
+            profilSkizze = objCompDef.Sketches.Add(objCompDef.WorkPlanes(3), False)
             'erstellen eines Profils für die Schrägverzahnung
-            Profilerzeugen(objTG, gs, lines, splines, arcs)
+            Profilerzeugen(objTG, profilSkizze, lines, splines, arcs)
 
-            Profil_2d = gs.Profiles.AddForSolid(True)
+            Profil_2d = profilSkizze.Profiles.AddForSolid(True)
 
             ' This is an exact comparison: only beta of exactly 0 gives the extruded cut, and any
             ' other angle gives the swept cut.
@@ -467,9 +467,9 @@ Partial Module INV
             objextrude = Nothing
         End If
 
-        If Not gs Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(gs)
-            gs = Nothing
+        If Not profilSkizze Is Nothing Then
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(profilSkizze)
+            profilSkizze = Nothing
         End If
 
         If Not VectorCircle Is Nothing Then
