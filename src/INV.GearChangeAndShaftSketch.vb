@@ -35,7 +35,7 @@ Partial Module INV
     ''' Inventor stores lengths in centimetres.
     ''' </summary>
     Sub SwgearChange(ByRef InvApp As Inventor.Application, ByRef gobjDocument As Inventor.PartDocument, ByRef zahnFeature As Object)
-        Dim objdeBaseProfile As Profile
+        Dim objBaseProfile As Profile
         Dim intI As Integer
         Dim intMax As Integer
         Dim objBaseSketch As PlanarSketch
@@ -61,8 +61,7 @@ Partial Module INV
         Dim oAttribSet As AttributeSet = Nothing
         Dim oAttrib As Inventor.Attribute = Nothing
         Dim txt As String = ""
-        Dim d1d2 As Double
-        Dim eRad As Double
+        Dim bohrungDurchmesser As Double
         Dim RD As Boolean
         Dim Innen_RD As Boolean
         Dim zahnAnz_Tg As Integer
@@ -101,8 +100,8 @@ Partial Module INV
         RD = False
 
         Innen_RD = False
-        objdeBaseProfile = zahnFeature.Profile
-        objBaseSketch = objdeBaseProfile.Parent
+        objBaseProfile = zahnFeature.Profile
+        objBaseSketch = objBaseProfile.Parent
         ' Only splines, lines and arcs are removed here. Circles and points stay in the sketch.
         For Each objSkSpline As SketchSpline In objBaseSketch.SketchSplines
             objSkSpline.Delete()
@@ -129,38 +128,37 @@ Partial Module INV
             objParameter.Value = gear.b / 10
         Else
 
-            ' par2_tg is p_x times the tooth count in cm, and par1_tg is the number of revolutions
+            ' steigung is p_x times the tooth count in cm, and umdrehungen is the number of revolutions
             ' over the face width. With b 20, p_x 10 and z 20 this gives 20 cm and 0.1. p_x and z
             ' must be non-zero.
-            Dim par2_tg As Double = gear.p_x / 10 * Abs(gear.z)
+            Dim steigung As Double = gear.p_x / 10 * Abs(gear.z)
 
-            Dim par1_tg As Double = gear.b / 10 / par2_tg
-            zahnFeature.SetRevolutionAndHeightExtent(par1_tg, gear.b / 10)
+            Dim umdrehungen As Double = gear.b / 10 / steigung
+            zahnFeature.SetRevolutionAndHeightExtent(umdrehungen, gear.b / 10)
             zahnFeature.ClockwiseRotation = gear.schraegungsrichtung
         End If
 
         objPartCompDef = gobjDocument.ComponentDefinition
         objPlanarSketches = objPartCompDef.Sketches
 
-        Dim weitenname As String
+        Dim paramPrefix As String
 
         For Each objSketch As PlanarSketch In objPlanarSketches
             intMax = objSketch.DimensionConstraints.Count
             For intI = 1 To intMax
                 objDimensionConstraint = objSketch.DimensionConstraints.Item(intI)
                 objParameter = objDimensionConstraint.Parameter
-                weitenname = objSketch.Name
-                weitenname = weitenname.Replace(" ", "")
-                If objParameter.Name = weitenname + "_eA_dk" Then
+                paramPrefix = objSketch.Name
+                paramPrefix = paramPrefix.Replace(" ", "")
+                If objParameter.Name = paramPrefix + "_eA_dk" Then
                     ' A_da_userDefined is divided by 1000 before it is added to d_a, so it is
                     ' given on a scale 1000 times finer.
-                    d1d2 = Abs(gear.d_a + gear.A_da_userDefined / 1000)
-                    objParameter.Value = d1d2 / 10
+                    objParameter.Value = Abs(gear.d_a + gear.A_da_userDefined / 1000) / 10
                     ' The last sketch holding an _eA_dk parameter becomes objPlanarSketch. The
                     ' bore blocks below need this sketch, and they also need objExtrudeFeature
                     ' from an _eA_lw parameter.
                     objPlanarSketch = objSketch
-                ElseIf objParameter.Name = weitenname + "_eA_di" Then
+                ElseIf objParameter.Name = paramPrefix + "_eA_di" Then
                     Innen_RD = True
                     If gear.Innendurchmesser > 0 Then
                         objParameter.Value = gear.Innendurchmesser / 10
@@ -168,7 +166,7 @@ Partial Module INV
                         ' No bore is requested, so the current bore diameter (in cm) is kept so
                         ' that its circle can be found and removed below.
                         RD = True
-                        eRad = objParameter.Value
+                        bohrungDurchmesser = objParameter.Value
 
                     End If
                 End If
@@ -182,16 +180,16 @@ Partial Module INV
             For intI = 1 To intMax
                 objFeatureDimension = objPartFeature.FeatureDimensions.Item(intI)
                 objParameter = objFeatureDimension.Parameter
-                weitenname = objPartFeature.Name
-                weitenname = weitenname.Replace(" ", "")
-                If objParameter.Name = weitenname + "_eA_lw" Then
+                paramPrefix = objPartFeature.Name
+                paramPrefix = paramPrefix.Replace(" ", "")
+                If objParameter.Name = paramPrefix + "_eA_lw" Then
                     objParameter.Value = gear.b / 10
                     objExtrudeFeature = objPartFeature
                 End If
-                If objParameter.Name = weitenname + "_eA_Anz" Then
+                If objParameter.Name = paramPrefix + "_eA_Anz" Then
                     objParameter.Value = zahnAnz_Tg
                 End If
-                If objParameter.Name = weitenname + "_eA_Angle" Then
+                If objParameter.Name = paramPrefix + "_eA_Angle" Then
                     If Abs(gear.z) = zahnAnz_Tg Or Not useToothCount Then
                         objParameter.Value = 2 * Pi()
                     Else
@@ -200,7 +198,7 @@ Partial Module INV
                         objParameter.Value = (2 * Pi()) / Abs(gear.z) * (zahnAnz_Tg - 1)
                     End If
                 End If
-                If objParameter.Name = weitenname + "_eA_surface_b" Then
+                If objParameter.Name = paramPrefix + "_eA_surface_b" Then
                     objParameter.Value = gear.b / 10
                 End If
 
@@ -212,14 +210,14 @@ Partial Module INV
             For Each kreis As SketchCircle In objPlanarSketch.SketchCircles
                 ' Radius and parameter value are both in cm, so half the stored diameter
                 ' identifies the bore circle. All other circles form the new profile.
-                If kreis.Radius = eRad / 2 Then
+                If kreis.Radius = bohrungDurchmesser / 2 Then
                     kreis.Delete()
                 Else
                     objProfileKreisCollection.Add(kreis)
                 End If
             Next
-            objdeBaseProfile = objPlanarSketch.Profiles.AddForSolid(False, objProfileKreisCollection)
-            objExtrudeFeature.Profile = objdeBaseProfile
+            objBaseProfile = objPlanarSketch.Profiles.AddForSolid(False, objProfileKreisCollection)
+            objExtrudeFeature.Profile = objBaseProfile
         End If
 
         ' A bore is requested but the sketch has no _eA_di yet. The circle is drawn at the origin
@@ -230,15 +228,15 @@ Partial Module INV
             objCenterPoint2d = objTG.CreatePoint2d(gear.Innendurchmesser / 20, gear.Innendurchmesser / 20)
             objDiameterDimConstraint = objPlanarSketch.DimensionConstraints.AddDiameter(objSkCircleKreis, objCenterPoint2d, False)
             objParameter = objDiameterDimConstraint.Parameter
-            weitenname = objPlanarSketch.Name
-            weitenname = weitenname.Replace(" ", "")
-            objParameter.Name = weitenname + "_eA_di"
+            paramPrefix = objPlanarSketch.Name
+            paramPrefix = paramPrefix.Replace(" ", "")
+            objParameter.Name = paramPrefix + "_eA_di"
             objPlanarSketch.GeometricConstraints.AddGround(objSkCircleKreis.CenterSketchPoint)
 
             objProfileKreisCollection = InvApp.TransientObjects.CreateObjectCollection()
             objProfileKreisCollection.Add(objSkCircleKreis)
-            objdeBaseProfile = objPlanarSketch.Profiles.AddForSolid(True, objProfileKreisCollection)
-            objExtrudeFeature.Profile = objdeBaseProfile
+            objBaseProfile = objPlanarSketch.Profiles.AddForSolid(True, objProfileKreisCollection)
+            objExtrudeFeature.Profile = objBaseProfile
         End If
 
         ' The base sketch is entered and left while the tooth feature is still suppressed. Keep
@@ -264,13 +262,13 @@ Partial Module INV
                 For intI = 1 To objSketch.DimensionConstraints.Count
                     objDimensionConstraint = objSketch.DimensionConstraints.Item(intI)
                     objParameter = objDimensionConstraint.Parameter
-                    weitenname = objSketch.Name
-                    weitenname = weitenname.Replace(" ", "")
-                    If objParameter.Name = weitenname & "_eA_surface_d_f" Then
+                    paramPrefix = objSketch.Name
+                    paramPrefix = paramPrefix.Replace(" ", "")
+                    If objParameter.Name = paramPrefix & "_eA_surface_d_f" Then
                         objParameter.Value = Abs(gear.d_f) / 10
-                    ElseIf objParameter.Name = weitenname & "_eA_surface_d" Then
+                    ElseIf objParameter.Name = paramPrefix & "_eA_surface_d" Then
                         objParameter.Value = Abs(gear.d) / 10
-                    ElseIf objParameter.Name = weitenname & "_eA_surface_d_a" Then
+                    ElseIf objParameter.Name = paramPrefix & "_eA_surface_d_a" Then
                         objParameter.Value = Abs(gear.d_a) / 10
 
                     End If
@@ -287,9 +285,9 @@ Partial Module INV
         ' method.
         ResetProjectObjectsAsConstructionGeometry()
 
-        If Not (objdeBaseProfile Is Nothing) Then
-            Marshal.ReleaseComObject(objdeBaseProfile)
-            objdeBaseProfile = Nothing
+        If Not (objBaseProfile Is Nothing) Then
+            Marshal.ReleaseComObject(objBaseProfile)
+            objBaseProfile = Nothing
         End If
         If Not (objBaseSketch Is Nothing) Then
             Marshal.ReleaseComObject(objBaseSketch)
@@ -426,7 +424,7 @@ Partial Module INV
         Dim objSkLines(0) As SketchLine
         Dim objAusgangsPunkt As SketchPoint
         Dim objCentr2DPt As Point2d = Nothing
-        Dim objDiaConstraint As TwoPointDistanceDimConstraint = Nothing
+        Dim objLengthConstraint As TwoPointDistanceDimConstraint = Nothing
         Dim objParameter As Parameter = Nothing
         Dim objDimConstraint As DimensionConstraint = Nothing
         Dim i As Short
@@ -434,12 +432,12 @@ Partial Module INV
         Dim j As Integer
         Dim oDoc As Document
         Dim z As Short
-        Dim txt As String
+        Dim paramPrefix As String
         Dim hoe As Double
-        Dim tmp_d1, tmp_d2, d1, d2, eX As Double
-        Dim plst(0) As Integer
+        Dim segHoehe, segBreite, d1, d2, eX As Double
+        Dim segIDs(0) As Integer
         Dim contextID As Integer
-        Dim dala(0) As Byte
+        Dim keyBuffer(0) As Byte
 
         objTG = InvApp.TransientGeometry
         objSkPts = objBaseSketch.SketchPoints
@@ -472,20 +470,20 @@ Partial Module INV
 
         objAusgangsPunkt = objSkPts.Add(objTG.CreatePoint2d(0, 0))
 
-        txt = objBaseSketch.Name
-        txt = txt.Replace(" ", "")
+        paramPrefix = objBaseSketch.Name
+        paramPrefix = paramPrefix.Replace(" ", "")
 
         For i = 0 To shaft.CountSegments() - 1
             xmlElement = xmlDoc.CreateElement("Segment")
             xmlAttribute = xmlDoc.CreateAttribute("ID")
             xmlAttribute.Value = shaft.GetSegment(i).SegID
             xmlElement.SetAttributeNode(xmlAttribute)
-            tmp_d2 = shaft.GetSegment(i).SegLength / 10
-            tmp_d1 = shaft.GetSegment(i).SegD1 / 20
+            segBreite = shaft.GetSegment(i).SegLength / 10
+            segHoehe = shaft.GetSegment(i).SegD1 / 20
             ' hoe is the end radius in cm. A segment with SegD1 40 and SegD2 50 runs from 2 to 2.5
             ' cm.
             If shaft.GetSegment(i).SegD1 = shaft.GetSegment(i).SegD2 Then
-                hoe = tmp_d1
+                hoe = segHoehe
             Else
                 hoe = shaft.GetSegment(i).SegD2 / 20
             End If
@@ -496,8 +494,8 @@ Partial Module INV
             ' A vertical step line is drawn only when this segment starts at a different radius
             ' than the previous one ended. For the first segment precD is 0, so a zero start
             ' diameter draws no step.
-            If Not precD = tmp_d1 Then
-                objSkPt(0) = objSkPts.Add(objTG.CreatePoint2d(eX, tmp_d1))
+            If Not precD = segHoehe Then
+                objSkPt(0) = objSkPts.Add(objTG.CreatePoint2d(eX, segHoehe))
                 If i = 0 Then
                     objSkLKreis(j) = objSkLPts.AddByTwoPoints(objAusgangsPunkt, objSkPt(0))
                 Else
@@ -507,47 +505,47 @@ Partial Module INV
                 ' Each key is taken in its own new key context, and only the key string goes into
                 ' the XML.
                 contextID = oDoc.ReferenceKeyManager.CreateKeyContext()
-                objSkLKreis(j).GetReferenceKey(dala, contextID)
-                xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(dala)
+                objSkLKreis(j).GetReferenceKey(keyBuffer, contextID)
+                xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(keyBuffer)
                 j = j + 1
                 ReDim Preserve objSkLKreis(j)
             End If
             ' vID is attached even when no step line was made, and it then stays empty.
             xmlElement.SetAttributeNode(xmlAttribute)
-            objSkPt(1) = objSkPts.Add(objTG.CreatePoint2d(eX + tmp_d2, hoe))
+            objSkPt(1) = objSkPts.Add(objTG.CreatePoint2d(eX + segBreite, hoe))
             ' A first segment that starts on the axis has no step line and objSkPt(0) is still
             ' Nothing, so its contour line starts at the origin point.
-            If (i = 0 And tmp_d1 = 0) Then
+            If (i = 0 And segHoehe = 0) Then
                 objSkLKreis(j) = objSkLPts.AddByTwoPoints(objAusgangsPunkt, objSkPt(1))
             Else
                 objSkLKreis(j) = objSkLPts.AddByTwoPoints(objSkPt(0), objSkPt(1))
             End If
             xmlAttribute = xmlDoc.CreateAttribute("hID")
             contextID = oDoc.ReferenceKeyManager.CreateKeyContext()
-            objSkLKreis(j).GetReferenceKey(dala, contextID)
-            xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(dala)
+            objSkLKreis(j).GetReferenceKey(keyBuffer, contextID)
+            xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(keyBuffer)
             xmlElement.SetAttributeNode(xmlAttribute)
 
             ' xmlDoc must already have a document element.
             xmlDoc.DocumentElement.AppendChild(xmlElement)
-            ' objSkLines and plst are parallel arrays. Index z holds a segment's contour line and
+            ' objSkLines and segIDs are parallel arrays. Index z holds a segment's contour line and
             ' its SegID for the radius dimensions below.
             ReDim Preserve objSkLines(z)
-            ReDim Preserve plst(z)
+            ReDim Preserve segIDs(z)
             objSkLines(z) = objSkLKreis(j)
-            plst(z) = shaft.GetSegment(i).SegID
+            segIDs(z) = shaft.GetSegment(i).SegID
             z = z + 1
             objCentr2DPt = objTG.CreatePoint2d(d1, d2)
             ' The length dimension runs from the origin to this segment's end, so it is
             ' cumulative. Segments of 30 and 50 mm give 3 and 8 cm.
-            objDiaConstraint = objBaseSketch.DimensionConstraints.AddTwoPointDistance(objSkLKreis(0).StartSketchPoint, objSkLKreis(j).EndSketchPoint, DimensionOrientationEnum.kHorizontalDim, objCentr2DPt, False)
-            objParameter = objDiaConstraint.Parameter
-            objParameter.Name = txt & "_eA_ID" & shaft.GetSegment(i).SegID & "_l"
-            d1 = d1 + tmp_d2
+            objLengthConstraint = objBaseSketch.DimensionConstraints.AddTwoPointDistance(objSkLKreis(0).StartSketchPoint, objSkLKreis(j).EndSketchPoint, DimensionOrientationEnum.kHorizontalDim, objCentr2DPt, False)
+            objParameter = objLengthConstraint.Parameter
+            objParameter.Name = paramPrefix & "_eA_ID" & shaft.GetSegment(i).SegID & "_l"
+            d1 = d1 + segBreite
             d2 = d2 + 2
             j = j + 1
             ReDim Preserve objSkLKreis(j)
-            eX = eX + tmp_d2
+            eX = eX + segBreite
             precD = hoe
         Next
 
@@ -559,8 +557,8 @@ Partial Module INV
         xmlElement = xmlDoc.CreateElement("ende")
         xmlAttribute = xmlDoc.CreateAttribute("vID")
         contextID = oDoc.ReferenceKeyManager.CreateKeyContext()
-        objSkLKreis(j).GetReferenceKey(dala, contextID)
-        xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(dala)
+        objSkLKreis(j).GetReferenceKey(keyBuffer, contextID)
+        xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(keyBuffer)
         xmlElement.SetAttributeNode(xmlAttribute)
 
         objBaseSketch.GeometricConstraints.AddVertical(objSkLKreis(j))
@@ -568,8 +566,8 @@ Partial Module INV
         objSkL = objSkLPts.AddByTwoPoints(objSkPt(0), objAusgangsPunkt)
         xmlAttribute = xmlDoc.CreateAttribute("hID")
         contextID = oDoc.ReferenceKeyManager.CreateKeyContext()
-        objSkL.GetReferenceKey(dala, contextID)
-        xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(dala)
+        objSkL.GetReferenceKey(keyBuffer, contextID)
+        xmlAttribute.Value = oDoc.ReferenceKeyManager.KeyToString(keyBuffer)
         xmlElement.SetAttributeNode(xmlAttribute)
 
         xmlDoc.DocumentElement.AppendChild(xmlElement)
@@ -579,7 +577,7 @@ Partial Module INV
             ' in cm, for example 2 for a 40 mm diameter.
             objDimConstraint = objBaseSketch.DimensionConstraints.AddOffset(objSkL, objSkLines(lineNr).StartSketchPoint, objCentr2DPt, False, False)
             objParameter = objDimConstraint.Parameter
-            objParameter.Name = txt & "_eA_ID" & plst(lineNr) & "_d1"
+            objParameter.Name = paramPrefix & "_eA_ID" & segIDs(lineNr) & "_d1"
 
             If lineNr < z - 1 Then
                 ' When the next segment starts at this line's end height, both lines share one end
@@ -589,13 +587,13 @@ Partial Module INV
                     objCentr2DPt = objTG.CreatePoint2d(objSkLines(lineNr).EndSketchPoint.Geometry.X - 1, -2)
                     objDimConstraint = objBaseSketch.DimensionConstraints.AddOffset(objSkL, objSkLines(lineNr).EndSketchPoint, objCentr2DPt, False, False)
                     objParameter = objDimConstraint.Parameter
-                    objParameter.Name = txt & "_eA_ID" & plst(lineNr) & "_d2"
+                    objParameter.Name = paramPrefix & "_eA_ID" & segIDs(lineNr) & "_d2"
                 End If
             Else
                 objCentr2DPt = objTG.CreatePoint2d(objSkLines(lineNr).EndSketchPoint.Geometry.X, -1)
                 objDimConstraint = objBaseSketch.DimensionConstraints.AddOffset(objSkL, objSkLines(lineNr).EndSketchPoint, objCentr2DPt, False, False)
                 objParameter = objDimConstraint.Parameter
-                objParameter.Name = txt & "_eA_ID" & plst(lineNr) & "_d2"
+                objParameter.Name = paramPrefix & "_eA_ID" & segIDs(lineNr) & "_d2"
             End If
         Next
 
@@ -626,9 +624,9 @@ Partial Module INV
             objCentr2DPt = Nothing
         End If
 
-        If Not (objDiaConstraint Is Nothing) Then
-            Marshal.ReleaseComObject(objDiaConstraint)
-            objDiaConstraint = Nothing
+        If Not (objLengthConstraint Is Nothing) Then
+            Marshal.ReleaseComObject(objLengthConstraint)
+            objLengthConstraint = Nothing
 
         End If
         If Not (objParameter Is Nothing) Then
