@@ -544,7 +544,7 @@ Namespace obtevan
                     Dim ladename As String = LoaddataCAD("GearPair", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If PartDataFile("GearPair", 0, ladename) Then
-                        INV.SetProdProperty(0)
+                        INV.SetProdProperty(GEARS)
                     Else
                         MsgBox(readErrorText, , msgboxHeadline)
                     End If
@@ -562,7 +562,7 @@ Namespace obtevan
                     If PartDataFile("PlanetaryGearTrain", 0, ladename) Then
                         ' Each calculation type passes its own code to SetProdProperty; GearTrain3
                         ' and GearTrain4 share code 6.
-                        INV.SetProdProperty(8)
+                        INV.SetProdProperty(PLANETARYGEARTRAIN)
                     Else
                         MsgBox(readErrorText, , msgboxHeadline)
                     End If
@@ -578,7 +578,7 @@ Namespace obtevan
                     Dim ladename As String = LoaddataCAD("GearTrain3", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If PartDataFile("GearTrain3", 0, ladename) Then
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(GEARTRAIN)
                     Else
                         MsgBox(readErrorText, , msgboxHeadline)
                     End If
@@ -594,7 +594,7 @@ Namespace obtevan
                     Dim ladename As String = LoaddataCAD("GearTrain4", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If PartDataFile("GearTrain4", 0, ladename) Then
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(GEARTRAIN)
                     Else
                         MsgBox(readErrorText, , msgboxHeadline)
                     End If

@@ -158,8 +158,8 @@ Partial Public Class obtevan
 
 
     ''' <summary>
-    ''' Writes the external gear data into the part properties with SetProdProperty(3); the internal
-    ''' gear command uses the same value.
+    ''' Writes the external gear data into the part properties with SetProdProperty(SINGLEGEAR); the
+    ''' internal gear command uses the same value.
     ''' </summary>
     Private Sub oButtonDefinition57_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition57.OnExecute
 
@@ -178,7 +178,7 @@ Partial Public Class obtevan
             If data.PartDataFile("ExternalGear", 0, calcXML) = True Then
 
 
-                SetProdProperty(3)
+                SetProdProperty(SINGLEGEAR)
 
             Else
 
@@ -213,7 +213,7 @@ Partial Public Class obtevan
             If calcXML = "BREAK" Then Exit Sub
             If data.PartDataFile("InternalGear", 1, calcXML) = True Then
 
-                SetProdProperty(3)
+                SetProdProperty(SINGLEGEAR)
 
             Else
 
@@ -234,7 +234,8 @@ Partial Public Class obtevan
 
     ''' <summary>
     ''' The two gear rack property commands differ: this one reads with mode 0 and writes
-    ''' SetProdProperty(5), the next reads with mode 1 and writes SetProdProperty(4).
+    ''' SetProdProperty(GEARRACKPINION), the next reads with mode 1 and writes
+    ''' SetProdProperty(GEARRACK).
     ''' </summary>
     Private Sub oButtonDefinition59_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition59.OnExecute
 
@@ -250,7 +251,7 @@ Partial Public Class obtevan
             If data.PartDataFile("GearRack", 0, calcXML) = True Then
 
 
-                SetProdProperty(5)
+                SetProdProperty(GEARRACKPINION)
 
             Else
 
@@ -283,7 +284,7 @@ Partial Public Class obtevan
             If calcXML = "BREAK" Then Exit Sub
             If data.PartDataFile("GearRack", 1, calcXML) = True Then
 
-                SetProdProperty(4)
+                SetProdProperty(GEARRACK)
 
             Else
 
@@ -394,7 +395,7 @@ Partial Public Class obtevan
             If calcXML = "BREAK" Then Exit Sub
             If data.PartDataFile("GearTrain4", 3, calcXML) = True Then
 
-                SetProdProperty(6)
+                SetProdProperty(GEARTRAIN)
 
             Else
 
@@ -498,8 +499,8 @@ Partial Public Class obtevan
     End Sub
 
     ''' <summary>
-    ''' Both Hirth property commands write SetProdProperty(7) and differ only in the PartDataFile
-    ''' mode.
+    ''' Both Hirth property commands write SetProdProperty(HIRTHCONNECTION) and differ only in the
+    ''' PartDataFile mode.
     ''' </summary>
     Private Sub oButtonDefinition68_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition68.OnExecute
 
@@ -514,7 +515,7 @@ Partial Public Class obtevan
             If calcXML = "BREAK" Then Exit Sub
             If data.PartDataFile("Hirth", 0, calcXML) = True Then
 
-                SetProdProperty(7)
+                SetProdProperty(HIRTHCONNECTION)
 
             Else
 
@@ -547,7 +548,7 @@ Partial Public Class obtevan
             If calcXML = "BREAK" Then Exit Sub
             If data.PartDataFile("Hirth", 1, calcXML) = True Then
 
-                SetProdProperty(7)
+                SetProdProperty(HIRTHCONNECTION)
 
             Else
 

@@ -37,7 +37,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("GearPair", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("GearPair", 1, ladename) Then
-                        INV.SetProdProperty(0)
+                        INV.SetProdProperty(Allgemeines.GEARS)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -56,7 +56,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("PlanetaryGearTrain", 1, ladename) Then
-                        INV.SetProdProperty(8)
+                        INV.SetProdProperty(Allgemeines.PLANETARYGEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -72,7 +72,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("GearTrain3", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("GearTrain3", 1, ladename) Then
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(Allgemeines.GEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -89,7 +89,7 @@ Namespace obtevan
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("GearTrain4", 1, ladename) Then
                         ' GearTrain4 shares property index 6 with GearTrain3.
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(Allgemeines.GEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -118,7 +118,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("PlanetaryGearTrain", 2, ladename) Then
-                        INV.SetProdProperty(8)
+                        INV.SetProdProperty(Allgemeines.PLANETARYGEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -134,7 +134,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("GearTrain3", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("GearTrain3", 2, ladename) Then
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(Allgemeines.GEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -150,7 +150,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("GearTrain4", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("GearTrain4", 2, ladename) Then
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(Allgemeines.GEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -375,7 +375,7 @@ Namespace obtevan
                 Dim ladename As String = INV.LoaddataCAD("Zahnwelle", 0, False)
                 If ladename = "BREAK" Then Exit Sub
                 If data.PartDataFile("Zahnwelle", 0, ladename) Then
-                    INV.SetProdProperty(1)
+                    INV.SetProdProperty(Allgemeines.ZAHNWELLEN)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                 End If
@@ -393,7 +393,7 @@ Namespace obtevan
                 Dim ladename As String = INV.LoaddataCAD("Zahnwelle", 0, False)
                 If ladename = "BREAK" Then Exit Sub
                 If data.PartDataFile("Zahnwelle", 1, ladename) Then
-                    INV.SetProdProperty(1)
+                    INV.SetProdProperty(Allgemeines.ZAHNWELLEN)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                 End If
@@ -475,7 +475,7 @@ Namespace obtevan
                 Dim ladename As String = INV.LoaddataCAD("BevelGearPair", 0, False)
                 If ladename = "BREAK" Then Exit Sub
                 If data.PartDataFile("BevelGearPair", 0, ladename) Then
-                    INV.SetProdProperty(2)
+                    INV.SetProdProperty(Allgemeines.BEVELGEARS)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                 End If
@@ -493,7 +493,7 @@ Namespace obtevan
                 Dim ladename As String = INV.LoaddataCAD("BevelGearPair", 0, False)
                 If ladename = "BREAK" Then Exit Sub
                 If data.PartDataFile("BevelGearPair", 1, ladename) Then
-                    INV.SetProdProperty(2)
+                    INV.SetProdProperty(Allgemeines.BEVELGEARS)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                 End If
