@@ -292,12 +292,12 @@ Namespace obtevan
         Private Sub oButtonDefinition31_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition31.OnExecute
             ' When LoaddataCAD returns "BREAK", the command ends without opening the module. Any
             ' other string is passed on to OpenModul unchanged.
-            Dim checkDocSuccess As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
-            If checkDocSuccess = "BREAK" Then
+            Dim ladename As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
+            If ladename = "BREAK" Then
                 Exit Sub
             End If
 
-            Allgemeines.OpenModul("planatarygeartrain", False, "PlanetaryGearTrain", checkDocSuccess, 0)
+            Allgemeines.OpenModul("planatarygeartrain", False, "PlanetaryGearTrain", ladename, 0)
         End Sub
 
         ''' <summary>
@@ -406,12 +406,12 @@ Namespace obtevan
 
         Private Sub oButtonDefinition43_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition43.OnExecute
             ' Same BREAK rule as the planetary gear train command.
-            Dim checkDocSuccess As String = INV.LoaddataCAD("BevelGearPair", 0, False)
-            If checkDocSuccess = "BREAK" Then
+            Dim ladename As String = INV.LoaddataCAD("BevelGearPair", 0, False)
+            If ladename = "BREAK" Then
                 Exit Sub
             End If
 
-            Allgemeines.OpenModul("bevelgearstraight", False, "BevelGearPair", checkDocSuccess, 0)
+            Allgemeines.OpenModul("bevelgearstraight", False, "BevelGearPair", ladename, 0)
         End Sub
 
         ''' <summary>
@@ -419,12 +419,12 @@ Namespace obtevan
         ''' bevelgearstraight.
         ''' </summary>
         Private Sub oButtonDefinition44_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition44.OnExecute
-            Dim checkDocSuccess As String = INV.LoaddataCAD("BevelGearPair", 0, False)
-            If checkDocSuccess = "BREAK" Then
+            Dim ladename As String = INV.LoaddataCAD("BevelGearPair", 0, False)
+            If ladename = "BREAK" Then
                 Exit Sub
             End If
 
-            Allgemeines.OpenModul("bevelgearspiral", False, "BevelGearPair", checkDocSuccess, 0)
+            Allgemeines.OpenModul("bevelgearspiral", False, "BevelGearPair", ladename, 0)
         End Sub
 
         ''' <summary>
@@ -514,13 +514,13 @@ Namespace obtevan
         Private Sub oButtonDefinition50_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition50.OnExecute
             ' Same BREAK rule. The result is compared before OpenModul, so the module never opens
             ' on BREAK.
-            Dim checkDocSuccess As String = INV.LoaddataCAD("GearRack", 0, False)
+            Dim ladename As String = INV.LoaddataCAD("GearRack", 0, False)
 
-            If checkDocSuccess = "BREAK" Then
+            If ladename = "BREAK" Then
                 Exit Sub
             End If
 
-            Allgemeines.OpenModul("gearrack", False, "GearRack", checkDocSuccess, 0)
+            Allgemeines.OpenModul("gearrack", False, "GearRack", ladename, 0)
         End Sub
 
         ''' <summary>
