@@ -573,8 +573,8 @@ Partial Public Class obtevan
     Sub Ende()
         On Error Resume Next
         ' A copy of the open forms is walked, as each Close takes the form out of the collection.
-        For Each aktiveFrmcollection As System.Windows.Forms.Form In New ArrayList(System.Windows.Forms.Application.OpenForms)
-            aktiveFrmcollection.Close()
+        For Each offeneForm As System.Windows.Forms.Form In New ArrayList(System.Windows.Forms.Application.OpenForms)
+            offeneForm.Close()
         Next
 
     End Sub
