@@ -23,9 +23,9 @@ Namespace obtevan
             ' Converts the bitmaps in My.Resources into the IPictureDisp objects that
             ' AddButtonDefinition takes for its small and large icons.
             Dim ivIconConverter As New IconConverter
-            Dim oInventorEnv As Inventor.Environment = Nothing
-            Dim oDesignEnv As Inventor.Environment = Nothing
-            Dim btk As Ribbon = Nothing
+            Dim oPartEnv As Inventor.Environment = Nothing
+            Dim oDrawingEnv As Inventor.Environment = Nothing
+            Dim oRibbon As Ribbon = Nothing
             Dim szTemp As String
             Dim strtemp() As String
             Dim ClientID As String
@@ -128,10 +128,10 @@ Namespace obtevan
 
             'Get the environments we want to add a ribbon tab to:
             'the part and drawing environments.
-            oInventorEnv = oUserInterfaceMgr.Environments.Item("PMxPartEnvironment")
+            oPartEnv = oUserInterfaceMgr.Environments.Item("PMxPartEnvironment")
             ' These internal environment names are the ones whose AdditionalVisibleRibbonTabs list
             ' is set at the end, so only the part and drawing environments show the tab.
-            oDesignEnv = oUserInterfaceMgr.Environments.Item("DLxDrawingEnvironment")
+            oDrawingEnv = oUserInterfaceMgr.Environments.Item("DLxDrawingEnvironment")
 
             ' Get the ControlDefinitions (i.e. the commands).
             oControlDefs = InvApp.CommandManager.ControlDefinitions
@@ -523,21 +523,21 @@ Namespace obtevan
                 ' each popup.
                 objCol = InvApp.TransientObjects.CreateObjectCollection()
                 ' Pass 0 fills the Part ribbon and pass 1 the Drawing ribbon with the same
-                ' definitions. objRibbonTab, objRibbonPanel and btk are overwritten each pass, so
+                ' definitions. objRibbonTab, objRibbonPanel and oRibbon are overwritten each pass, so
                 ' after the loop they refer to the Drawing ribbon.
                 For a = 0 To 1
                     If a = 0 Then
-                        btk = oUserInterfaceMgr.Ribbons.Item("Part")
+                        oRibbon = oUserInterfaceMgr.Ribbons.Item("Part")
                     Else
-                        btk = oUserInterfaceMgr.Ribbons.Item("Drawing")
+                        oRibbon = oUserInterfaceMgr.Ribbons.Item("Drawing")
                     End If
                     If misatroVersion = True Then
                         ' The tab label depends on the variant, but the internal name
                         ' "GALBEDOR_MenuPopupCmdBar" is the same in both branches and in both
                         ' ribbons. It must match the name listed at the end.
-                        objRibbonTab = btk.RibbonTabs.Add(lang.GetText("title_MISATRO"), "GALBEDOR_MenuPopupCmdBar", ClientID, "", False, False)
+                        objRibbonTab = oRibbon.RibbonTabs.Add(lang.GetText("title_MISATRO"), "GALBEDOR_MenuPopupCmdBar", ClientID, "", False, False)
                     Else
-                        objRibbonTab = btk.RibbonTabs.Add(lang.GetText("title_SK"), "GALBEDOR_MenuPopupCmdBar", ClientID, "", False, False)
+                        objRibbonTab = oRibbon.RibbonTabs.Add(lang.GetText("title_SK"), "GALBEDOR_MenuPopupCmdBar", ClientID, "", False, False)
                     End If
                     ' Add a panel to the ribbon tab.
                     objRibbonPanel(0) = objRibbonTab.RibbonPanels.Add(lang.GetText("mnu_Berechnung"), "GALBEDOR_mnu_Berechnung", ClientID, "", False)
@@ -685,9 +685,9 @@ Namespace obtevan
                 ' tab internal name used at RibbonTabs.Add.
                 strtemp(0) = "GALBEDOR_MenuPopupCmdBar"
                 ' Part environment gets the tab in its visible list.
-                oInventorEnv.AdditionalVisibleRibbonTabs = strtemp
+                oPartEnv.AdditionalVisibleRibbonTabs = strtemp
                 ' Drawing environment gets the same list. No other environment is set here.
-                oDesignEnv.AdditionalVisibleRibbonTabs = strtemp
+                oDrawingEnv.AdditionalVisibleRibbonTabs = strtemp
             End If
 
             '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -719,11 +719,11 @@ Namespace obtevan
                 oControlDefs = Nothing
             End If
 
-            If Not (btk Is Nothing) Then
-                ' btk holds only the Drawing ribbon at this point. It stays Nothing when FirstTime
+            If Not (oRibbon Is Nothing) Then
+                ' oRibbon holds only the Drawing ribbon at this point. It stays Nothing when FirstTime
                 ' is False, so this block is then skipped.
-                Marshal.ReleaseComObject(btk)
-                btk = Nothing
+                Marshal.ReleaseComObject(oRibbon)
+                oRibbon = Nothing
             End If
 
         End Sub
