@@ -37,14 +37,14 @@ Friend Class FrmOptions
 	End Sub
 
 	Private Sub TfAccuracy_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles tfAccuracy.LostFocus
-		Dim numeric As Boolean
+		Dim notNumeric As Boolean
 		Dim value As String
-		' numeric is True when the text is not numeric.
-		numeric = Not IsNumeric(tfAccuracy.Text)
+		' notNumeric is True when the text is not numeric.
+		notNumeric = Not IsNumeric(tfAccuracy.Text)
 		value = Testdezimal(tfAccuracy.Text)
 		' Or evaluates both sides, so Testdezimal runs even on non-numeric text. Zero and negative
 		' spacings are rejected and the stored accuracy is restored.
-		If numeric Or Val(value) <= 0 Then
+		If notNumeric Or Val(value) <= 0 Then
 			tfAccuracy.Text = CStr(accuracy)
 		End If
 	End Sub
@@ -55,11 +55,11 @@ Friend Class FrmOptions
 	End Sub
 
 	Private Sub TfToothCount_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles tfToothCount.LostFocus
-		Dim numeric As Boolean
+		Dim notNumeric As Boolean
 		Dim value As String
-		numeric = Not IsNumeric(tfToothCount.Text)
+		notNumeric = Not IsNumeric(tfToothCount.Text)
 		value = Testdezimal(tfToothCount.Text)
-		If numeric Or Val(value) <= 0 Then
+		If notNumeric Or Val(value) <= 0 Then
 			tfToothCount.Text = CStr(toothCount)
 		Else
 			Dim tc As Integer
