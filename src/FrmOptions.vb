@@ -62,10 +62,8 @@ Friend Class FrmOptions
 		If notNumeric Or Val(value) <= 0 Then
 			tfToothCount.Text = CStr(toothCount)
 		Else
-			Dim tc As Integer
 			' CInt rounds half to even, so 2.5 becomes 2 and 3.5 becomes 4.
-			tc = CInt(Val(Testdezimal(tfToothCount.Text)))
-			tfToothCount.Text = CStr(tc)
+			tfToothCount.Text = CStr(CInt(Val(Testdezimal(tfToothCount.Text))))
 		End If
 	End Sub
 
