@@ -10,13 +10,13 @@ Friend Class FrmManufactoringdata
     End Sub
 
     Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
-        Dim bChecked As Boolean
+        Dim showDialog As Boolean
         ' The box asks whether to show the dialog, so the value passed is its inverse: checked
         ' passes False.
-        bChecked = Not Me.ShowManufacturingDataDialogCheckBox.Checked
+        showDialog = Not Me.ShowManufacturingDataDialogCheckBox.Checked
 
         ' A failed save only shows a message; the dialog still closes with OK.
-        If Not XML.SetManufactoringdataOptions(bChecked) Then
+        If Not XML.SetManufactoringdataOptions(showDialog) Then
             MsgBox(lang.getText("err_options"), MsgBoxStyle.OkOnly, msgboxHeadline)
         End If
         bManufactoringDataOptions = False
