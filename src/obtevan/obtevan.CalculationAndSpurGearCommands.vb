@@ -93,8 +93,7 @@ Namespace obtevan
             If Not objCol Is Nothing Then
                 ' The count is read once and the collection is indexed from 1, as Inventor
                 ' collections are; an empty collection skips the loop.
-                Dim i As Integer = objCol.Count
-                For x As Integer = 1 To i
+                For x As Integer = 1 To objCol.Count
                     If Not objCol(x) Is Nothing Then
                         Marshal.ReleaseComObject(objCol(x))
                     End If
