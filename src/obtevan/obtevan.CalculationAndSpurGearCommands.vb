@@ -93,8 +93,7 @@ Namespace obtevan
             If Not objCol Is Nothing Then
                 ' The count is read once and the collection is indexed from 1, as Inventor
                 ' collections are; an empty collection skips the loop.
-                Dim i As Integer = objCol.Count
-                For x As Integer = 1 To i
+                For x As Integer = 1 To objCol.Count
                     If Not objCol(x) Is Nothing Then
                         Marshal.ReleaseComObject(objCol(x))
                     End If
@@ -544,7 +543,7 @@ Namespace obtevan
                     Dim ladename As String = LoaddataCAD("GearPair", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If PartDataFile("GearPair", 0, ladename) Then
-                        INV.SetProdProperty(0)
+                        INV.SetProdProperty(GEARS)
                     Else
                         MsgBox(readErrorText, , msgboxHeadline)
                     End If
@@ -562,7 +561,7 @@ Namespace obtevan
                     If PartDataFile("PlanetaryGearTrain", 0, ladename) Then
                         ' Each calculation type passes its own code to SetProdProperty; GearTrain3
                         ' and GearTrain4 share code 6.
-                        INV.SetProdProperty(8)
+                        INV.SetProdProperty(PLANETARYGEARTRAIN)
                     Else
                         MsgBox(readErrorText, , msgboxHeadline)
                     End If
@@ -578,7 +577,7 @@ Namespace obtevan
                     Dim ladename As String = LoaddataCAD("GearTrain3", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If PartDataFile("GearTrain3", 0, ladename) Then
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(GEARTRAIN)
                     Else
                         MsgBox(readErrorText, , msgboxHeadline)
                     End If
@@ -594,7 +593,7 @@ Namespace obtevan
                     Dim ladename As String = LoaddataCAD("GearTrain4", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If PartDataFile("GearTrain4", 0, ladename) Then
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(GEARTRAIN)
                     Else
                         MsgBox(readErrorText, , msgboxHeadline)
                     End If

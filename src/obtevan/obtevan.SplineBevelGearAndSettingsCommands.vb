@@ -37,7 +37,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("GearPair", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("GearPair", 1, ladename) Then
-                        INV.SetProdProperty(0)
+                        INV.SetProdProperty(Allgemeines.GEARS)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -56,7 +56,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("PlanetaryGearTrain", 1, ladename) Then
-                        INV.SetProdProperty(8)
+                        INV.SetProdProperty(Allgemeines.PLANETARYGEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -72,7 +72,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("GearTrain3", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("GearTrain3", 1, ladename) Then
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(Allgemeines.GEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -89,7 +89,7 @@ Namespace obtevan
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("GearTrain4", 1, ladename) Then
                         ' GearTrain4 shares property index 6 with GearTrain3.
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(Allgemeines.GEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -118,7 +118,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("PlanetaryGearTrain", 2, ladename) Then
-                        INV.SetProdProperty(8)
+                        INV.SetProdProperty(Allgemeines.PLANETARYGEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -134,7 +134,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("GearTrain3", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("GearTrain3", 2, ladename) Then
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(Allgemeines.GEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -150,7 +150,7 @@ Namespace obtevan
                     Dim ladename As String = INV.LoaddataCAD("GearTrain4", 0, False)
                     If ladename = "BREAK" Then Exit Sub
                     If data.PartDataFile("GearTrain4", 2, ladename) Then
-                        INV.SetProdProperty(6)
+                        INV.SetProdProperty(Allgemeines.GEARTRAIN)
                     Else
                         MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                     End If
@@ -292,12 +292,12 @@ Namespace obtevan
         Private Sub oButtonDefinition31_OnExecute1(ByVal Context As NameValueMap) Handles oButtonDefinition31.OnExecute
             ' When LoaddataCAD returns "BREAK", the command ends without opening the module. Any
             ' other string is passed on to OpenModul unchanged.
-            Dim checkDocSuccess As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
-            If checkDocSuccess = "BREAK" Then
+            Dim ladename As String = INV.LoaddataCAD("PlanetaryGearTrain", 0, False)
+            If ladename = "BREAK" Then
                 Exit Sub
             End If
 
-            Allgemeines.OpenModul("planatarygeartrain", False, "PlanetaryGearTrain", checkDocSuccess, 0)
+            Allgemeines.OpenModul("planatarygeartrain", False, "PlanetaryGearTrain", ladename, 0)
         End Sub
 
         ''' <summary>
@@ -375,7 +375,7 @@ Namespace obtevan
                 Dim ladename As String = INV.LoaddataCAD("Zahnwelle", 0, False)
                 If ladename = "BREAK" Then Exit Sub
                 If data.PartDataFile("Zahnwelle", 0, ladename) Then
-                    INV.SetProdProperty(1)
+                    INV.SetProdProperty(Allgemeines.ZAHNWELLEN)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                 End If
@@ -393,7 +393,7 @@ Namespace obtevan
                 Dim ladename As String = INV.LoaddataCAD("Zahnwelle", 0, False)
                 If ladename = "BREAK" Then Exit Sub
                 If data.PartDataFile("Zahnwelle", 1, ladename) Then
-                    INV.SetProdProperty(1)
+                    INV.SetProdProperty(Allgemeines.ZAHNWELLEN)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                 End If
@@ -406,12 +406,12 @@ Namespace obtevan
 
         Private Sub oButtonDefinition43_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition43.OnExecute
             ' Same BREAK rule as the planetary gear train command.
-            Dim checkDocSuccess As String = INV.LoaddataCAD("BevelGearPair", 0, False)
-            If checkDocSuccess = "BREAK" Then
+            Dim ladename As String = INV.LoaddataCAD("BevelGearPair", 0, False)
+            If ladename = "BREAK" Then
                 Exit Sub
             End If
 
-            Allgemeines.OpenModul("bevelgearstraight", False, "BevelGearPair", checkDocSuccess, 0)
+            Allgemeines.OpenModul("bevelgearstraight", False, "BevelGearPair", ladename, 0)
         End Sub
 
         ''' <summary>
@@ -419,12 +419,12 @@ Namespace obtevan
         ''' bevelgearstraight.
         ''' </summary>
         Private Sub oButtonDefinition44_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition44.OnExecute
-            Dim checkDocSuccess As String = INV.LoaddataCAD("BevelGearPair", 0, False)
-            If checkDocSuccess = "BREAK" Then
+            Dim ladename As String = INV.LoaddataCAD("BevelGearPair", 0, False)
+            If ladename = "BREAK" Then
                 Exit Sub
             End If
 
-            Allgemeines.OpenModul("bevelgearspiral", False, "BevelGearPair", checkDocSuccess, 0)
+            Allgemeines.OpenModul("bevelgearspiral", False, "BevelGearPair", ladename, 0)
         End Sub
 
         ''' <summary>
@@ -475,7 +475,7 @@ Namespace obtevan
                 Dim ladename As String = INV.LoaddataCAD("BevelGearPair", 0, False)
                 If ladename = "BREAK" Then Exit Sub
                 If data.PartDataFile("BevelGearPair", 0, ladename) Then
-                    INV.SetProdProperty(2)
+                    INV.SetProdProperty(Allgemeines.BEVELGEARS)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                 End If
@@ -493,7 +493,7 @@ Namespace obtevan
                 Dim ladename As String = INV.LoaddataCAD("BevelGearPair", 0, False)
                 If ladename = "BREAK" Then Exit Sub
                 If data.PartDataFile("BevelGearPair", 1, ladename) Then
-                    INV.SetProdProperty(2)
+                    INV.SetProdProperty(Allgemeines.BEVELGEARS)
                 Else
                     MsgBox(Allgemeines.readErrorText, vbOKOnly, Allgemeines.msgboxHeadline)
                 End If
@@ -514,13 +514,13 @@ Namespace obtevan
         Private Sub oButtonDefinition50_OnExecute(ByVal Context As NameValueMap) Handles oButtonDefinition50.OnExecute
             ' Same BREAK rule. The result is compared before OpenModul, so the module never opens
             ' on BREAK.
-            Dim checkDocSuccess As String = INV.LoaddataCAD("GearRack", 0, False)
+            Dim ladename As String = INV.LoaddataCAD("GearRack", 0, False)
 
-            If checkDocSuccess = "BREAK" Then
+            If ladename = "BREAK" Then
                 Exit Sub
             End If
 
-            Allgemeines.OpenModul("gearrack", False, "GearRack", checkDocSuccess, 0)
+            Allgemeines.OpenModul("gearrack", False, "GearRack", ladename, 0)
         End Sub
 
         ''' <summary>
