@@ -13,7 +13,7 @@ Class ClHirth
     Public fraesbahnwinkel_alpha_gegen As Double
     Public flankenwinkel_beta As Double
     Public flankenwinkel_gamma As Double
-    Public angluarPitch As Double
+    Public angularPitch As Double
     Public dreiecksPunkteArray() As Point3D
     Public radiusPunkteArray() As Point3D
     Public steuerungszeichen0Replacement As String 'Steuerzeichenersetzung zwischen inv_anw und Winkelinformation in ersten Schnitt       j/main/2*180/durchmesser/pi*Winkel*1/
@@ -48,7 +48,7 @@ Class ClHirth
             teethCount = GetAttrValuedbl(xmlNodl(0), "teethCount")
             zahnspitzenSpiel = GetAttrValuedbl(xmlNodl(0), "zahnspitzenspiel")
             zahnfussradius = GetAttrValuedbl(xmlNodl(0), "zahnfussradius")
-            angluarPitch = GetAttrValuedbl(xmlNodl(0), "angluarPitch")
+            angularPitch = GetAttrValuedbl(xmlNodl(0), "angluarPitch")
 
             returnValue = True
         End If

@@ -754,7 +754,7 @@ Partial Module INV
             Case "hirth_flankenwinkel_gamma"
                 GetTableData = CStr(Math.Round(hirth.flankenwinkel_gamma, nodecimalplaces))
             Case "hirth_teilungswinkel_phi_t"
-                GetTableData = CStr(Math.Round(hirth.angluarPitch, nodecimalplaces))
+                GetTableData = CStr(Math.Round(hirth.angularPitch, nodecimalplaces))
             Case "hirth_kommentar"
                 GetTableData = hirth.comment
             Case Else
