@@ -1688,11 +1688,11 @@ Err_:
                                     ElseIf Not bevelgear.isRitzel And GetAttrValuedbl(secodaryNodes(j), "bevelgearID") = 1 Then
                                         filter = True
                                     End If
-                                Case GEARRACK ' subtype pinion
+                                Case GEARRACK ' subtype rack
                                     If Not GetAttrValueBool(secodaryNodes(j), "pinion") Then
                                         filter = True
                                     End If
-                                Case GEARRACKPINION ' subtype rack
+                                Case GEARRACKPINION ' subtype pinion
                                     If GetAttrValueBool(secodaryNodes(j), "pinion") Then
                                         filter = True
                                     End If
