@@ -1,5 +1,5 @@
 ' Stand-in for the Inventor API (Inventor is not available here): the enums the add-in uses.
-' Values are this stand-in's own, except kIdenticalCompute, which the add-in also passes as the literal 47361.
+' Values are this stand-in's own.
 Namespace Inventor
     Public Enum ObjectTypeEnum
         kUnknownObject = 0
