@@ -14,7 +14,7 @@ Public NotInheritable Class IconConverter
 		End Get
 	End Property
 
-	Public Shadows Shared Function GetIPictureDispFromPicture(ByVal image As System.Drawing.Image) As stdole.IPictureDisp
+	Public Shadows Function GetIPictureDispFromPicture(ByVal image As System.Drawing.Image) As stdole.IPictureDisp
 		Return CType(Windows.Forms.AxHost.GetIPictureDispFromPicture(image), stdole.IPictureDisp)
 	End Function
 End Class
