@@ -1184,7 +1184,7 @@ Friend Class ClGear
         Dim KopfabrundungNodes As Object = Nothing
         Dim KopfgeradeNodes As Object = Nothing
         Dim ZusatzpunkteKopffase As XmlNodeList = Nothing
-        Dim ZusatzpunkteKopfradius As XmlNodeList = Nothing
+        Dim ZusatzpunkteKopfabrundung As XmlNodeList = Nothing
         Dim tmpnode As Object
         Dim newPoint As ClGearPoint
         Dim mirroredPoint As ClGearPoint
@@ -1216,7 +1216,7 @@ Friend Class ClGear
                             KopfabrundungNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "ZusatzPunkteKopfabrundung" Then
-                            ZusatzpunkteKopfradius = GearNodes(a).ChildNodes(childIndex).ChildNodes
+                            ZusatzpunkteKopfabrundung = GearNodes(a).ChildNodes(childIndex).ChildNodes
                         End If
                         If GearNodes(a).ChildNodes(childIndex).Name = "Protuberanzgerade" Then
                             ProtuberanzgeradeNodes = GearNodes(a).ChildNodes(childIndex).ChildNodes
@@ -1281,8 +1281,8 @@ Friend Class ClGear
                     EndeKonstruierteEvolvente.PointK = StartPoint
                 End If
                 'ZPKA anhand der ZusatzpunkteKopfgerade ermitteln falls diese überhaupt vorhanden sind. Und die Gerade größer als null
-                If Not ZusatzpunkteKopfradius Is Nothing Then
-                    If ZusatzpunkteKopfradius.Count <> 0 Then
+                If Not ZusatzpunkteKopfabrundung Is Nothing Then
+                    If ZusatzpunkteKopfabrundung.Count <> 0 Then
                         newPoint = New ClGearPoint
                         StartPoint(0) = XML.GetAttrValuedbl(HauptschneideNodes(0), "x")
                         StartPoint(1) = XML.GetAttrValuedbl(HauptschneideNodes(0), "y")
@@ -1874,10 +1874,10 @@ Friend Class ClGear
         Set(ByVal value)
             Static pointCount As Object
             Dim pt As New ClGearPoint
-            Dim midpointPos(1) As Double
-            midpointPos(0) = value.x
-            midpointPos(1) = value.y
-            pt.PointK = midpointPos.Clone
+            Dim pointPos(1) As Double
+            pointPos(0) = value.x
+            pointPos(1) = value.y
+            pt.PointK = pointPos.Clone
             ReDim Preserve intKKE1array(pointCount)
             intKKE1array(pointCount) = pt
 
@@ -1895,10 +1895,10 @@ Friend Class ClGear
         Set(ByVal value)
             Static pointCount As Object
             Dim pt As New ClGearPoint
-            Dim midpointPos(1) As Double
-            midpointPos(0) = value.x
-            midpointPos(1) = value.y
-            pt.PointK = midpointPos.Clone
+            Dim pointPos(1) As Double
+            pointPos(0) = value.x
+            pointPos(1) = value.y
+            pt.PointK = pointPos.Clone
             ReDim Preserve intKKE2array(pointCount)
             intKKE2array(pointCount) = pt
             pointCount += 1
@@ -1917,10 +1917,10 @@ Friend Class ClGear
         Set(ByVal value)
             Static pointCount As Object
             Dim pt As New ClGearPoint
-            Dim midpointPos(1) As Double
-            midpointPos(0) = value.x
-            midpointPos(1) = value.y
-            pt.PointK = midpointPos.Clone
+            Dim pointPos(1) As Double
+            pointPos(0) = value.x
+            pointPos(1) = value.y
+            pt.PointK = pointPos.Clone
             ReDim Preserve intFL1array(pointCount)
             intFL1array(pointCount) = pt
             pointCount += 1
@@ -1934,10 +1934,10 @@ Friend Class ClGear
         Set(ByVal value)
             Static pointCount As Object
             Dim pt As New ClGearPoint
-            Dim midpointPos(1) As Double
-            midpointPos(0) = value.x
-            midpointPos(1) = value.y
-            pt.PointK = midpointPos.Clone
+            Dim pointPos(1) As Double
+            pointPos(0) = value.x
+            pointPos(1) = value.y
+            pt.PointK = pointPos.Clone
             ReDim Preserve intFL2array(pointCount)
             intFL2array(pointCount) = pt
             pointCount += 1
@@ -1952,10 +1952,10 @@ Friend Class ClGear
         Set(ByVal value)
             Static pointCount As Object
             Dim pt As New ClGearPoint
-            Dim midpointPos(1) As Double
-            midpointPos(0) = value.x
-            midpointPos(1) = value.y
-            pt.PointK = midpointPos.Clone
+            Dim pointPos(1) As Double
+            pointPos(0) = value.x
+            pointPos(1) = value.y
+            pt.PointK = pointPos.Clone
             ReDim Preserve intFUarray(pointCount)
             intFUarray(pointCount) = pt
             pointCount += 1
@@ -1970,10 +1970,10 @@ Friend Class ClGear
         Set(ByVal value)
             Static pointCount As Object
             Dim pt As New ClGearPoint
-            Dim midpointPos(1) As Double
-            midpointPos(0) = value.x
-            midpointPos(1) = value.y
-            pt.PointK = midpointPos.Clone
+            Dim pointPos(1) As Double
+            pointPos(0) = value.x
+            pointPos(1) = value.y
+            pt.PointK = pointPos.Clone
             ReDim Preserve intKK1array(pointCount)
             intKK1array(pointCount) = pt
             pointCount += 1
@@ -1986,10 +1986,10 @@ Friend Class ClGear
         Set(ByVal value)
             Static pointCount As Object
             Dim pt As New ClGearPoint
-            Dim midpointPos(1) As Double
-            midpointPos(0) = value.x
-            midpointPos(1) = value.y
-            pt.PointK = midpointPos.Clone
+            Dim pointPos(1) As Double
+            pointPos(0) = value.x
+            pointPos(1) = value.y
+            pt.PointK = pointPos.Clone
             ReDim Preserve intKK2array(pointCount)
             intKK2array(pointCount) = pt
             pointCount += 1
@@ -2002,10 +2002,10 @@ Friend Class ClGear
         Set(ByVal value)
             Static pointCount As Object
             Dim pt As New ClGearPoint
-            Dim midpointPos(1) As Double
-            midpointPos(0) = value.x
-            midpointPos(1) = value.y
-            pt.PointK = midpointPos.Clone
+            Dim pointPos(1) As Double
+            pointPos(0) = value.x
+            pointPos(1) = value.y
+            pt.PointK = pointPos.Clone
             ReDim Preserve intKR1array(pointCount)
             intKR1array(pointCount) = pt
             pointCount += 1
@@ -2018,10 +2018,10 @@ Friend Class ClGear
         Set(ByVal value)
             Static pointCount As Object
             Dim pt As New ClGearPoint
-            Dim midpointPos(1) As Double
-            midpointPos(0) = value.x
-            midpointPos(1) = value.y
-            pt.PointK = midpointPos.Clone
+            Dim pointPos(1) As Double
+            pointPos(0) = value.x
+            pointPos(1) = value.y
+            pt.PointK = pointPos.Clone
             ReDim Preserve intKR2array(pointCount)
             intKR2array(pointCount) = pt
             pointCount += 1
