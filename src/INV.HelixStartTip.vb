@@ -34,10 +34,10 @@ Partial Module INV
             linksschraeg = Not schraegungsrichtung
         End If
 
-        Dim seite1 As Double
-        Dim seite2 As Double
-        Dim seite3 As Double
-        Dim seite4 As Double
+        Dim u As Double
+        Dim v As Double
+        Dim eckenAnzahl As Double
+        Dim eckenLaenge As Double
 
 
         If breite > 0 Then
@@ -48,14 +48,14 @@ Partial Module INV
 
                 'Schraegungswinkel
 
-                seite1 = (fraeserRadius + auslauf) / helPitch
-                ' seite4 reduces to helPitch/2 for any nonzero fraeserRadius + auslauf. So seite2
-                ' = z/(5·helPitch), and the axis value seite4·seite2·richtung is richtung·z/10.
+                u = (fraeserRadius + auslauf) / helPitch
+                ' eckenLaenge reduces to helPitch/2 for any nonzero fraeserRadius + auslauf. So v
+                ' = z/(5·helPitch), and the axis value eckenLaenge·v·richtung is richtung·z/10.
                 ' Each row therefore advances 0.1 along column richtungsArray(0) and turns by
                 ' 2π·0.1/helPitch. Example: with helPitch 4, row 20 sits at 2.0 on the axis, half
                 ' a turn in.
-                seite3 = 2 * seite1
-                seite4 = (fraeserRadius + auslauf) / seite3
+                eckenAnzahl = 2 * u
+                eckenLaenge = (fraeserRadius + auslauf) / eckenAnzahl
 
                 'Schrägung
                 EP = CInt((fraeserRadius + auslauf) * 10)
@@ -87,65 +87,65 @@ Partial Module INV
 
                     For z = 0 To zaehler - 1
                         'Orginalradius/(Laenge/2) * 0.5 => Verlaengerungsfaktor * 0,5 (Mittelpunkt)
-                        seite2 = 1 / seite4 * (z) / 10
-                        pfadArray(z, richtungsArray(0)) = (seite4 * seite2) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
+                        v = 1 / eckenLaenge * (z) / 10
+                        pfadArray(z, richtungsArray(0)) = (eckenLaenge * v) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
                         ' The other hand negates this sine term; the axis and cosine terms are the
                         ' same for both hands.
-                        pfadArray(z, richtungsArray(1)) = radius * Sin(seite2 * PI)
-                        pfadArray(z, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                        pfadArray(z, richtungsArray(1)) = radius * Sin(v * PI)
+                        pfadArray(z, richtungsArray(2)) = radius * Cos(v * PI)
                     Next
 
                     'Auslaufanteil hinzufügen
-                    seite2 = (1 / seite4) * auslauf
-                    pfadArray(zaehler, richtungsArray(0)) = (seite4 * seite2) * richtung
-                    pfadArray(zaehler, richtungsArray(1)) = radius * Sin(seite2 * PI)
-                    pfadArray(zaehler, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                    v = (1 / eckenLaenge) * auslauf
+                    pfadArray(zaehler, richtungsArray(0)) = (eckenLaenge * v) * richtung
+                    pfadArray(zaehler, richtungsArray(1)) = radius * Sin(v * PI)
+                    pfadArray(zaehler, richtungsArray(2)) = radius * Cos(v * PI)
 
 
                     For z = zaehler + 1 To EP - 2
                         'Orginalradius/(Laenge/2) * 0.5 => Verlaengerungsfaktor * 0,5 (Mittelpunkt)
-                        seite2 = 1 / seite4 * (z) / 10
-                        pfadArray(z, richtungsArray(0)) = (seite4 * seite2) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
-                        pfadArray(z, richtungsArray(1)) = radius * Sin(seite2 * PI)
-                        pfadArray(z, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                        v = 1 / eckenLaenge * (z) / 10
+                        pfadArray(z, richtungsArray(0)) = (eckenLaenge * v) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
+                        pfadArray(z, richtungsArray(1)) = radius * Sin(v * PI)
+                        pfadArray(z, richtungsArray(2)) = radius * Cos(v * PI)
                     Next
 
                     'Auslaufanteil hinzufügen
-                    seite2 = 1 / seite4 * (auslauf + fraeserRadius)
-                    pfadArray(EP - 1, richtungsArray(0)) = (seite4 * seite2) * richtung
-                    pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(seite2 * PI)
-                    pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                    v = 1 / eckenLaenge * (auslauf + fraeserRadius)
+                    pfadArray(EP - 1, richtungsArray(0)) = (eckenLaenge * v) * richtung
+                    pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(v * PI)
+                    pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(v * PI)
 
                 Else
 
                     For z = 0 To zaehler - 1
                         'Orginalradius/(Laenge/2) * 0.5 => Verlaengerungsfaktor * 0,5 (Mittelpunkt)
-                        seite2 = 1 / seite4 * (z) / 10
-                        pfadArray(z, richtungsArray(0)) = (seite4 * seite2) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
-                        pfadArray(z, richtungsArray(1)) = radius * Sin(seite2 * PI) * (-1)
-                        pfadArray(z, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                        v = 1 / eckenLaenge * (z) / 10
+                        pfadArray(z, richtungsArray(0)) = (eckenLaenge * v) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
+                        pfadArray(z, richtungsArray(1)) = radius * Sin(v * PI) * (-1)
+                        pfadArray(z, richtungsArray(2)) = radius * Cos(v * PI)
                     Next
 
                     'Auslaufanteil hinzufügen
-                    seite2 = 1 / seite4 * auslauf
-                    pfadArray(zaehler, richtungsArray(0)) = (seite4 * seite2) * richtung
-                    pfadArray(zaehler, richtungsArray(1)) = radius * Sin(seite2 * PI) * (-1)
-                    pfadArray(zaehler, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                    v = 1 / eckenLaenge * auslauf
+                    pfadArray(zaehler, richtungsArray(0)) = (eckenLaenge * v) * richtung
+                    pfadArray(zaehler, richtungsArray(1)) = radius * Sin(v * PI) * (-1)
+                    pfadArray(zaehler, richtungsArray(2)) = radius * Cos(v * PI)
 
 
                     For z = zaehler + 1 To EP - 2
                         'Orginalradius/(Laenge/2) * 0.5 => Verlaengerungsfaktor * 0,5 (Mittelpunkt)
-                        seite2 = 1 / seite4 * (z) / 10
-                        pfadArray(z, richtungsArray(0)) = (seite4 * seite2) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
-                        pfadArray(z, richtungsArray(1)) = radius * Sin(seite2 * PI) * (-1)
-                        pfadArray(z, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                        v = 1 / eckenLaenge * (z) / 10
+                        pfadArray(z, richtungsArray(0)) = (eckenLaenge * v) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
+                        pfadArray(z, richtungsArray(1)) = radius * Sin(v * PI) * (-1)
+                        pfadArray(z, richtungsArray(2)) = radius * Cos(v * PI)
                     Next
 
                     'Auslaufanteil hinzufügen
-                    seite2 = 1 / seite4 * (auslauf + fraeserRadius)
-                    pfadArray(EP - 1, richtungsArray(0)) = (seite4 * seite2) * richtung
-                    pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(seite2 * PI) * (-1)
-                    pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                    v = 1 / eckenLaenge * (auslauf + fraeserRadius)
+                    pfadArray(EP - 1, richtungsArray(0)) = (eckenLaenge * v) * richtung
+                    pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(v * PI) * (-1)
+                    pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(v * PI)
 
                 End If
 
@@ -238,7 +238,7 @@ Partial Module INV
                             End If
                             'HorizontalverschiebeJ1 immt ständig um den Wert der Horinzontalverschiebung zu!! WICHTIG!!!
                             HorizontalverschiebeJ1 += ParallelfahrtJ1
-                            ' This angle equals the helix angle seite2·PI of the same row,
+                            ' This angle equals the helix angle v·PI of the same row,
                             ' 2π·(z/10)/helPitch (9° per row for helPitch 4), and it is taken from
                             ' z, not z − zaehler. With the rotation above, every branch adds
                             ' hDelta along the point's own radial direction, so the radius grows
@@ -328,11 +328,11 @@ Partial Module INV
 
                 'Schraegungswinkel
 
-                seite1 = (fraeserRadius) / helPitch
-                ' seite4 again reduces to helPitch/2. Here the path ends at exactly fraeserRadius
+                u = (fraeserRadius) / helPitch
+                ' eckenLaenge again reduces to helPitch/2. Here the path ends at exactly fraeserRadius
                 ' in row EP − 1, and auslauf plays no part.
-                seite3 = 2 * seite1
-                seite4 = (fraeserRadius) / seite3
+                eckenAnzahl = 2 * u
+                eckenLaenge = (fraeserRadius) / eckenAnzahl
 
                 'Schrägung
                 EP = Convert.ToInt32(Floor(fraeserRadius * 10) + 1)
@@ -349,34 +349,34 @@ Partial Module INV
 
                     For z = 0 To EP - 2
                         'Orginalradius/(Laenge/2) * 0.5 => Verlaengerungsfaktor * 0,5 (Mittelpunkt)
-                        seite2 = 1 / seite4 * (z) / 10
-                        pfadArray(z, richtungsArray(0)) = (seite4 * seite2) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
-                        pfadArray(z, richtungsArray(1)) = radius * Sin(seite2 * PI)
-                        pfadArray(z, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                        v = 1 / eckenLaenge * (z) / 10
+                        pfadArray(z, richtungsArray(0)) = (eckenLaenge * v) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
+                        pfadArray(z, richtungsArray(1)) = radius * Sin(v * PI)
+                        pfadArray(z, richtungsArray(2)) = radius * Cos(v * PI)
                     Next
 
                     'Auslaufanteil hinzufügen
-                    seite2 = 1 / seite4 * fraeserRadius
-                    pfadArray(EP - 1, richtungsArray(0)) = (seite4 * seite2) * richtung
-                    pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(seite2 * PI)
-                    pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                    v = 1 / eckenLaenge * fraeserRadius
+                    pfadArray(EP - 1, richtungsArray(0)) = (eckenLaenge * v) * richtung
+                    pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(v * PI)
+                    pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(v * PI)
 
 
                 Else
 
                     For z = 0 To EP - 2
                         'Orginalradius/(Laenge/2) * 0.5 => Verlaengerungsfaktor * 0,5 (Mittelpunkt)
-                        seite2 = 1 / seite4 * (z) / 10
-                        pfadArray(z, richtungsArray(0)) = (seite4 * seite2) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
-                        pfadArray(z, richtungsArray(1)) = radius * Sin(seite2 * PI) * (-1)
-                        pfadArray(z, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                        v = 1 / eckenLaenge * (z) / 10
+                        pfadArray(z, richtungsArray(0)) = (eckenLaenge * v) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
+                        pfadArray(z, richtungsArray(1)) = radius * Sin(v * PI) * (-1)
+                        pfadArray(z, richtungsArray(2)) = radius * Cos(v * PI)
                     Next
 
                     'Auslaufanteil hinzufügen
-                    seite2 = 1 / seite4 * fraeserRadius
-                    pfadArray(EP - 1, richtungsArray(0)) = (seite4 * seite2) * richtung
-                    pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(seite2 * PI) * (-1)
-                    pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                    v = 1 / eckenLaenge * fraeserRadius
+                    pfadArray(EP - 1, richtungsArray(0)) = (eckenLaenge * v) * richtung
+                    pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(v * PI) * (-1)
+                    pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(v * PI)
 
                 End If
 
@@ -524,9 +524,9 @@ Partial Module INV
             End If
         Else
 
-            seite1 = auslauf / helPitch
-            seite3 = 2 * seite1
-            seite4 = auslauf / seite3
+            u = auslauf / helPitch
+            eckenAnzahl = 2 * u
+            eckenLaenge = auslauf / eckenAnzahl
 
             ' Only auslauf sets the length here. Rows sit at z/10 up to EP − 2, and the last row
             ' at exactly auslauf. Example: auslauf 1.23 gives EP 13, with row 11 at 1.1 and row 12
@@ -540,17 +540,17 @@ Partial Module INV
 
                 For z = 0 To EP - 2
                     'Orginalradius/(Laenge/2) * 0.5 => Verlaengerungsfaktor * 0,5 (Mittelpunkt)
-                    seite2 = 1 / seite4 * (z) / 10
-                    pfadArray(z, richtungsArray(0)) = (seite4 * seite2) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
-                    pfadArray(z, richtungsArray(1)) = radius * Sin(seite2 * PI)
-                    pfadArray(z, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                    v = 1 / eckenLaenge * (z) / 10
+                    pfadArray(z, richtungsArray(0)) = (eckenLaenge * v) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
+                    pfadArray(z, richtungsArray(1)) = radius * Sin(v * PI)
+                    pfadArray(z, richtungsArray(2)) = radius * Cos(v * PI)
                 Next
 
                 'Auslaufanteil hinzufügen
-                seite2 = 1 / seite4 * auslauf
-                pfadArray(EP - 1, richtungsArray(0)) = (seite4 * seite2) * richtung
-                pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(seite2 * PI)
-                pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                v = 1 / eckenLaenge * auslauf
+                pfadArray(EP - 1, richtungsArray(0)) = (eckenLaenge * v) * richtung
+                pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(v * PI)
+                pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(v * PI)
 
 
             Else
@@ -559,17 +559,17 @@ Partial Module INV
                 ' auslauf value, as on the other hand.
                 For z = 0 To EP - 1
                     'Orginalradius/(Laenge/2) * 0.5 => Verlaengerungsfaktor * 0,5 (Mittelpunkt)
-                    seite2 = 1 / seite4 * (z) / 10
-                    pfadArray(z, richtungsArray(0)) = (seite4 * seite2) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
-                    pfadArray(z, richtungsArray(1)) = radius * Sin(seite2 * PI) * (-1)
-                    pfadArray(z, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                    v = 1 / eckenLaenge * (z) / 10
+                    pfadArray(z, richtungsArray(0)) = (eckenLaenge * v) * richtung 'X/Y Ebene Winkel * PI/180 = Winkelmass und x*PI/180/PI*180 = 180 
+                    pfadArray(z, richtungsArray(1)) = radius * Sin(v * PI) * (-1)
+                    pfadArray(z, richtungsArray(2)) = radius * Cos(v * PI)
                 Next
 
                 'Auslaufanteil hinzufügen
-                seite2 = 1 / seite4 * auslauf
-                pfadArray(EP - 1, richtungsArray(0)) = (seite4 * seite2) * richtung
-                pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(seite2 * PI) * (-1)
-                pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(seite2 * PI)
+                v = 1 / eckenLaenge * auslauf
+                pfadArray(EP - 1, richtungsArray(0)) = (eckenLaenge * v) * richtung
+                pfadArray(EP - 1, richtungsArray(1)) = radius * Sin(v * PI) * (-1)
+                pfadArray(EP - 1, richtungsArray(2)) = radius * Cos(v * PI)
 
             End If
             '-----------------------------------------------------------------------------------------------------------------------
